@@ -129,7 +129,7 @@ Partial Module AddEditDeleteModule
         If EditOrderAmountAndPrice(clsVariable, deleteOrderID, -deleteAmount, -1, True, transDetail, resultText) = False Then
             Dim tempMySQLTrans As MySqlClient.MySqlTransaction = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
             Try
-                DeleteOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, tempMySQLTrans, newOrderID, transDetail.TransactionID, transDetail.ComputerID)
+                POSOrderMySQL.DeleteOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, tempMySQLTrans, newOrderID, transDetail.TransactionID, transDetail.ComputerID)
                 tempMySQLTrans.Commit()
             Catch ex As Exception
                 tempMySQLTrans.Rollback()
@@ -153,7 +153,7 @@ Partial Module AddEditDeleteModule
             EditOrderAmountAndPrice(clsVariable, deleteOrderID, deleteAmount, -1, True, transDetail, resultText)
             Dim tempMySQLTrans As MySqlClient.MySqlTransaction = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
             Try
-                DeleteOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, tempMySQLTrans, newOrderID, transDetail.TransactionID, transDetail.ComputerID)
+                POSOrderMySQL.DeleteOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, tempMySQLTrans, newOrderID, transDetail.TransactionID, transDetail.ComputerID)
                 tempMySQLTrans.Commit()
             Catch ex As Exception
                 tempMySQLTrans.Rollback()
@@ -208,7 +208,7 @@ Partial Module AddEditDeleteModule
         ' unchanged.
         If groupNo > 0 AndAlso HasFieldInDataTable(clsUtilData.dtOrderDetailField, "OrderGroupID") = False Then groupNo = -1
         If groupNo > 0 Then
-            Dim dt As DataTable = GetOrderGroupNoMapping(clsVariable.POSDBUtil, clsVariable.POSConn, groupNo)
+            Dim dt As DataTable = POSOrderMySQL.GetOrderGroupNoMapping(clsVariable.POSDBUtil, clsVariable.POSConn, groupNo)
             If dt.Rows.Count > 0 Then
                 If IsDBNull(dt.Rows(0)("GroupNoName")) = False Then groupNoName = dt.Rows(0)("GroupNoName")
                 If IsDBNull(dt.Rows(0)("GroupNoShortName")) = False Then groupNoShortName = dt.Rows(0)("GroupNoShortName")

@@ -23,8 +23,8 @@ Partial Module CalculateDiscountModule
     ''' discount rows plus one pay-by-voucher row per coupon. isCalculateCouponForPricePromotion
     ''' picks the list and the discount kind: 2 for coupon price promotions, 4 for plain coupons.
     ''' </summary>
-    Private Sub CalculateCouponDiscount(ByVal clsVariable As ClassGlobalVariable, ByVal transDetail As Data_TransactionDetail, ByVal transOrderID As String, _
-                                        ByVal calculateOrder As Integer, ByVal isCalculateCouponForPricePromotion As Boolean)
+    Private Function CalculateCouponDiscount(ByVal clsVariable As ClassGlobalVariable, ByVal transDetail As Data_TransactionDetail, ByVal transOrderID As String, _
+                                        ByVal calculateOrder As Integer, ByVal isCalculateCouponForPricePromotion As Boolean) As Boolean
 
         Dim countForInsert As Integer = 0
         Dim couponDetailCount As Integer
@@ -38,7 +38,7 @@ Partial Module CalculateDiscountModule
             discountCalculateID = 2
             ' Detail rows from the previous price-promotion pass are deleted so the recalculation
             ' does not duplicate them.
-            clsVariable.POSDBUtil.DeleteDataInOrderPromotionDetailFrontForCouponPricePromotion(clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID)
+            POSDiscountMySQL.DeleteDataInOrderPromotionDetailFrontForCouponPricePromotion(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID)
         Else
             couponDetailList = transDetail.TransactionDiscountDetail.CouponDetailList
             discountCalculateID = 4
@@ -58,9 +58,9 @@ Partial Module CalculateDiscountModule
         ' Earlier usage rows of the same kind are deleted before they are inserted again below.
         ' Each run replaces them.
         If isCalculateCouponForPricePromotion = True Then
-            clsVariable.POSDBUtil.DeleteCouponPricePromotionInPayByVoucherFront(clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID)
+            POSDiscountMySQL.DeleteCouponPricePromotionInPayByVoucherFront(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID)
         Else
-            clsVariable.POSDBUtil.DeleteCouponInPayByVoucherFront(clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID)
+            POSDiscountMySQL.DeleteCouponInPayByVoucherFront(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID)
         End If
 
         Dim orderPromotionInfoForInsertDatabase As New StringBuilder
@@ -93,7 +93,7 @@ Partial Module CalculateDiscountModule
 
             If couponDetail.IsManualSelectPromotion = 1 Then
                 'Find Order For Each Promotion Group
-                transOrderID = clsVariable.POSDBUtil.GetOrderApplyForThisPriceGroupInSelectPromotion(clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, orderIDApply, discountCalculateID, couponDetail.PriceGroupID, couponDetailCount)
+                transOrderID = POSDiscountMySQL.GetOrderApplyForThisPriceGroupInSelectPromotion(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, orderIDApply, discountCalculateID, couponDetail.PriceGroupID, couponDetailCount)
             End If
 
             ' OverPrice 0 means no minimum spend, so the coupon always applies. Otherwise the
@@ -101,7 +101,7 @@ Partial Module CalculateDiscountModule
             If couponDetail.OverPrice > 0 Then
                 Dim includeServiceCharge As Integer = PromotionFormat_Data.GetOverPriceIncludeServiceCharge(couponDetail.CouponPromotionProperty)
 
-                overAmount = clsVariable.POSDBUtil.GetCalculateTotalPrice(clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, transOrderID, FrontUtil.clsUtilData.POSShopVAT, FrontUtil.clsUtilData.POSServiceCharge, FrontUtil.clsUtilData.POSServiceChargeRoundType, includeServiceCharge)
+                overAmount = POSDiscountMySQL.GetCalculateTotalPrice(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, transOrderID, FrontUtil.clsUtilData.POSShopVAT, FrontUtil.clsUtilData.POSServiceCharge, FrontUtil.clsUtilData.POSServiceChargeRoundType, includeServiceCharge)
                 If overAmount >= couponDetail.OverPrice Then
                     overPrice = True
                 Else
@@ -133,9 +133,9 @@ Partial Module CalculateDiscountModule
                     'Use Old Promotion Calculate Discount
                     Dim dtPromotionDiscount As DataTable
                     If couponDetail.PromotionAmounType = 0 Then
-                        dtPromotionDiscount = clsVariable.POSDBUtil.GetPromotionDiscountDetail(clsVariable.POSConn, couponDetail.PriceGroupID, transDetail.TransactionID, transDetail.ComputerID, transOrderID, DiscountType.COUPONPRICEPROMOTION)
+                        dtPromotionDiscount = POSDiscountMySQL.GetPromotionDiscountDetail(clsVariable.POSDBUtil, clsVariable.POSConn, couponDetail.PriceGroupID, transDetail.TransactionID, transDetail.ComputerID, transOrderID, DiscountType.COUPONPRICEPROMOTION)
                     ElseIf couponDetail.PromotionAmounType = 100 Then
-                        dtPromotionDiscount = clsVariable.POSDBUtil.GetPromotionDiscountDetailForEachProduct(clsVariable.POSConn, couponDetail.PriceGroupID, transDetail.TransactionID, transDetail.ComputerID, transOrderID)
+                        dtPromotionDiscount = POSDiscountMySQL.GetPromotionDiscountDetailForEachProduct(clsVariable.POSDBUtil, clsVariable.POSConn, couponDetail.PriceGroupID, transDetail.TransactionID, transDetail.ComputerID, transOrderID)
                     Else
                         dtPromotionDiscount = New DataTable
                     End If
@@ -156,7 +156,7 @@ Partial Module CalculateDiscountModule
                         hasUseOrderUpdateDiscountTable = True
 
                         'Delete Old data from Order Update Discount Price
-                        clsVariable.POSDBUtil.DeleteOrderUpdateDiscountPriceCalculateTemp(clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, 0, FrontUtil.clsUtilData.POSComputerID)
+                        POSDiscountMySQL.DeleteOrderUpdateDiscountPriceCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, 0, FrontUtil.clsUtilData.POSComputerID)
 
                     Else
 
@@ -226,13 +226,13 @@ Partial Module CalculateDiscountModule
                             End Select
 
                             If hasUseOrderUpdateDiscountTable = False Then
-                                clsVariable.POSDBUtil.UpdatePriceNPromotionDiscount(clsVariable.POSConn, discountPriceAmount, orderCalculatePrice, transDetail.TransactionID, transDetail.ComputerID, dtPromotionDiscount.Rows(orderCount).Item("OrderID"), allowCalculateCouponNPADD)
+                                POSDiscountMySQL.UpdatePriceNPromotionDiscount(clsVariable.POSDBUtil, clsVariable.POSConn, discountPriceAmount, orderCalculatePrice, transDetail.TransactionID, transDetail.ComputerID, dtPromotionDiscount.Rows(orderCount).Item("OrderID"), allowCalculateCouponNPADD)
                             Else
                                 stringForOrderUpdateDiscountPriceCalculateTemp.Append(POSDiscountMySQL.StringForOrderUpdateDiscountPriceCalculateTemp(transDetail.TransactionID, transDetail.ComputerID, dtPromotionDiscount.Rows(orderCount).Item("OrderID"), FrontUtil.clsUtilData.POSComputerID, 2, discountPriceAmount, orderCalculatePrice, 0, 0, allowCalculateCouponNPADD) & ", ")
                             End If
                         Else
                             If hasUseOrderUpdateDiscountTable = False Then
-                                clsVariable.POSDBUtil.UpdateCouponDiscount(clsVariable.POSConn, dtPromotionDiscount.Rows(orderCount).Item("OrderID"), transDetail.TransactionID, transDetail.ComputerID, dtPromotionDiscount.Rows(orderCount).Item("DiscountPercent"), dtPromotionDiscount.Rows(orderCount).Item("DiscountAmount"), discountPriceAmount, orderCalculatePrice)
+                                POSDiscountMySQL.UpdateCouponDiscount(clsVariable.POSDBUtil, clsVariable.POSConn, dtPromotionDiscount.Rows(orderCount).Item("OrderID"), transDetail.TransactionID, transDetail.ComputerID, dtPromotionDiscount.Rows(orderCount).Item("DiscountPercent"), dtPromotionDiscount.Rows(orderCount).Item("DiscountAmount"), discountPriceAmount, orderCalculatePrice)
                             Else
                                 stringForOrderUpdateDiscountPriceCalculateTemp.Append(POSDiscountMySQL.StringForOrderUpdateDiscountPriceCalculateTemp(transDetail.TransactionID, transDetail.ComputerID, dtPromotionDiscount.Rows(orderCount).Item("OrderID"), FrontUtil.clsUtilData.POSComputerID, 4, discountPriceAmount, orderCalculatePrice, dtPromotionDiscount.Rows(orderCount).Item("DiscountPercent"), dtPromotionDiscount.Rows(orderCount).Item("DiscountAmount"), 1) & ", ")
                             End If
@@ -263,13 +263,13 @@ Partial Module CalculateDiscountModule
                             If stringForInsert <> "" Then
                                 ' The last two characters are the trailing ", " added after each
                                 ' row. For example "(a), (b), " becomes "(a), (b)".
-                                clsVariable.POSDBUtil.InsertGroupOfDataInOrderPromotionDetailFront(clsVariable.POSConn, Mid(stringForInsert, 1, Len(stringForInsert) - 2))
+                                POSDiscountMySQL.InsertGroupOfDataInOrderPromotionDetailFront(clsVariable.POSDBUtil, clsVariable.POSConn, Mid(stringForInsert, 1, Len(stringForInsert) - 2))
                             End If
 
                             If hasUseOrderUpdateDiscountTable = True Then
                                 stringForInsert = stringForOrderUpdateDiscountPriceCalculateTemp.ToString
                                 If stringForInsert <> "" Then
-                                    clsVariable.POSDBUtil.InsertGroupOfOrderUpdateDiscountPriceCalculateTemp(clsVariable.POSConn, Mid(stringForInsert, 1, Len(stringForInsert) - 2))
+                                    POSDiscountMySQL.InsertGroupOfOrderUpdateDiscountPriceCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, Mid(stringForInsert, 1, Len(stringForInsert) - 2))
                                 End If
                                 stringForOrderUpdateDiscountPriceCalculateTemp = New StringBuilder
                             End If
@@ -286,7 +286,7 @@ Partial Module CalculateDiscountModule
 
                         Dim stringForInsert As String = stringForOrderUpdateDiscountPriceCalculateTemp.ToString
                         If stringForInsert <> "" Then
-                            clsVariable.POSDBUtil.InsertGroupOfOrderUpdateDiscountPriceCalculateTemp(clsVariable.POSConn, Mid(stringForInsert, 1, Len(stringForInsert) - 2))
+                            POSDiscountMySQL.InsertGroupOfOrderUpdateDiscountPriceCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, Mid(stringForInsert, 1, Len(stringForInsert) - 2))
                         End If
 
                         stringForOrderUpdateDiscountPriceCalculateTemp = New StringBuilder
@@ -297,7 +297,7 @@ Partial Module CalculateDiscountModule
                             paybyvoucher_CouponNPADD = 4
                         End If
 
-                        clsVariable.POSDBUtil.UpdateCalculatePriceAndClearDataFromOrderUpdateDiscountPriceCalculateTemp(clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, paybyvoucher_CouponNPADD, Nothing, FrontUtil.clsUtilData.POSComputerID)
+                        POSDiscountMySQL.UpdateCalculatePriceAndClearDataFromOrderUpdateDiscountPriceCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, paybyvoucher_CouponNPADD, Nothing, FrontUtil.clsUtilData.POSComputerID)
 
                     End If
                     ' Value 0 closes every line the coupon could apply to, even lines it did not
@@ -306,12 +306,12 @@ Partial Module CalculateDiscountModule
                     Select Case couponDetail.AllowOtherPromo
 
                         Case 0
-                            clsVariable.POSDBUtil.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSConn, Nothing, transDetail.TransactionID, transDetail.ComputerID, transOrderID, False)
+                            POSDiscountMySQL.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, Nothing, transDetail.TransactionID, transDetail.ComputerID, transOrderID, False)
 
                         Case 2
                             If orderAllowCalculateCouponNPADD <> "" Then
                                 orderAllowCalculateCouponNPADD = Mid(orderAllowCalculateCouponNPADD, 1, Len(orderAllowCalculateCouponNPADD) - 2)
-                                clsVariable.POSDBUtil.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSConn, Nothing, transDetail.TransactionID, transDetail.ComputerID, orderAllowCalculateCouponNPADD, False)
+                                POSDiscountMySQL.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, Nothing, transDetail.TransactionID, transDetail.ComputerID, orderAllowCalculateCouponNPADD, False)
                                 orderAllowCalculateCouponNPADD = ""
                             End If
 
@@ -323,13 +323,13 @@ Partial Module CalculateDiscountModule
 
                         Case 0
 
-                            clsVariable.POSDBUtil.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSConn, Nothing, transDetail.TransactionID, transDetail.ComputerID, transOrderID, True)
+                            POSDiscountMySQL.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, Nothing, transDetail.TransactionID, transDetail.ComputerID, transOrderID, True)
 
                         Case 2
 
                             If orderAllowCalculateCouponNPADD2 <> "" Then
                                 orderAllowCalculateCouponNPADD2 = Mid(orderAllowCalculateCouponNPADD2, 1, Len(orderAllowCalculateCouponNPADD2) - 2)
-                                clsVariable.POSDBUtil.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSConn, Nothing, transDetail.TransactionID, transDetail.ComputerID, orderAllowCalculateCouponNPADD2, True)
+                                POSDiscountMySQL.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, Nothing, transDetail.TransactionID, transDetail.ComputerID, orderAllowCalculateCouponNPADD2, True)
                                 orderAllowCalculateCouponNPADD2 = ""
                             End If
 
@@ -344,7 +344,7 @@ Partial Module CalculateDiscountModule
             If couponDetailCount = couponDetailList.Count - 1 Then
                 Dim stringForInsert As String = calculateDiscountForInsertDatabase.ToString
                 If stringForInsert <> "" Then
-                    clsVariable.POSDBUtil.InsertGroupOfDataInOrderPromotionDetailFront(clsVariable.POSConn, Mid(stringForInsert, 1, Len(stringForInsert) - 2))
+                    POSDiscountMySQL.InsertGroupOfDataInOrderPromotionDetailFront(clsVariable.POSDBUtil, clsVariable.POSConn, Mid(stringForInsert, 1, Len(stringForInsert) - 2))
                 End If
 
                 calculateDiscountForInsertDatabase = New StringBuilder
@@ -366,13 +366,14 @@ Partial Module CalculateDiscountModule
             If countForInsert > 100 Or couponDetailCount = couponDetailList.Count - 1 Then
                 Dim stringForInsert As String = payByVoucherPromotionInfoForInsertDatabase.ToString
                 If stringForInsert <> "" Then
-                    clsVariable.POSDBUtil.InsertGroupOfCouponInPayByVoucherFront(clsVariable.POSConn, FrontUtil.clsUtilData.dtPayByVoucherField, Mid(stringForInsert, 1, Len(stringForInsert) - 2))
+                    POSDiscountMySQL.InsertGroupOfCouponInPayByVoucherFront(clsVariable.POSDBUtil, clsVariable.POSConn, FrontUtil.clsUtilData.dtPayByVoucherField, Mid(stringForInsert, 1, Len(stringForInsert) - 2))
                 End If
                 payByVoucherPromotionInfoForInsertDatabase = New StringBuilder
                 countForInsert = 0
             End If
         Next
-    End Sub
+        Return True
+    End Function
 #End Region
 
 End Module

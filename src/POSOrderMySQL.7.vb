@@ -323,9 +323,9 @@ Friend Class POSPackageMySQL
                 ' Set lines of type -2 have their set components removed before the line
                 ' itself is deleted.
                 If dt.Rows(j)("ProductSetType") = -2 Then
-                    Call POSManageOrderModule.POSOrderMySQL.DeleteProductInProductSet(dbUtil, objCnn, objTrans, dt.Rows(j)("OrderDetailID"), transID, comID, transSaleDate, bolSetStaffInQueue, rangeInHour, minuteInRange, POSShopProperty("HasCheckerSystem"), POSShopID, delStaffID, updateDate)
+                    Call Global.POSManageOrderModule.POSOrderMySQL.DeleteProductInProductSet(dbUtil, objCnn, objTrans, dt.Rows(j)("OrderDetailID"), transID, comID, transSaleDate, bolSetStaffInQueue, rangeInHour, minuteInRange, POSShopProperty("HasCheckerSystem"), POSShopID, delStaffID, updateDate)
                 End If
-                Call POSManageOrderModule.POSOrderMySQL.DeleteOrderDetail(dbUtil, objCnn, objTrans, dt.Rows(j)("OrderDetailID"), transID, comID)
+                Call Global.POSManageOrderModule.POSOrderMySQL.DeleteOrderDetail(dbUtil, objCnn, objTrans, dt.Rows(j)("OrderDetailID"), transID, comID)
             Next
         End If
 

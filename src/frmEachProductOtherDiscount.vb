@@ -449,7 +449,7 @@ Friend Class frmEachProductOtherDiscount
 
             ' Delete then insert keeps at most one discount row for this order line. When both
             ' values are zero, no row remains.
-            POSDiscountMySQL.DeleteOrderDetailPriceOtherDiscount(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail.TransactionID, _transDetail.ComputerID, _otherDiscountOrder.OrderID)
+            POSDiscountMySQL.DeleteOrderDetailPriceOtherDiscount(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail.TransactionID, _transDetail.ComputerID, CStr(_otherDiscountOrder.OrderID))
             'Check Amount Before Insert Price
             If eachProductOtherDiscount <> 0 Or eachOtherDiscount <> 0 Then
                 POSDiscountMySQL.InsertOrderDetailPriceOtherDiscount(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail.TransactionID, _transDetail.ComputerID, _otherDiscountOrder.OrderID, eachProductOtherDiscount, eachOtherDiscount)

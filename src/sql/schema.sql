@@ -1,0 +1,1726 @@
+-- Schema of the order module's database (MariaDB): every table and column that the SQL of src/ and of
+-- stubs/ uses. Load it into an empty database, then settings.sql:
+--   mysql DB < src/sql/schema.sql; mysql DB < src/sql/settings.sql
+-- Numbers default to 0 and texts to '', so inserts that leave columns out work.
+
+-- Open transactions (bills) of the front end
+CREATE TABLE OrderTransactionFront (
+  TransactionID INT NOT NULL,
+  ComputerID INT NOT NULL,
+  TranKey VARCHAR(255) NULL DEFAULT '',
+  ShopID INT NULL DEFAULT 0,
+  SaleDate DATE NULL,
+  SaleMode INT NULL DEFAULT 0,
+  TableID INT NULL DEFAULT 0,
+  TransactionName VARCHAR(255) NULL DEFAULT '',
+  QueueName VARCHAR(255) NULL DEFAULT '',
+  NoCustomer INT NULL DEFAULT 0,
+  NoCustomerWhenOpen INT NULL DEFAULT 0,
+  OpenTime DATETIME NULL,
+  OpenStaffID INT NULL DEFAULT 0,
+  BeginTime DATETIME NULL,
+  EndTime DATETIME NULL,
+  PaidTime DATETIME NULL,
+  PaidStaffID INT NULL DEFAULT 0,
+  CloseTime DATETIME NULL,
+  CloseComputerID INT NULL DEFAULT 0,
+  CommStaffID INT NULL DEFAULT 0,
+  OtherPercentDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  OtherAmountDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  TransactionStatusID INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  DocType INT NULL DEFAULT 0,
+  ReceiptYear INT NULL DEFAULT 0,
+  ReceiptMonth INT NULL DEFAULT 0,
+  ReceiptID INT NULL DEFAULT 0,
+  StockInvID INT NULL DEFAULT 0,
+  TransactionVAT DECIMAL(18,4) NULL DEFAULT 0,
+  TransactionExcludeVAT DECIMAL(18,4) NULL DEFAULT 0,
+  TransactionExemptVAT DECIMAL(18,4) NULL DEFAULT 0,
+  TransactionVATAble DECIMAL(18,4) NULL DEFAULT 0,
+  ServiceCharge DECIMAL(18,4) NULL DEFAULT 0,
+  ServiceChargeVAT DECIMAL(18,4) NULL DEFAULT 0,
+  VATPercent DECIMAL(18,4) NULL DEFAULT 0,
+  ServiceChargePercent DECIMAL(18,4) NULL DEFAULT 0,
+  IsCalculateServiceCharge INT NULL DEFAULT 0,
+  OtherIncome DECIMAL(18,4) NULL DEFAULT 0,
+  OtherIncomeVAT DECIMAL(18,4) NULL DEFAULT 0,
+  SessionID INT NULL DEFAULT 0,
+  VoidStaffID INT NULL DEFAULT 0,
+  VoidReason VARCHAR(255) NULL DEFAULT '',
+  VoidTime DATETIME NULL,
+  MemberDiscountID INT NULL DEFAULT 0,
+  MemberPriceDiscountID INT NULL DEFAULT 0,
+  MemberPriceGroupID INT NULL DEFAULT 0,
+  StaffDiscountID INT NULL DEFAULT 0,
+  StaffPriceGroupID INT NULL DEFAULT 0,
+  CouponDiscountID INT NULL DEFAULT 0,
+  CouponDiscountTypeID INT NULL DEFAULT 0,
+  CalculateProductFromMainPrice INT NULL DEFAULT 0,
+  HasOrder INT NULL DEFAULT 0,
+  NoPrintBillDetail INT NULL DEFAULT 0,
+  BillDetailReferenceNo INT NULL DEFAULT 0,
+  TransactionNote VARCHAR(1000) NULL DEFAULT '',
+  CurrentAccessComputer INT NULL DEFAULT 0,
+  UpdateDate DATETIME NULL,
+  AlreadyCalculateStock INT NULL DEFAULT 0,
+  IsSplitTransaction INT NULL DEFAULT 0,
+  FromDepositTransactionID INT NULL DEFAULT 0,
+  PRIMARY KEY (TransactionID, ComputerID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Completed transactions
+CREATE TABLE OrderTransaction (
+  TransactionID INT NOT NULL,
+  ComputerID INT NOT NULL,
+  TranKey VARCHAR(255) NULL DEFAULT '',
+  ShopID INT NULL DEFAULT 0,
+  SaleDate DATE NULL,
+  SaleMode INT NULL DEFAULT 0,
+  TableID INT NULL DEFAULT 0,
+  TransactionName VARCHAR(255) NULL DEFAULT '',
+  QueueName VARCHAR(255) NULL DEFAULT '',
+  NoCustomer INT NULL DEFAULT 0,
+  NoCustomerWhenOpen INT NULL DEFAULT 0,
+  OpenTime DATETIME NULL,
+  OpenStaffID INT NULL DEFAULT 0,
+  BeginTime DATETIME NULL,
+  EndTime DATETIME NULL,
+  PaidTime DATETIME NULL,
+  PaidStaffID INT NULL DEFAULT 0,
+  CloseTime DATETIME NULL,
+  CloseComputerID INT NULL DEFAULT 0,
+  CommStaffID INT NULL DEFAULT 0,
+  OtherPercentDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  OtherAmountDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  TransactionStatusID INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  DocType INT NULL DEFAULT 0,
+  ReceiptYear INT NULL DEFAULT 0,
+  ReceiptMonth INT NULL DEFAULT 0,
+  ReceiptID INT NULL DEFAULT 0,
+  StockInvID INT NULL DEFAULT 0,
+  TransactionVAT DECIMAL(18,4) NULL DEFAULT 0,
+  TransactionExcludeVAT DECIMAL(18,4) NULL DEFAULT 0,
+  TransactionExemptVAT DECIMAL(18,4) NULL DEFAULT 0,
+  TransactionVATAble DECIMAL(18,4) NULL DEFAULT 0,
+  ServiceCharge DECIMAL(18,4) NULL DEFAULT 0,
+  ServiceChargeVAT DECIMAL(18,4) NULL DEFAULT 0,
+  VATPercent DECIMAL(18,4) NULL DEFAULT 0,
+  ServiceChargePercent DECIMAL(18,4) NULL DEFAULT 0,
+  IsCalculateServiceCharge INT NULL DEFAULT 0,
+  OtherIncome DECIMAL(18,4) NULL DEFAULT 0,
+  OtherIncomeVAT DECIMAL(18,4) NULL DEFAULT 0,
+  SessionID INT NULL DEFAULT 0,
+  VoidStaffID INT NULL DEFAULT 0,
+  VoidReason VARCHAR(255) NULL DEFAULT '',
+  VoidTime DATETIME NULL,
+  MemberDiscountID INT NULL DEFAULT 0,
+  MemberPriceDiscountID INT NULL DEFAULT 0,
+  MemberPriceGroupID INT NULL DEFAULT 0,
+  StaffDiscountID INT NULL DEFAULT 0,
+  StaffPriceGroupID INT NULL DEFAULT 0,
+  CouponDiscountID INT NULL DEFAULT 0,
+  CouponDiscountTypeID INT NULL DEFAULT 0,
+  CalculateProductFromMainPrice INT NULL DEFAULT 0,
+  HasOrder INT NULL DEFAULT 0,
+  NoPrintBillDetail INT NULL DEFAULT 0,
+  BillDetailReferenceNo INT NULL DEFAULT 0,
+  TransactionNote VARCHAR(1000) NULL DEFAULT '',
+  CurrentAccessComputer INT NULL DEFAULT 0,
+  UpdateDate DATETIME NULL,
+  AlreadyCalculateStock INT NULL DEFAULT 0,
+  IsSplitTransaction INT NULL DEFAULT 0,
+  FromDepositTransactionID INT NULL DEFAULT 0,
+  PRIMARY KEY (TransactionID, ComputerID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Order lines of the open transactions
+CREATE TABLE OrderDetailFront (
+  TransactionID INT NOT NULL,
+  ComputerID INT NOT NULL,
+  OrderDetailID INT NOT NULL,
+  ProductID INT NULL DEFAULT 0,
+  ProductSetType INT NULL DEFAULT 0,
+  OrderStatusID INT NULL DEFAULT 0,
+  Amount DECIMAL(18,4) NULL DEFAULT 0,
+  Price DECIMAL(18,4) NULL DEFAULT 0,
+  RetailPrice DECIMAL(18,4) NULL DEFAULT 0,
+  MinimumPrice DECIMAL(18,4) NULL DEFAULT 0,
+  Comment VARCHAR(1000) NULL DEFAULT '',
+  OtherFoodName VARCHAR(255) NULL DEFAULT '',
+  OtherProductGroupID INT NULL DEFAULT 0,
+  DiscountAllow INT NULL DEFAULT 0,
+  LastTransactionID INT NULL DEFAULT 0,
+  LastComputerID INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  PrinterID VARCHAR(255) NULL DEFAULT '',
+  PrintGroup INT NULL DEFAULT 0,
+  PromotionPriceID INT NULL DEFAULT 0,
+  PromotionNPriceID INT NULL DEFAULT 0,
+  OrderStaffID INT NULL DEFAULT 0,
+  OrderComputerID INT NULL DEFAULT 0,
+  OrderTableID INT NULL DEFAULT 0,
+  VoidStaffID INT NULL DEFAULT 0,
+  VATType INT NULL DEFAULT 0,
+  NoPrintBill INT NULL DEFAULT 0,
+  NoRePrintOrder INT NULL DEFAULT 0,
+  StaffID INT NULL DEFAULT 0,
+  SubRoomID INT NULL DEFAULT 0,
+  StartTime DATETIME NULL,
+  DurationTime INT NULL DEFAULT 0,
+  HasServiceCharge INT NULL DEFAULT 0,
+  PrintStatus INT NULL DEFAULT 0,
+  ProcessID INT NULL DEFAULT 0,
+  SaleMode INT NULL DEFAULT 0,
+  SubmitOrderDateTime DATETIME NULL,
+  ProductTotalPriceRoundingType INT NULL DEFAULT 0,
+  OrderGroupID INT NULL DEFAULT 0,
+  IsPrintSummary INT NULL DEFAULT 0,
+  PRIMARY KEY (TransactionID, ComputerID, OrderDetailID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Order lines of the completed transactions
+CREATE TABLE OrderDetail (
+  TransactionID INT NOT NULL,
+  ComputerID INT NOT NULL,
+  OrderDetailID INT NOT NULL,
+  ProductID INT NULL DEFAULT 0,
+  ProductSetType INT NULL DEFAULT 0,
+  OrderStatusID INT NULL DEFAULT 0,
+  Amount DECIMAL(18,4) NULL DEFAULT 0,
+  Price DECIMAL(18,4) NULL DEFAULT 0,
+  RetailPrice DECIMAL(18,4) NULL DEFAULT 0,
+  MinimumPrice DECIMAL(18,4) NULL DEFAULT 0,
+  Comment VARCHAR(1000) NULL DEFAULT '',
+  OtherFoodName VARCHAR(255) NULL DEFAULT '',
+  OtherProductGroupID INT NULL DEFAULT 0,
+  DiscountAllow INT NULL DEFAULT 0,
+  LastTransactionID INT NULL DEFAULT 0,
+  LastComputerID INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  PrinterID VARCHAR(255) NULL DEFAULT '',
+  PrintGroup INT NULL DEFAULT 0,
+  PromotionPriceID INT NULL DEFAULT 0,
+  PromotionNPriceID INT NULL DEFAULT 0,
+  OrderStaffID INT NULL DEFAULT 0,
+  OrderComputerID INT NULL DEFAULT 0,
+  OrderTableID INT NULL DEFAULT 0,
+  VoidStaffID INT NULL DEFAULT 0,
+  VATType INT NULL DEFAULT 0,
+  NoPrintBill INT NULL DEFAULT 0,
+  NoRePrintOrder INT NULL DEFAULT 0,
+  StaffID INT NULL DEFAULT 0,
+  SubRoomID INT NULL DEFAULT 0,
+  StartTime DATETIME NULL,
+  DurationTime INT NULL DEFAULT 0,
+  HasServiceCharge INT NULL DEFAULT 0,
+  PrintStatus INT NULL DEFAULT 0,
+  ProcessID INT NULL DEFAULT 0,
+  SaleMode INT NULL DEFAULT 0,
+  SubmitOrderDateTime DATETIME NULL,
+  ProductTotalPriceRoundingType INT NULL DEFAULT 0,
+  OrderGroupID INT NULL DEFAULT 0,
+  IsPrintSummary INT NULL DEFAULT 0,
+  PRIMARY KEY (TransactionID, ComputerID, OrderDetailID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderProductSetLinkDetailFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  OrderLinkID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  PGroupID INT NULL DEFAULT 0,
+  SetGroupNo INT NULL DEFAULT 0,
+  CommissionPrice DECIMAL(18,4) NULL DEFAULT 0,
+  CommissionPriceVAT DECIMAL(18,4) NULL DEFAULT 0,
+  AmountInFlexiblePerUnit DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderProductSetLinkDetail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  OrderLinkID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  PGroupID INT NULL DEFAULT 0,
+  SetGroupNo INT NULL DEFAULT 0,
+  CommissionPrice DECIMAL(18,4) NULL DEFAULT 0,
+  CommissionPriceVAT DECIMAL(18,4) NULL DEFAULT 0,
+  AmountInFlexiblePerUnit DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderProductLinkDetail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  OrderLinkID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  PGroupID INT NULL DEFAULT 0,
+  SetGroupNo INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderSpaProductSetLinkDetail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  OrderLinkID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  PGroupID INT NULL DEFAULT 0,
+  SetGroupNo INT NULL DEFAULT 0,
+  CommissionPrice DECIMAL(18,4) NULL DEFAULT 0,
+  CommissionPriceVAT DECIMAL(18,4) NULL DEFAULT 0,
+  AmountInFlexiblePerUnit DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderCommentLinkFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  CommentForOrderID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  ProductCode VARCHAR(255) NULL DEFAULT '',
+  ProductSetType INT NULL DEFAULT 0,
+  Amount DECIMAL(18,4) NULL DEFAULT 0,
+  ShopID INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderCommentLink (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  CommentForOrderID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  ProductCode VARCHAR(255) NULL DEFAULT '',
+  ProductSetType INT NULL DEFAULT 0,
+  Amount DECIMAL(18,4) NULL DEFAULT 0,
+  ShopID INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderCommentDetail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  CommentID INT NULL DEFAULT 0,
+  CommentCode VARCHAR(255) NULL DEFAULT '',
+  Amount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderCommentWithPriceDetail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  OrderLinkID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  ProductSetType INT NULL DEFAULT 0,
+  Amount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderBookRecordFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  OrderBookNo INT NULL DEFAULT 0,
+  OrderNumber INT NULL DEFAULT 0,
+  OrderMonth INT NULL DEFAULT 0,
+  OrderYear INT NULL DEFAULT 0,
+  BookDateTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderBookRecord (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  OrderBookNo INT NULL DEFAULT 0,
+  OrderNumber INT NULL DEFAULT 0,
+  OrderMonth INT NULL DEFAULT 0,
+  OrderYear INT NULL DEFAULT 0,
+  BookDateTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderStaffDetailFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  StaffID INT NULL DEFAULT 0,
+  StartTime DATETIME NULL,
+  DurationTime INT NULL DEFAULT 0,
+  StaffOrdering INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderStaffDetail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  StaffID INT NULL DEFAULT 0,
+  StartTime DATETIME NULL,
+  DurationTime INT NULL DEFAULT 0,
+  StaffOrdering INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderUnSelectComponent (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  MaterialID INT NULL DEFAULT 0,
+  MaterialAmount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderDiscountDetailFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  FoodID INT NULL DEFAULT 0,
+  TotalRetailPrice DECIMAL(18,4) NULL DEFAULT 0,
+  TotalPrice DECIMAL(18,4) NULL DEFAULT 0,
+  SalePrice DECIMAL(18,4) NULL DEFAULT 0,
+  PricePromotionDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  MemberDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  StaffDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  CouponDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  VoucherDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  OtherPercentDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  EachProductOtherDiscount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderDiscountDetail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  FoodID INT NULL DEFAULT 0,
+  TotalRetailPrice DECIMAL(18,4) NULL DEFAULT 0,
+  TotalPrice DECIMAL(18,4) NULL DEFAULT 0,
+  SalePrice DECIMAL(18,4) NULL DEFAULT 0,
+  PricePromotionDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  MemberDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  StaffDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  CouponDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  VoucherDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  OtherPercentDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  EachProductOtherDiscount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderDetailOrderAPIFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  APIOrderID INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderPrepaidTopupInfoFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  MemberID INT NULL DEFAULT 0,
+  TopupAmount DECIMAL(18,4) NULL DEFAULT 0,
+  TopupPrice DECIMAL(18,4) NULL DEFAULT 0,
+  ForSystemType INT NULL DEFAULT 0,
+  InsertDateTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderReturnProductLinkTemp (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  ReturnFromOrderDetailID INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Price and discount calculation rows of the order lines
+CREATE TABLE OrderDetailPriceCalculateTemp (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderID INT NULL DEFAULT 0,
+  FoodID INT NULL DEFAULT 0,
+  FoodName VARCHAR(255) NULL DEFAULT '',
+  ShopID INT NULL DEFAULT 0,
+  FoodAmount DECIMAL(18,4) NULL DEFAULT 0,
+  FoodPrice DECIMAL(18,4) NULL DEFAULT 0,
+  FoodTotalPrice DECIMAL(18,4) NULL DEFAULT 0,
+  FoodRetailPrice DECIMAL(18,4) NULL DEFAULT 0,
+  FoodMinimumPrice DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountAllow INT NULL DEFAULT 0,
+  DiscountAllowSameLV INT NULL DEFAULT 0,
+  CalculatePrice DECIMAL(18,4) NULL DEFAULT 0,
+  VATType INT NULL DEFAULT 0,
+  DiscountAllowBeforeVoucher INT NULL DEFAULT 0,
+  DiscountAllowBeforeMember INT NULL DEFAULT 0,
+  DiscountAllowBeforeStaff INT NULL DEFAULT 0,
+  DiscountAllowBeforeCoupon INT NULL DEFAULT 0,
+  DiscountAllowBeforeOther INT NULL DEFAULT 0,
+  DiscountAllowSameLVAtVoucher INT NULL DEFAULT 0,
+  DiscountAllowSameLVAtCoupon INT NULL DEFAULT 0,
+  ProductTotalPriceRoundingType INT NULL DEFAULT 0,
+  PricePromotionDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  MemberDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  MemberPercent DECIMAL(18,4) NULL DEFAULT 0,
+  MemberAmount DECIMAL(18,4) NULL DEFAULT 0,
+  StaffDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  CouponDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  CouponPercent DECIMAL(18,4) NULL DEFAULT 0,
+  CouponAmount DECIMAL(18,4) NULL DEFAULT 0,
+  VoucherDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  OtherPercent DECIMAL(18,4) NULL DEFAULT 0,
+  OtherPercentDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  EachProductOtherDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  PriceBeforeAppliedNewVoucher DECIMAL(18,4) NULL DEFAULT 0,
+  SaleServiceCharge DECIMAL(18,4) NULL DEFAULT 0,
+  SaleVAT DECIMAL(18,4) NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  ProductName VARCHAR(255) NULL DEFAULT '',
+  ProductAmount DECIMAL(18,4) NULL DEFAULT 0,
+  ProductPrice DECIMAL(18,4) NULL DEFAULT 0,
+  ProductTotalPrice DECIMAL(18,4) NULL DEFAULT 0,
+  ProductRetailPrice DECIMAL(18,4) NULL DEFAULT 0,
+  ProductMinimumPrice DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderDetailPriceOtherDiscountTemp (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  EachProductOtherDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  EachProductDiscountPercent DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderUpdateDiscountPriceCalculateTemp (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  FromComputerID INT NULL DEFAULT 0,
+  DiscountType INT NULL DEFAULT 0,
+  CalculatePrice DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountPrice DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountPercent DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountAmount DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountAllow INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderPromotionDiscountDetailFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  VoucherID INT NULL DEFAULT 0,
+  LinkID INT NULL DEFAULT 0,
+  TypeID INT NULL DEFAULT 0,
+  DiscountNo INT NULL DEFAULT 0,
+  CalculateOrder INT NULL DEFAULT 0,
+  PriceGroupID INT NULL DEFAULT 0,
+  OtherPercentDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountPrice DECIMAL(18,4) NULL DEFAULT 0,
+  PriceAfterDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  IsManualSelectPromotion INT NULL DEFAULT 0,
+  SCDDiscount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderPromotionDiscountDetail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  VoucherID INT NULL DEFAULT 0,
+  LinkID INT NULL DEFAULT 0,
+  TypeID INT NULL DEFAULT 0,
+  DiscountNo INT NULL DEFAULT 0,
+  CalculateOrder INT NULL DEFAULT 0,
+  PriceGroupID INT NULL DEFAULT 0,
+  OtherPercentDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountPrice DECIMAL(18,4) NULL DEFAULT 0,
+  PriceAfterDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  IsManualSelectPromotion INT NULL DEFAULT 0,
+  SCDDiscount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderSelectPromotionTemp (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  VoucherID INT NULL DEFAULT 0,
+  LinkID INT NULL DEFAULT 0,
+  TypeID INT NULL DEFAULT 0,
+  DiscountNo INT NULL DEFAULT 0,
+  PriceGroupID INT NULL DEFAULT 0,
+  OtherPercentDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  OtherAmountDiscount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderCalculateNPromotionToBonusProductTemp (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  PriceGroupID INT NULL DEFAULT 0,
+  PromoAmount DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountPrice DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderNBonusPromotionRecordTemp (
+  RecordID INT NOT NULL AUTO_INCREMENT,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  BonusNPromoID INT NULL DEFAULT 0,
+  DiscountType INT NULL DEFAULT 0,
+  DiscountTypeName VARCHAR(255) NULL DEFAULT '',
+  PromoAmountType INT NULL DEFAULT 0,
+  PRIMARY KEY (RecordID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderCreateCouponVoucherFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  CreateID INT NULL DEFAULT 0,
+  TypeID INT NULL DEFAULT 0,
+  VoucherTypeID INT NULL DEFAULT 0,
+  CreateVoucherNo VARCHAR(255) NULL DEFAULT '',
+  ExpireDate DATE NULL,
+  CreateFromPromotionID INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE HistoryOfCreateCouponVoucher (
+  CreateID INT NULL DEFAULT 0,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  VoucherTypeID INT NULL DEFAULT 0,
+  CreateVoucherNo VARCHAR(255) NULL DEFAULT '',
+  ExpireDate DATE NULL,
+  CouponVoucherAlreadyUse INT NULL DEFAULT 0,
+  CreateDateTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PayByVoucherFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  InputID INT NULL DEFAULT 0,
+  VoucherID INT NULL DEFAULT 0,
+  VoucherTypeID INT NULL DEFAULT 0,
+  VoucherComputerID INT NULL DEFAULT 0,
+  CouponVoucherNo VARCHAR(255) NULL DEFAULT '',
+  ReferenceNo VARCHAR(255) NULL DEFAULT '',
+  ReferenceFromPTTCard INT NULL DEFAULT 0,
+  OriginalAmount DECIMAL(18,4) NULL DEFAULT 0,
+  UsedAmount DECIMAL(18,4) NULL DEFAULT 0,
+  IsSale INT NULL DEFAULT 0,
+  PriceGroupID INT NULL DEFAULT 0,
+  TypeID INT NULL DEFAULT 0,
+  ReuseCoupon INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PayByVoucher (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  InputID INT NULL DEFAULT 0,
+  VoucherID INT NULL DEFAULT 0,
+  VoucherTypeID INT NULL DEFAULT 0,
+  VoucherComputerID INT NULL DEFAULT 0,
+  CouponVoucherNo VARCHAR(255) NULL DEFAULT '',
+  ReferenceNo VARCHAR(255) NULL DEFAULT '',
+  ReferenceFromPTTCard INT NULL DEFAULT 0,
+  OriginalAmount DECIMAL(18,4) NULL DEFAULT 0,
+  UsedAmount DECIMAL(18,4) NULL DEFAULT 0,
+  IsSale INT NULL DEFAULT 0,
+  PriceGroupID INT NULL DEFAULT 0,
+  TypeID INT NULL DEFAULT 0,
+  ReuseCoupon INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderTransactionOtherIncomeDetailFront (
+  TransactionID INT NOT NULL,
+  ComputerID INT NOT NULL,
+  IncomeDetailID INT NOT NULL,
+  IncomeTypeID INT NULL DEFAULT 0,
+  IncomeAmount DECIMAL(18,4) NULL DEFAULT 0,
+  Income DECIMAL(18,4) NULL DEFAULT 0,
+  IncomeVAT DECIMAL(18,4) NULL DEFAULT 0,
+  VATType INT NULL DEFAULT 0,
+  IncomePercent DECIMAL(18,4) NULL DEFAULT 0,
+  IncomeNote VARCHAR(1000) NULL DEFAULT '',
+  IncomeStatus INT NULL DEFAULT 0,
+  VoidStaffID INT NULL DEFAULT 0,
+  VoidDateTime DATETIME NULL,
+  VoidNote VARCHAR(1000) NULL DEFAULT '',
+  AddDateTime DATETIME NULL,
+  PRIMARY KEY (TransactionID, ComputerID, IncomeDetailID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderTransactionOtherIncomeDetail (
+  TransactionID INT NOT NULL,
+  ComputerID INT NOT NULL,
+  IncomeDetailID INT NOT NULL,
+  IncomeTypeID INT NULL DEFAULT 0,
+  IncomeAmount DECIMAL(18,4) NULL DEFAULT 0,
+  Income DECIMAL(18,4) NULL DEFAULT 0,
+  IncomeVAT DECIMAL(18,4) NULL DEFAULT 0,
+  VATType INT NULL DEFAULT 0,
+  IncomePercent DECIMAL(18,4) NULL DEFAULT 0,
+  IncomeNote VARCHAR(1000) NULL DEFAULT '',
+  IncomeStatus INT NULL DEFAULT 0,
+  VoidStaffID INT NULL DEFAULT 0,
+  VoidDateTime DATETIME NULL,
+  VoidNote VARCHAR(1000) NULL DEFAULT '',
+  AddDateTime DATETIME NULL,
+  PRIMARY KEY (TransactionID, ComputerID, IncomeDetailID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderTransactionSummaryTemp (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  TotalRetailPrice DECIMAL(18,4) NULL DEFAULT 0,
+  SubTotalPrice DECIMAL(18,4) NULL DEFAULT 0,
+  UnSubmitPrice DECIMAL(18,4) NULL DEFAULT 0,
+  ExcludeVAT DECIMAL(18,4) NULL DEFAULT 0,
+  ServiceCharge DECIMAL(18,4) NULL DEFAULT 0,
+  TransactionVAT DECIMAL(18,4) NULL DEFAULT 0,
+  OtherPercentDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  OtherAmountDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  OtherEachProductDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  PriceNPromotionDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  MemberDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  StaffDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  CouponDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  VoucherDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  GrandTotalPrice DECIMAL(18,4) NULL DEFAULT 0,
+  TotalProductAmount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE SplitOrderTransactionFront (
+  OriginalTransactionID INT NULL DEFAULT 0,
+  OriginalComputerID INT NULL DEFAULT 0,
+  SplitTransactionID INT NULL DEFAULT 0,
+  SplitComputerID INT NULL DEFAULT 0,
+  SplitNo INT NULL DEFAULT 0,
+  SplitName VARCHAR(255) NULL DEFAULT ''
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE SplitOrderTransaction (
+  OriginalTransactionID INT NULL DEFAULT 0,
+  OriginalComputerID INT NULL DEFAULT 0,
+  SplitTransactionID INT NULL DEFAULT 0,
+  SplitComputerID INT NULL DEFAULT 0,
+  SplitNo INT NULL DEFAULT 0,
+  SplitName VARCHAR(255) NULL DEFAULT ''
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderPrintNoRecordFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  PrintNo INT NULL DEFAULT 0,
+  PrinterID VARCHAR(255) NULL DEFAULT '',
+  StaffID INT NULL DEFAULT 0,
+  FromComputerID INT NULL DEFAULT 0,
+  FrontFunctionID INT NULL DEFAULT 0,
+  JobFileName VARCHAR(255) NULL DEFAULT '',
+  PrintDateTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PrintJobOrderDetailFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  OrderComputerID INT NULL DEFAULT 0,
+  PrinterID VARCHAR(255) NULL DEFAULT '',
+  PrintNo INT NULL DEFAULT 0,
+  JobOrderStatus INT NULL DEFAULT 0,
+  IsPrintSummary INT NULL DEFAULT 0,
+  InsertDateTime DATETIME NULL,
+  PrintDateTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PrintJobOrderDetail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  OrderComputerID INT NULL DEFAULT 0,
+  PrinterID VARCHAR(255) NULL DEFAULT '',
+  PrintNo INT NULL DEFAULT 0,
+  JobOrderStatus INT NULL DEFAULT 0,
+  IsPrintSummary INT NULL DEFAULT 0,
+  InsertDateTime DATETIME NULL,
+  PrintDateTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Kitchen process rows of the checker systems
+CREATE TABLE OrderProcessDetailFront (
+  ProcessID INT NOT NULL,
+  ProductLevelID INT NOT NULL,
+  OrderDate INT NULL DEFAULT 0,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  TableID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  ProductAmount DECIMAL(18,4) NULL DEFAULT 0,
+  ProcessStatus INT NULL DEFAULT 0,
+  SubmitOrderDateTime DATETIME NULL,
+  FinishStaffID INT NULL DEFAULT 0,
+  FinishDateTime DATETIME NULL,
+  PRIMARY KEY (ProcessID, ProductLevelID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderProcessDetail (
+  ProcessID INT NOT NULL,
+  ProductLevelID INT NOT NULL,
+  OrderDate INT NULL DEFAULT 0,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  TableID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  ProductAmount DECIMAL(18,4) NULL DEFAULT 0,
+  ProcessStatus INT NULL DEFAULT 0,
+  SubmitOrderDateTime DATETIME NULL,
+  FinishStaffID INT NULL DEFAULT 0,
+  FinishDateTime DATETIME NULL,
+  PRIMARY KEY (ProcessID, ProductLevelID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Kitchen display (KDS) rows of the order lines
+CREATE TABLE KDS_OrderProcessDetailFront (
+  TransactionID INT NOT NULL,
+  ComputerID INT NOT NULL,
+  OrderDetailID INT NOT NULL,
+  ProductID INT NULL DEFAULT 0,
+  Amount DECIMAL(18,4) NULL DEFAULT 0,
+  ProcessStatus INT NULL DEFAULT 0,
+  SaleMode INT NULL DEFAULT 0,
+  TableID INT NULL DEFAULT 0,
+  StaffID INT NULL DEFAULT 0,
+  FromComputerID INT NULL DEFAULT 0,
+  SubmitOrderDateTime DATETIME NULL,
+  KDSDisplayID INT NULL DEFAULT 0,
+  KDSOrderNo INT NULL DEFAULT 0,
+  KDSStep INT NULL DEFAULT 0,
+  KDSDisplayStatus INT NULL DEFAULT 1,
+  ProductHeaderName VARCHAR(255) NULL DEFAULT '',
+  SeatID INT NULL DEFAULT 0,
+  SeatName VARCHAR(255) NULL DEFAULT '',
+  OrderComment VARCHAR(1000) NULL DEFAULT '',
+  DisplayOrdering INT NULL DEFAULT 0,
+  SplitName VARCHAR(255) NULL DEFAULT '',
+  FinishStaffID INT NULL DEFAULT 0,
+  FinishDateTime DATETIME NULL,
+  PRIMARY KEY (TransactionID, ComputerID, OrderDetailID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE KDS_RefreshDisplayData (
+  RefreshID INT NOT NULL AUTO_INCREMENT,
+  FromComputerID INT NULL DEFAULT 0,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  RefreshData VARCHAR(1000) NULL DEFAULT '',
+  InsertDateTime DATETIME NULL,
+  PRIMARY KEY (RefreshID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE KDS_RedirectToPrinter (
+  RedirectID INT NOT NULL AUTO_INCREMENT,
+  ToPrinterID INT NULL DEFAULT 0,
+  IsActive INT NULL DEFAULT 0,
+  SetStaffID INT NULL DEFAULT 0,
+  SetDateTime DATETIME NULL,
+  ClearStaffID INT NULL DEFAULT 0,
+  ClearDateTime DATETIME NULL,
+  PRIMARY KEY (RedirectID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE QuestionDefineDetail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  QuestionID INT NULL DEFAULT 0,
+  AnswerText VARCHAR(1000) NULL DEFAULT ''
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE RoomStaffUseTemp (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  StaffID INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE StaffSubRoomProductTimeSlot (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  StaffID INT NULL DEFAULT 0,
+  SubRoomID INT NULL DEFAULT 0,
+  StartTime DATETIME NULL,
+  EndTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Spa staff taken in turn
+CREATE TABLE StaffWorkingQueue (
+  ShopID INT NOT NULL,
+  SaleDate DATE NOT NULL,
+  StaffID INT NOT NULL,
+  QueueNo INT NULL DEFAULT 0,
+  PreviousQueueNo INT NULL DEFAULT 0,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  WorkingStatus INT NULL DEFAULT 0,
+  UpdateDateTime DATETIME NULL,
+  PRIMARY KEY (ShopID, SaleDate, StaffID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PackageDetail (
+  PackageID INT NULL DEFAULT 0,
+  ProductLevelID INT NULL DEFAULT 0,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  UpdateDate DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PackageDetailTemp (
+  PackageID INT NULL DEFAULT 0,
+  ProductLevelID INT NULL DEFAULT 0,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  UpdateDate DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PackageHistory (
+  PackageID INT NULL DEFAULT 0,
+  ProductLevelID INT NULL DEFAULT 0,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  PackageStatus INT NULL DEFAULT 0,
+  IsCanGet INT NULL DEFAULT 0,
+  UpdateDate DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PackageHistoryTemp (
+  PackageID INT NULL DEFAULT 0,
+  ProductLevelID INT NULL DEFAULT 0,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  PackageStatus INT NULL DEFAULT 0,
+  IsCanGet INT NULL DEFAULT 0,
+  UpdateDate DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE EVoucher_PurchaseVoucherDetailFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  VoucherTypeID INT NULL DEFAULT 0,
+  VoucherHeader VARCHAR(255) NULL DEFAULT '',
+  VoucherNo VARCHAR(255) NULL DEFAULT '',
+  VoucherSerialNumber VARCHAR(255) NULL DEFAULT '',
+  CustomerName VARCHAR(255) NULL DEFAULT '',
+  InsertDateTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE EVoucher_PurchaseVoucherDetail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  VoucherTypeID INT NULL DEFAULT 0,
+  VoucherHeader VARCHAR(255) NULL DEFAULT '',
+  VoucherNo VARCHAR(255) NULL DEFAULT '',
+  VoucherSerialNumber VARCHAR(255) NULL DEFAULT '',
+  CustomerName VARCHAR(255) NULL DEFAULT '',
+  InsertDateTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE EVoucher_UseVoucherDetailFront (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  VoucherNo VARCHAR(255) NULL DEFAULT '',
+  VoucherSerialNumber VARCHAR(255) NULL DEFAULT '',
+  PromoCode VARCHAR(255) NULL DEFAULT '',
+  UseDateTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE EDC_CheckPromotionInfo (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  PriceGroupID INT NULL DEFAULT 0,
+  IsVoid INT NULL DEFAULT 0,
+  UpdateDateTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE RedeemPointOrderTransaction (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  PayForTransactionID INT NULL DEFAULT 0,
+  PayForComputerID INT NULL DEFAULT 0,
+  TransactionStatusID INT NULL DEFAULT 0,
+  RedeemPoint DECIMAL(18,4) NULL DEFAULT 0,
+  RedeemAmount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE SCDDiscount_Detail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  SCDID INT NULL DEFAULT 0,
+  PriceGroupID INT NULL DEFAULT 0,
+  CitizenID INT NULL DEFAULT 0,
+  FirstName VARCHAR(255) NULL DEFAULT '',
+  LastName VARCHAR(255) NULL DEFAULT '',
+  ZipCode VARCHAR(255) NULL DEFAULT ''
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE SCDDiscount_OrderDetail (
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  SCDID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  PriceGroupID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  VATType INT NULL DEFAULT 0,
+  SalePrice DECIMAL(18,4) NULL DEFAULT 0,
+  SalePriceBeforeVAT DECIMAL(18,4) NULL DEFAULT 0,
+  SalePriceVAT DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountPrice DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountPriceBeforeVAT DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountPriceVAT DECIMAL(18,4) NULL DEFAULT 0,
+  TotalPrice DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Order lines moved between transactions
+CREATE TABLE ChangeTransactionOrderLink (
+  ToTransactionID INT NULL DEFAULT 0,
+  ToComputerID INT NULL DEFAULT 0,
+  ToOrderDetailID INT NULL DEFAULT 0,
+  FromTransactionID INT NULL DEFAULT 0,
+  FromComputerID INT NULL DEFAULT 0,
+  FromOrderDetailID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  OtherFoodName VARCHAR(255) NULL DEFAULT '',
+  Amount DECIMAL(18,4) NULL DEFAULT 0,
+  TotalPrice DECIMAL(18,4) NULL DEFAULT 0,
+  InsertDateTime DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Changed, deleted and voided order lines
+CREATE TABLE HistoryOfChangeDetail (
+  HistoryID INT NOT NULL AUTO_INCREMENT,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  OrderDetailID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  ProductName VARCHAR(255) NULL DEFAULT '',
+  PricePerUnit DECIMAL(18,4) NULL DEFAULT 0,
+  FromAmount DECIMAL(18,4) NULL DEFAULT 0,
+  ToAmount DECIMAL(18,4) NULL DEFAULT 0,
+  StaffID INT NULL DEFAULT 0,
+  ActionComputerID INT NULL DEFAULT 0,
+  TableID INT NULL DEFAULT 0,
+  OrderDateTime DATETIME NULL,
+  ActionDateTime DATETIME NULL,
+  HistoryStatus INT NULL DEFAULT 0,
+  ReasonText VARCHAR(1000) NULL DEFAULT '',
+  PRIMARY KEY (HistoryID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Order lines moved or let ahead
+CREATE TABLE HistoryOfMoveOrderDetail (
+  HistoryID INT NOT NULL AUTO_INCREMENT,
+  FromTransactionID INT NULL DEFAULT 0,
+  FromComputerID INT NULL DEFAULT 0,
+  FromOrderDetailID INT NULL DEFAULT 0,
+  FromTableID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  ProductName VARCHAR(255) NULL DEFAULT '',
+  FromAmount DECIMAL(18,4) NULL DEFAULT 0,
+  PricePerUnit DECIMAL(18,4) NULL DEFAULT 0,
+  ToTransactionID INT NULL DEFAULT 0,
+  ToComputerID INT NULL DEFAULT 0,
+  ToOrderDetailID INT NULL DEFAULT 0,
+  ToTableID INT NULL DEFAULT 0,
+  TotalProductAmount DECIMAL(18,4) NULL DEFAULT 0,
+  ToAmount DECIMAL(18,4) NULL DEFAULT 0,
+  StaffID INT NULL DEFAULT 0,
+  ActionComputerID INT NULL DEFAULT 0,
+  SubmitOrderDateTime DATETIME NULL,
+  MoveDateTime DATETIME NULL,
+  TransactionMode INT NULL DEFAULT 0,
+  ReasonText VARCHAR(1000) NULL DEFAULT '',
+  PRIMARY KEY (HistoryID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Reasons given for deleted and voided order lines
+CREATE TABLE OrderReasonDetail (
+  ReasonDetailID INT NOT NULL AUTO_INCREMENT,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  ReasonID INT NULL DEFAULT 0,
+  StaffID INT NULL DEFAULT 0,
+  ReasonStatus INT NULL DEFAULT 0,
+  ReasonDateTime DATETIME NULL,
+  PRIMARY KEY (ReasonDetailID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE ManualKeyInputMemberHistory (
+  HistoryID INT NOT NULL AUTO_INCREMENT,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  MemberID INT NULL DEFAULT 0,
+  StaffID INT NULL DEFAULT 0,
+  ActionComputerID INT NULL DEFAULT 0,
+  ActionDateTime DATETIME NULL,
+  ShopID INT NULL DEFAULT 0,
+  ActionType INT NULL DEFAULT 0,
+  ReasonText VARCHAR(1000) NULL DEFAULT '',
+  PRIMARY KEY (HistoryID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE SkipCalculatePriceHistory (
+  HistoryID INT NOT NULL AUTO_INCREMENT,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  ShopID INT NULL DEFAULT 0,
+  SaleDate DATE NULL,
+  HistoryType INT NULL DEFAULT 0,
+  SkipType INT NULL DEFAULT 0,
+  PriceBeforeChange DECIMAL(18,4) NULL DEFAULT 0,
+  PriceAfterChange DECIMAL(18,4) NULL DEFAULT 0,
+  StaffID INT NULL DEFAULT 0,
+  AuthorizeStaffID INT NULL DEFAULT 0,
+  ReasonText VARCHAR(1000) NULL DEFAULT '',
+  FromComputerID INT NULL DEFAULT 0,
+  InsertDateTime DATETIME NULL,
+  PRIMARY KEY (HistoryID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Error log
+CREATE TABLE ErrorDetail (
+  ErrorID INT NOT NULL AUTO_INCREMENT,
+  ErrorDateTime DATETIME NULL,
+  ErrorText TEXT NULL,
+  PRIMARY KEY (ErrorID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE MemberPromotionPackage (
+  PackageID VARCHAR(50) NOT NULL,
+  PromotionPackageID INT NULL DEFAULT 0,
+  MemberID INT NULL DEFAULT 0,
+  PackageDisplayName VARCHAR(255) NULL DEFAULT '',
+  FromDate DATE NULL,
+  ToDate DATE NULL,
+  IsMemberBirthDay INT NULL DEFAULT 0,
+  ForBirthDayYear INT NULL DEFAULT 0,
+  AlreadyUseAll INT NULL DEFAULT 0,
+  Remark VARCHAR(1000) NULL DEFAULT '',
+  Deleted INT NULL DEFAULT 0,
+  InsertDate DATETIME NULL,
+  InsertShopID INT NULL DEFAULT 0,
+  UpdateDate DATETIME NULL,
+  UpdateShopID INT NULL DEFAULT 0,
+  AlreadyExportToHQ INT NULL DEFAULT 0,
+  PRIMARY KEY (PackageID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE MemberPromotionPackageComponent (
+  PackageID VARCHAR(50) NOT NULL,
+  VoucherTypeID INT NOT NULL,
+  NoOfVoucher INT NULL DEFAULT 0,
+  NoOfUseVoucher INT NULL DEFAULT 0,
+  PRIMARY KEY (PackageID, VoucherTypeID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE MemberPromotionPackageDetail (
+  PackageID VARCHAR(50) NOT NULL,
+  DetailID INT NOT NULL,
+  VoucherTypeID INT NULL DEFAULT 0,
+  VoucherID INT NULL DEFAULT 0,
+  PriceGroupID INT NULL DEFAULT 0,
+  PackageStatus INT NULL DEFAULT 0,
+  TransactionID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  UseDateTime DATETIME NULL,
+  UseShopID INT NULL DEFAULT 0,
+  UseShopName VARCHAR(255) NULL DEFAULT '',
+  UpdateDate DATETIME NULL,
+  AlreadyExportToHQ INT NULL DEFAULT 0,
+  PRIMARY KEY (PackageID, DetailID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE MemberPromotionPackageSetting (
+  PromotionPackageID INT NOT NULL,
+  PromotionPackageName VARCHAR(255) NULL DEFAULT '',
+  ForMemberBirthday INT NULL DEFAULT 0,
+  IsInMonthOfBirthDay INT NULL DEFAULT 0,
+  DayBeforeBirthDay INT NULL DEFAULT 0,
+  DayAfterBirthDay INT NULL DEFAULT 0,
+  FromDate DATE NULL,
+  ToDate DATE NULL,
+  Activated INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (PromotionPackageID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE MemberPromotionPackageComponentSetting (
+  PromotionPackageID INT NOT NULL,
+  VoucherTypeID INT NOT NULL,
+  NoOfVoucher INT NULL DEFAULT 0,
+  PRIMARY KEY (PromotionPackageID, VoucherTypeID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE MemberPromotionPackageMemberGroupSetting (
+  PromotionPackageID INT NOT NULL,
+  MemberGroupID INT NOT NULL,
+  PRIMARY KEY (PromotionPackageID, MemberGroupID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Products (names in languages 1-3 in ProductName1-3)
+CREATE TABLE Products (
+  ProductID INT NOT NULL,
+  ProductCode VARCHAR(255) NULL DEFAULT '',
+  ProductBarCode VARCHAR(255) NULL DEFAULT '',
+  ProductName VARCHAR(255) NULL DEFAULT '',
+  ProductName1 VARCHAR(255) NULL DEFAULT '',
+  ProductName2 VARCHAR(255) NULL DEFAULT '',
+  ProductName3 VARCHAR(255) NULL DEFAULT '',
+  ProductDeptID INT NULL DEFAULT 0,
+  ProductTypeID INT NULL DEFAULT 0,
+  ProductSet INT NULL DEFAULT 0,
+  ProductSetType INT NULL DEFAULT 0,
+  VATType INT NULL DEFAULT 0,
+  HasServiceCharge INT NULL DEFAULT 0,
+  DiscountAllow INT NULL DEFAULT 0,
+  LimitDiscountPercent DECIMAL(18,4) NULL DEFAULT 0,
+  LimitDiscountAmount DECIMAL(18,4) NULL DEFAULT 0,
+  PrinterID VARCHAR(255) NULL DEFAULT '',
+  DurationTime INT NULL DEFAULT 0,
+  IsOutOfStock INT NULL DEFAULT 0,
+  RequireAddAmountForProduct INT NULL DEFAULT 0,
+  ProductOrdering INT NULL DEFAULT 0,
+  ButtonColorCode INT NULL DEFAULT 0,
+  ProductPictureClient VARCHAR(255) NULL DEFAULT '',
+  ProductEnableDateTime DATETIME NULL,
+  ProductExpireDateTime DATETIME NULL,
+  SaleMode1 INT NULL DEFAULT 0,
+  SaleMode2 INT NULL DEFAULT 0,
+  SaleMode3 INT NULL DEFAULT 0,
+  SaleMode4 INT NULL DEFAULT 0,
+  SaleMode5 INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (ProductID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE ProductDept (
+  ProductDeptID INT NOT NULL,
+  ProductGroupID INT NULL DEFAULT 0,
+  ProductDeptCode VARCHAR(255) NULL DEFAULT '',
+  ProductDeptName VARCHAR(255) NULL DEFAULT '',
+  ProductDeptName1 VARCHAR(255) NULL DEFAULT '',
+  ProductDeptName2 VARCHAR(255) NULL DEFAULT '',
+  ProductDeptName3 VARCHAR(255) NULL DEFAULT '',
+  ProductDeptOrdering INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (ProductDeptID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE ProductGroup (
+  ProductGroupID INT NOT NULL,
+  ProductLevelID INT NULL DEFAULT 0,
+  ProductGroupCode VARCHAR(255) NULL DEFAULT '',
+  ProductGroupName VARCHAR(255) NULL DEFAULT '',
+  ProductGroupOrdering INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (ProductGroupID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Product groups sold by a shop (product level)
+CREATE TABLE ProductLevelLinkGroup (
+  ProductLevelID INT NOT NULL,
+  ProductGroupID INT NOT NULL,
+  PRIMARY KEY (ProductLevelID, ProductGroupID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE ProductType (
+  ProductTypeID INT NOT NULL,
+  ProductTypeName VARCHAR(255) NULL DEFAULT '',
+  ProductTotalPriceRoundingType INT NULL DEFAULT 0,
+  PRIMARY KEY (ProductTypeID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE ProductPrice (
+  ProductPriceID INT NOT NULL AUTO_INCREMENT,
+  ProductID INT NULL DEFAULT 0,
+  SaleMode INT NULL DEFAULT 0,
+  ProductPrice DECIMAL(18,4) NULL DEFAULT 0,
+  FromDate DATE NULL,
+  ToDate DATE NULL,
+  MainPrice INT NULL DEFAULT 0,
+  PRIMARY KEY (ProductPriceID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Component groups of product sets and flexible sets
+CREATE TABLE PComponentGroup (
+  PGroupID INT NOT NULL,
+  ProductID INT NULL DEFAULT 0,
+  SaleMode INT NULL DEFAULT 0,
+  SetGroupNo INT NULL DEFAULT 0,
+  SetGroupName VARCHAR(255) NULL DEFAULT '',
+  RequireAddAmountForProduct INT NULL DEFAULT 0,
+  StartDate DATE NULL,
+  EndDate DATE NULL,
+  PRIMARY KEY (PGroupID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE ProductComponent (
+  PComponentID INT NOT NULL,
+  PGroupID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  SaleMode INT NULL DEFAULT 0,
+  MaterialID INT NULL DEFAULT 0,
+  MaterialAmount DECIMAL(18,4) NULL DEFAULT 0,
+  FlexibleProductPrice DECIMAL(18,4) NULL DEFAULT 0,
+  FlexibleIncludePrice DECIMAL(18,4) NULL DEFAULT 0,
+  ShowOnOrder INT NULL DEFAULT 0,
+  ButtonOrder INT NULL DEFAULT 0,
+  PRIMARY KEY (PComponentID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE Materials (
+  MaterialID INT NOT NULL,
+  MaterialCode VARCHAR(255) NULL DEFAULT '',
+  MaterialName VARCHAR(255) NULL DEFAULT '',
+  MinimumStock DECIMAL(18,4) NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (MaterialID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE ProductBuffetSetting (
+  ProductBuffetID INT NOT NULL,
+  BuffetTime INT NULL DEFAULT 0,
+  ExtentProductID INT NULL DEFAULT 0,
+  ExtentTimeEvery INT NULL DEFAULT 0,
+  ExtentTimeRoundUp INT NULL DEFAULT 0,
+  PRIMARY KEY (ProductBuffetID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE BuffetProductDeptForLinkSetting (
+  ProductBuffetID INT NOT NULL,
+  ProductDeptID INT NOT NULL,
+  PRIMARY KEY (ProductBuffetID, ProductDeptID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE ProductPrepaidSetting (
+  ProductPrepaidID INT NOT NULL,
+  TopupAmount DECIMAL(18,4) NULL DEFAULT 0,
+  ForSystemType INT NULL DEFAULT 0,
+  PRIMARY KEY (ProductPrepaidID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE ProductEVoucherSetting (
+  ProductID INT NOT NULL,
+  VoucherTypeID INT NOT NULL,
+  PRIMARY KEY (ProductID, VoucherTypeID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Products that may not be on one bill together
+CREATE TABLE ProductNotOrderTogether (
+  ProductID INT NOT NULL,
+  NotOrderTogetherProductID INT NOT NULL,
+  PRIMARY KEY (ProductID, NotOrderTogetherProductID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Count-down stock left of products
+CREATE TABLE ProductCurrentStock (
+  ProductID INT NOT NULL,
+  ShopID INT NOT NULL,
+  CurrentStock DECIMAL(18,4) NULL DEFAULT 0,
+  UpdateDate DATETIME NULL,
+  UpdateStaffID INT NULL DEFAULT 0,
+  PRIMARY KEY (ProductID, ShopID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE FrontProductionProductAmountButton (
+  ProductLevelID INT NOT NULL,
+  ProductID INT NOT NULL,
+  ProductAmount DECIMAL(18,4) NOT NULL,
+  PRIMARY KEY (ProductLevelID, ProductID, ProductAmount)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE Document (
+  DocumentID INT NOT NULL,
+  ShopID INT NOT NULL,
+  ProductLevelID INT NULL DEFAULT 0,
+  DocumentTypeID INT NULL DEFAULT 0,
+  DocumentDate DATE NULL,
+  DocumentStatus INT NULL DEFAULT 0,
+  PRIMARY KEY (DocumentID, ShopID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE DocDetail (
+  DocDetailID INT NOT NULL,
+  DocumentID INT NOT NULL,
+  ShopID INT NOT NULL,
+  ProductID INT NULL DEFAULT 0,
+  ProductAmount DECIMAL(18,4) NULL DEFAULT 0,
+  UnitSmallAmount DECIMAL(18,4) NULL DEFAULT 0,
+  PRIMARY KEY (DocDetailID, DocumentID, ShopID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE DocumentType (
+  DocumentTypeID INT NOT NULL,
+  ShopID INT NOT NULL,
+  ComputerID INT NULL DEFAULT 0,
+  LangID INT NOT NULL,
+  DocumentTypeName VARCHAR(255) NULL DEFAULT '',
+  MovementInStock INT NULL DEFAULT 0,
+  PRIMARY KEY (DocumentTypeID, ShopID, LangID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PromotionPriceGroup (
+  PriceGroupID INT NOT NULL,
+  TypeID INT NULL DEFAULT 0,
+  PromotionPriceName VARCHAR(255) NULL DEFAULT '',
+  PromotionCode VARCHAR(255) NULL DEFAULT '',
+  PriceType INT NULL DEFAULT 0,
+  AmountType INT NULL DEFAULT 0,
+  PriceAmount DECIMAL(18,4) NULL DEFAULT 0,
+  PercentDiscount DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountAmount DECIMAL(18,4) NULL DEFAULT 0,
+  ProductAmount DECIMAL(18,4) NULL DEFAULT 0,
+  OverPrice DECIMAL(18,4) NULL DEFAULT 0,
+  BonusProductAmount DECIMAL(18,4) NULL DEFAULT 0,
+  BonusProductDiscountAmount DECIMAL(18,4) NULL DEFAULT 0,
+  BonusProductDiscountPercent DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountFromMinPriceToMax INT NULL DEFAULT 0,
+  NPromotionAmountTypeProduct INT NULL DEFAULT 0,
+  NPromotionBaseOn INT NULL DEFAULT 0,
+  NextReceiptCouponVoucherTypeID INT NULL DEFAULT 0,
+  AllowOtherPromo INT NULL DEFAULT 0,
+  AllowOtherPromoSameLV INT NULL DEFAULT 0,
+  IsManualSelectPromotion INT NULL DEFAULT 0,
+  IsSCDExemptVAT INT NULL DEFAULT 0,
+  NoPrintReceiptCopy INT NULL DEFAULT 0,
+  PromotionProperty VARCHAR(1000) NULL DEFAULT '',
+  PromotionDescription VARCHAR(1000) NULL DEFAULT '',
+  PriceFromDate DATE NULL,
+  PriceToDate DATE NULL,
+  PriceFromTime DATETIME NULL,
+  PriceToTime DATETIME NULL,
+  MonthlyString VARCHAR(255) NULL DEFAULT '',
+  WeeklyString VARCHAR(255) NULL DEFAULT '',
+  GolfPromo INT NULL DEFAULT 0,
+  Activated INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (PriceGroupID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PromotionLink (
+  PriceGroupID INT NOT NULL,
+  LinkID INT NOT NULL,
+  PRIMARY KEY (PriceGroupID, LinkID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PromotionShopLink (
+  PriceGroupID INT NOT NULL,
+  ShopID INT NOT NULL,
+  PRIMARY KEY (PriceGroupID, ShopID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PromotionProducts (
+  PriceGroupID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  SaleMode INT NULL DEFAULT 0,
+  AmountOrPercent INT NULL DEFAULT 0,
+  DiscountPercent DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountAmount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PromotionDiscount (
+  PriceGroupID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  SaleMode INT NULL DEFAULT 0,
+  AmountOrPercent INT NULL DEFAULT 0,
+  DiscountPercent DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountAmount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PromotionBonusProduct (
+  PriceGroupID INT NULL DEFAULT 0,
+  ProductID INT NULL DEFAULT 0,
+  AmountOrPercent INT NULL DEFAULT 0,
+  DiscountPercent DECIMAL(18,4) NULL DEFAULT 0,
+  DiscountAmount DECIMAL(18,4) NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE PromotionLevels (
+  PriceGroupID INT NULL DEFAULT 0,
+  SubPriceGroupID INT NULL DEFAULT 0,
+  PromotionLevelStart INT NULL DEFAULT 0,
+  PromotionLevelEnd INT NULL DEFAULT 0,
+  AppliedOnlyInCurrentLevel INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE VoucherDetail (
+  VoucherTypeID INT NOT NULL,
+  TypeID INT NULL DEFAULT 0,
+  VoucherTypeName VARCHAR(255) NULL DEFAULT '',
+  VoucherHeader VARCHAR(255) NULL DEFAULT '',
+  ReuseCoupon INT NULL DEFAULT 0,
+  SoldVoucher INT NULL DEFAULT 0,
+  RequireReferenceNo INT NULL DEFAULT 0,
+  IsRequireMember INT NULL DEFAULT 0,
+  RequireAuthorize INT NULL DEFAULT 0,
+  ExpireDate DATE NULL,
+  Activated INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (VoucherTypeID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE VoucherRange (
+  VoucherTypeID INT NULL DEFAULT 0,
+  StartNo INT NULL DEFAULT 0,
+  EndNo INT NULL DEFAULT 0
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE Vouchers (
+  VoucherID INT NULL DEFAULT 0,
+  VoucherTypeID INT NULL DEFAULT 0,
+  ComputerID INT NULL DEFAULT 0,
+  Used INT NULL DEFAULT 0,
+  UpdateDate DATETIME NULL
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE VoucherStaffPermission (
+  VoucherTypeID INT NOT NULL,
+  StaffRoleID INT NOT NULL,
+  PRIMARY KEY (VoucherTypeID, StaffRoleID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Quick discount buttons of the front screen
+CREATE TABLE DiscountButton (
+  ID INT NOT NULL,
+  Type INT NULL DEFAULT 0,
+  Discount INT NULL DEFAULT 0,
+  MemberStaffCode VARCHAR(255) NULL DEFAULT '',
+  CouponHeader VARCHAR(255) NULL DEFAULT '',
+  CouponTypeName VARCHAR(255) NULL DEFAULT '',
+  ButtonOrder INT NULL DEFAULT 0,
+  ButtonName VARCHAR(255) NULL DEFAULT '',
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (ID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Other income types (service fees) of the shops
+CREATE TABLE OtherIncomeType (
+  IncomeTypeID INT NOT NULL,
+  ShopID INT NULL DEFAULT 0,
+  IncomeCode VARCHAR(255) NULL DEFAULT '',
+  IncomeName VARCHAR(255) NULL DEFAULT '',
+  DisplayName VARCHAR(255) NULL DEFAULT '',
+  IsDefaultIncome INT NULL DEFAULT 0,
+  ForPayTypeID INT NULL DEFAULT 0,
+  SaleMode INT NULL DEFAULT 0,
+  CalculateIncludeServiceCharge INT NULL DEFAULT 0,
+  NotCalculateWhenOverPrice DECIMAL(18,4) NULL DEFAULT 0,
+  AmountOrPercent INT NULL DEFAULT 0,
+  IncomeAmount DECIMAL(18,4) NULL DEFAULT 0,
+  IncomePercent DECIMAL(18,4) NULL DEFAULT 0,
+  VATType INT NULL DEFAULT 0,
+  IncomeOrdering INT NULL DEFAULT 0,
+  Activated INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (IncomeTypeID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE Members (
+  MemberID INT NOT NULL,
+  MemberCode VARCHAR(255) NULL DEFAULT '',
+  MemberFirstName VARCHAR(255) NULL DEFAULT '',
+  MemberLastName VARCHAR(255) NULL DEFAULT '',
+  MemberGroupID INT NULL DEFAULT 0,
+  MemberBirthDay DATE NULL,
+  MemberExpiration DATE NULL,
+  Activated INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (MemberID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE MemberGroup (
+  MemberGroupID INT NOT NULL,
+  MemberGroupName VARCHAR(255) NULL DEFAULT '',
+  PRIMARY KEY (MemberGroupID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE Staffs (
+  StaffID INT NOT NULL,
+  StaffCode VARCHAR(255) NULL DEFAULT '',
+  StaffPassword VARCHAR(255) NULL DEFAULT '',
+  StaffFirstName VARCHAR(255) NULL DEFAULT '',
+  StaffLastName VARCHAR(255) NULL DEFAULT '',
+  StaffRoleID INT NULL DEFAULT 0,
+  Activated INT NULL DEFAULT 0,
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (StaffID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE StaffRole (
+  StaffRoleID INT NOT NULL,
+  StaffRoleName VARCHAR(255) NULL DEFAULT '',
+  PRIMARY KEY (StaffRoleID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE StaffPermission (
+  StaffRoleID INT NOT NULL,
+  PermissionName VARCHAR(255) NOT NULL,
+  PRIMARY KEY (StaffRoleID, PermissionName)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE ReasonDetail (
+  ReasonID INT NOT NULL,
+  ReasonGroupID INT NULL DEFAULT 0,
+  ReasonText VARCHAR(1000) NULL DEFAULT '',
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (ReasonID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Tables of the shops
+CREATE TABLE TableNo (
+  TableID INT NOT NULL,
+  ShopID INT NULL DEFAULT 0,
+  TableName VARCHAR(255) NULL DEFAULT '',
+  PRIMARY KEY (TableID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Seat names
+CREATE TABLE SeatNo (
+  SeatID INT NOT NULL,
+  SeatName VARCHAR(255) NULL DEFAULT '',
+  SeatOrdering INT NULL DEFAULT 0,
+  PRIMARY KEY (SeatID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Order group numbers and their names
+CREATE TABLE OrderGroupNoMapping (
+  GroupNo INT NOT NULL,
+  GroupNoName VARCHAR(255) NULL DEFAULT '',
+  GroupNoShortName VARCHAR(255) NULL DEFAULT '',
+  PRIMARY KEY (GroupNo)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE Printers (
+  PrinterID VARCHAR(255) NOT NULL,
+  PrinterName VARCHAR(255) NULL DEFAULT '',
+  PrinterDeviceName VARCHAR(255) NULL DEFAULT '',
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (PrinterID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE CheckerAccessPrinter (
+  ComputerID INT NOT NULL,
+  PrinterID VARCHAR(255) NOT NULL,
+  PRIMARY KEY (ComputerID, PrinterID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE ComputerAccess (
+  ComputerID INT NOT NULL,
+  ProductLevelID INT NOT NULL,
+  PRIMARY KEY (ComputerID, ProductLevelID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Shops (product levels)
+CREATE TABLE ProductLevel (
+  ProductLevelID INT NOT NULL,
+  ProductLevelCode VARCHAR(255) NULL DEFAULT '',
+  ProductLevelName VARCHAR(255) NULL DEFAULT '',
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (ProductLevelID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Shop settings (POSShopProperty), with VAT, service charge and rounding; IPServerHQ is the head-office address
+CREATE TABLE ShopProperty (
+  ShopID INT NOT NULL,
+  ProductLevelName VARCHAR(255) NULL DEFAULT '',
+  IPServerHQ VARCHAR(255) NULL DEFAULT '',
+  AllowEditPrintedOrder INT NULL DEFAULT 0,
+  CalculateServiceChargeWhenFreeBill INT NULL DEFAULT 0,
+  DisplayReceiptVATableType INT NULL DEFAULT 0,
+  FastFoodAddCustomerDetailForNewTransaction INT NULL DEFAULT 0,
+  FastFoodVoidOrder INT NULL DEFAULT 0,
+  HasBuffetFeature INT NULL DEFAULT 0,
+  HasCheckerSystem INT NULL DEFAULT 0,
+  IsServiceChargeIncludeVAT INT NULL DEFAULT 0,
+  LockEditOrderAfterPrintBillDetail INT NULL DEFAULT 0,
+  NotPrintOrderWhenCreateOrderProcess INT NULL DEFAULT 0,
+  OrderSpaStaffByQueue INT NULL DEFAULT 0,
+  RequiredNoteForVoidOrder INT NULL DEFAULT 0,
+  SearchMemberOnline INT NULL DEFAULT 0,
+  VoidBillProduceProductOption INT NULL DEFAULT 0,
+  VATPercent DECIMAL(18,4) NULL DEFAULT 0,
+  ServiceChargePercent DECIMAL(18,4) NULL DEFAULT 0,
+  ServiceChargeType INT NULL DEFAULT 0,
+  NoDecimalDigitForCalculateVAT INT NULL DEFAULT 0,
+  NoDigitForRoundingDecimal INT NULL DEFAULT 0,
+  ProductPriceRoundType INT NULL DEFAULT 0,
+  EachDiscountRoundType INT NULL DEFAULT 0,
+  DiscountRoundType INT NULL DEFAULT 0,
+  ServiceChargeRoundType INT NULL DEFAULT 0,
+  VATRoundType INT NULL DEFAULT 0,
+  TotalTransactionRoundType INT NULL DEFAULT 0,
+  PRIMARY KEY (ShopID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Computer settings (POSComputerProperty)
+CREATE TABLE ComputerProperty (
+  ComputerID INT NOT NULL,
+  ShopID INT NULL DEFAULT 0,
+  ComputerName VARCHAR(255) NULL DEFAULT '',
+  PrintToKitchen INT NULL DEFAULT 0,
+  PrintVoidOrderOption INT NULL DEFAULT 0,
+  RecordInOrderBook INT NULL DEFAULT 0,
+  PRIMARY KEY (ComputerID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Program properties (POSProgramPropertyList)
+CREATE TABLE ProgramProperty (
+  ProgramPropertyID INT NOT NULL,
+  PropertyName VARCHAR(255) NULL DEFAULT '',
+  PropertyValue INT NULL DEFAULT 0,
+  PropertyTextValue VARCHAR(255) NULL DEFAULT '',
+  PRIMARY KEY (ProgramPropertyID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- System-wide properties
+CREATE TABLE Property (
+  PropertyID INT NOT NULL,
+  KitchenPrinterInSystem INT NULL DEFAULT 0,
+  PRIMARY KEY (PropertyID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Sale modes and the prefix of their product names
+CREATE TABLE SaleMode (
+  SaleModeID INT NOT NULL,
+  SaleModeName VARCHAR(255) NULL DEFAULT '',
+  HasServiceCharge INT NULL DEFAULT 0,
+  PositionPrefix INT NULL DEFAULT 0,
+  PrefixText VARCHAR(255) NULL DEFAULT '',
+  PrefixTextPrinting VARCHAR(255) NULL DEFAULT '',
+  Deleted INT NULL DEFAULT 0,
+  PRIMARY KEY (SaleModeID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Sale modes of a shop (POSShopSaleModeProperty, POSKDSSaleModeProperty)
+CREATE TABLE ShopSaleMode (
+  ShopID INT NOT NULL,
+  SaleMode INT NOT NULL,
+  HasServiceCharge INT NULL DEFAULT 0,
+  InsertKDSWhenAddOrder INT NULL DEFAULT 0,
+  PRIMARY KEY (ShopID, SaleMode)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Languages
+CREATE TABLE Language (
+  LangID INT NOT NULL,
+  LangName VARCHAR(255) NULL DEFAULT '',
+  IsDefault INT NULL DEFAULT 0,
+  PRIMARY KEY (LangID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- Screen texts of the languages (POSLanguageTextData)
+CREATE TABLE LanguageText (
+  LangID INT NOT NULL,
+  PageID INT NOT NULL,
+  TextID INT NOT NULL,
+  LangText VARCHAR(1000) NULL DEFAULT '',
+  PRIMARY KEY (LangID, PageID, TextID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;

@@ -1,0 +1,242 @@
+' Stand-in for the maker's POSEVoucherModule library: e-vouchers, whose numbers are looked up and checked
+' at the e-voucher server (the maker's or a third party's) on another machine. That server cannot be
+' reached from here, so the look-ups and checks fail with a message, the way the callers handle a server
+' that does not answer; no e-voucher is ever made up. What the callers keep in the local database is
+' done there for real: the e-vouchers sold on an order line (EVoucher_PurchaseVoucherDetailFront) and
+' the e-vouchers used as a discount in a sale (EVoucher_UseVoucherDetailFront).
+Imports MySql.Data.MySqlClient
+
+Namespace POSEVoucherModule
+
+    ''' <summary>One e-voucher as the e-voucher server describes it.</summary>
+    Public Class EVoucher_Data
+
+        ''' <summary>What the e-voucher is for.</summary>
+        Public Enum EVoucherTypeFor As Integer
+            None = 0
+            VoucherDiscountAmountForCustomer = 1
+        End Enum
+
+        ''' <summary>The e-voucher number (serial) as printed on the e-voucher.</summary>
+        Public EVoucherNumber As String = ""
+        ''' <summary>The reference number of the e-voucher kept with the sale.</summary>
+        Public VoucherNo As String = ""
+        ''' <summary>Coupon or voucher header of the promotion the e-voucher gives.</summary>
+        Public PromoCode As String = ""
+        ''' <summary>The promotion (PriceGroupID) the e-voucher was applied with.</summary>
+        Public VoucherID As Integer
+        Public EVoucherType As EVoucherTypeFor = EVoucherTypeFor.None
+        ''' <summary>True when the number was keyed in by hand instead of read from the server.</summary>
+        Public FromManualEVoucher As Boolean
+        ''' <summary>Why the last look-up failed.</summary>
+        Public ErrorMessage As String = ""
+    End Class
+
+    Public Module POSEVoucherModule
+
+        ''' <summary>What an e-voucher is checked for.</summary>
+        Public Enum ValidateVoucherType As Integer
+            Voucher = 1
+            ForApplyVoucher = 2
+            POS_ADD_VOUCHER = 3
+        End Enum
+
+        ''' <summary>IsReuse values of coupons and vouchers that concern e-vouchers.</summary>
+        Public Enum ReuseVoucherCouponType As Integer
+            IsAppliedEVoucher = 4
+        End Enum
+
+        ''' <summary>Text given back when the e-voucher server cannot be reached.</summary>
+        Public Const MSG_SERVER_NOT_REACHABLE As String = "The e-voucher server cannot be reached. The e-voucher cannot be checked."
+
+#Region "Server look-ups"
+
+        ''' <summary>
+        ''' Reads an e-voucher from the e-voucher server by its number. The server is not
+        ''' reachable: returns False with the reason in eVoucherData.ErrorMessage.
+        ''' </summary>
+        Public Function RetrieveEVoucherDataFromCode(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, _
+                                                            ByVal eVoucherCode As String, ByRef eVoucherData As EVoucher_Data) As Boolean
+            If eVoucherData Is Nothing Then eVoucherData = New EVoucher_Data
+            eVoucherData.ErrorMessage = MSG_SERVER_NOT_REACHABLE
+            Return False
+        End Function
+
+        ''' <summary>
+        ''' Reads an e-voucher from a third party's server by the reference the cashier keyed in.
+        ''' The server is not reachable: only eVoucherData.ErrorMessage is set, and the check that
+        ''' follows (ValidateEVoucherData) refuses the e-voucher.
+        ''' </summary>
+        Public Sub RetrieveEVoucherDataFromThirdPartyCode(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, ByVal thirdPartyType As Integer, _
+                                                                 ByVal voucherHeader As String, ByVal referenceNo As String, ByRef eVoucherData As EVoucher_Data)
+            If eVoucherData Is Nothing Then eVoucherData = New EVoucher_Data
+            eVoucherData.ErrorMessage = MSG_SERVER_NOT_REACHABLE
+        End Sub
+
+        ''' <summary>
+        ''' Asks the e-voucher server whether the e-voucher may be sold or used now. The server is
+        ''' not reachable: returns False with the reason in resultText.
+        ''' </summary>
+        Public Function ValidateEVoucherData(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, ByVal transDetail As POSTypeClass.Data_TransactionDetail, _
+                                                    ByVal validateType As ValidateVoucherType, ByVal eVoucherData As EVoucher_Data, ByRef resultText As String) As Boolean
+            resultText = MSG_SERVER_NOT_REACHABLE
+            Return False
+        End Function
+
+#End Region
+
+#Region "E-vouchers used in a sale"
+
+        ''' <summary>Records in EVoucher_UseVoucherDetailFront that the e-voucher is used in this sale.</summary>
+        Public Function UseEVoucher_SetStatusAndInsertUseInfoForEVoucherData(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, _
+                                                                                    ByVal transDetail As POSTypeClass.Data_TransactionDetail, ByVal eVoucherData As EVoucher_Data, _
+                                                                                    ByRef resultText As String) As Boolean
+            Try
+                Using cmd As New MySqlCommand("Insert INTO EVoucher_UseVoucherDetailFront(TransactionID, ComputerID, VoucherSerialNumber, VoucherNo, PromoCode, " & _
+                                              "UseDateTime) Values(@transID, @comID, @serial, @voucherNo, @promoCode, NOW())", objCnn)
+                    cmd.Parameters.AddWithValue("@transID", transDetail.TransactionID)
+                    cmd.Parameters.AddWithValue("@comID", transDetail.ComputerID)
+                    cmd.Parameters.AddWithValue("@serial", eVoucherData.EVoucherNumber)
+                    cmd.Parameters.AddWithValue("@voucherNo", eVoucherData.VoucherNo)
+                    cmd.Parameters.AddWithValue("@promoCode", eVoucherData.PromoCode)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Catch ex As Exception
+                resultText = ex.Message
+                Return False
+            End Try
+            resultText = ""
+            Return True
+        End Function
+
+        ''' <summary>Takes one e-voucher off this sale: deletes its row in EVoucher_UseVoucherDetailFront.</summary>
+        Public Function UseEVoucher_ReSetStatusAndUseInfoWhenDeleteVoucher(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, _
+                                                                                  ByVal transDetail As POSTypeClass.Data_TransactionDetail, ByVal eVoucherNumber As String, _
+                                                                                  ByRef resultText As String) As Boolean
+            Return UseEVoucher_ReSetStatusAndUseInfoWhenDeleteVoucher(dbUtil, objCnn, transDetail, New String() {eVoucherNumber}, resultText)
+        End Function
+
+        ''' <summary>Takes e-vouchers off this sale: deletes their rows in EVoucher_UseVoucherDetailFront.</summary>
+        Public Function UseEVoucher_ReSetStatusAndUseInfoWhenDeleteVoucher(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, _
+                                                                                  ByVal transDetail As POSTypeClass.Data_TransactionDetail, ByVal eVoucherNumber() As String, _
+                                                                                  ByRef resultText As String) As Boolean
+            If eVoucherNumber.Length = 0 Then
+                resultText = ""
+                Return True
+            End If
+            Try
+                Using cmd As New MySqlCommand("", objCnn)
+                    cmd.CommandText = "Delete From EVoucher_UseVoucherDetailFront Where TransactionID = @transID AND ComputerID = @comID " & _
+                                      "AND VoucherSerialNumber IN (" & AddListParameters(cmd, "@serial", eVoucherNumber) & ")"
+                    cmd.Parameters.AddWithValue("@transID", transDetail.TransactionID)
+                    cmd.Parameters.AddWithValue("@comID", transDetail.ComputerID)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Catch ex As Exception
+                resultText = ex.Message
+                Return False
+            End Try
+            resultText = ""
+            Return True
+        End Function
+
+#End Region
+
+#Region "E-vouchers sold on an order line"
+
+        ''' <summary>
+        ''' Records in EVoucher_PurchaseVoucherDetailFront that the e-voucher is sold on the order line
+        ''' (orderID -1 while the line is not yet saved), with the customer's name.
+        ''' </summary>
+        Public Function PurchaseEVoucher_SetStatusAndInsertPurchaseInfoForEVoucherData(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, _
+                                                                                              ByVal transDetail As POSTypeClass.Data_TransactionDetail, ByVal orderID As Integer, _
+                                                                                              ByVal customerName As String, ByVal voucherHeader As String, _
+                                                                                              ByVal eVoucherData As EVoucher_Data, ByRef resultText As String) As Boolean
+            Try
+                Using cmd As New MySqlCommand("Insert INTO EVoucher_PurchaseVoucherDetailFront(TransactionID, ComputerID, OrderDetailID, VoucherSerialNumber, " & _
+                                              "VoucherNo, VoucherHeader, CustomerName, InsertDateTime) " & _
+                                              "Values(@transID, @comID, @orderID, @serial, @voucherNo, @header, @customerName, NOW())", objCnn)
+                    cmd.Parameters.AddWithValue("@transID", transDetail.TransactionID)
+                    cmd.Parameters.AddWithValue("@comID", transDetail.ComputerID)
+                    cmd.Parameters.AddWithValue("@orderID", orderID)
+                    cmd.Parameters.AddWithValue("@serial", eVoucherData.EVoucherNumber)
+                    cmd.Parameters.AddWithValue("@voucherNo", eVoucherData.VoucherNo)
+                    cmd.Parameters.AddWithValue("@header", voucherHeader)
+                    cmd.Parameters.AddWithValue("@customerName", customerName)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Catch ex As Exception
+                resultText = ex.Message
+                Return False
+            End Try
+            resultText = ""
+            Return True
+        End Function
+
+        ''' <summary>Takes one sold e-voucher off the order line: deletes its row in EVoucher_PurchaseVoucherDetailFront.</summary>
+        Public Function PurchaseEVoucher_ReSetStatusAndDeletePurchaseInfoWhenDeletePurchaseVoucherByVoucherNumber(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, _
+                                                                                                                         ByVal transDetail As POSTypeClass.Data_TransactionDetail, ByVal orderID As Integer, _
+                                                                                                                         ByVal eVoucherNumber As String, ByRef resultText As String) As Boolean
+            Try
+                Using cmd As New MySqlCommand("Delete From EVoucher_PurchaseVoucherDetailFront Where TransactionID = @transID AND ComputerID = @comID " & _
+                                              "AND OrderDetailID = @orderID AND VoucherSerialNumber = @serial", objCnn)
+                    cmd.Parameters.AddWithValue("@transID", transDetail.TransactionID)
+                    cmd.Parameters.AddWithValue("@comID", transDetail.ComputerID)
+                    cmd.Parameters.AddWithValue("@orderID", orderID)
+                    cmd.Parameters.AddWithValue("@serial", eVoucherNumber)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Catch ex As Exception
+                resultText = ex.Message
+                Return False
+            End Try
+            resultText = ""
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' Takes every e-voucher sold on the given order lines (a list such as "12, 15") off the sale:
+        ''' deletes their rows in EVoucher_PurchaseVoucherDetailFront.
+        ''' </summary>
+        Public Function PurchaseEVoucher_ReSetStatusAndDeletePurchaseInfoWhenDeletePurchaseVoucherByOrderID(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, _
+                                                                                                                   ByVal transDetail As POSTypeClass.Data_TransactionDetail, ByVal groupOfOrderID As String, _
+                                                                                                                   ByRef resultText As String) As Boolean
+            Dim orderIDs As New List(Of Integer)
+            For Each part As String In groupOfOrderID.Split(","c)
+                If Trim(part) <> "" Then orderIDs.Add(CInt(Trim(part)))
+            Next
+            If orderIDs.Count = 0 Then
+                resultText = ""
+                Return True
+            End If
+            Try
+                Using cmd As New MySqlCommand("", objCnn)
+                    cmd.CommandText = "Delete From EVoucher_PurchaseVoucherDetailFront Where TransactionID = @transID AND ComputerID = @comID " & _
+                                      "AND OrderDetailID IN (" & AddListParameters(cmd, "@order", orderIDs.ToArray()) & ")"
+                    cmd.Parameters.AddWithValue("@transID", transDetail.TransactionID)
+                    cmd.Parameters.AddWithValue("@comID", transDetail.ComputerID)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Catch ex As Exception
+                resultText = ex.Message
+                Return False
+            End Try
+            resultText = ""
+            Return True
+        End Function
+
+#End Region
+
+        ''' <summary>Adds one parameter per value and returns their names joined for an IN list.</summary>
+        Private Function AddListParameters(Of T)(ByVal cmd As MySqlCommand, ByVal prefix As String, ByVal values() As T) As String
+            Dim names As New List(Of String)
+            For i As Integer = 0 To values.Length - 1
+                names.Add(prefix & i)
+                cmd.Parameters.AddWithValue(prefix & i, values(i))
+            Next
+            Return String.Join(", ", names)
+        End Function
+
+    End Module
+
+End Namespace
