@@ -2,7 +2,7 @@ Imports System.IO
 Imports POSMySQL.POSControl
 
 ''' <summary>
-''' A fresh MariaDB database made from src/sql/schema.sql and src/sql/settings.sql, opened once for
+''' A fresh MariaDB database made from src/sql/schema.sql and src/sql/settings.sql, with the example's products, opened once for
 ''' the whole test run. POS_TEST_DB_CONNECTION names the server (no database); POS_TEST_DB_NAME the
 ''' database that is dropped and made again.
 ''' </summary>
@@ -11,6 +11,8 @@ Public Class TestDatabase
 
     Public ReadOnly DBUtil As New CDBUtil
     Public ReadOnly Conn As MySqlConnection
+    ''' <summary>The connection string of the test database, for the front end's own connection.</summary>
+    Public ReadOnly ConnectionString As String
 
     Public Sub New()
         Dim server As String = Environment.GetEnvironmentVariable("POS_TEST_DB_CONNECTION")
@@ -22,8 +24,9 @@ Public Class TestDatabase
         DBUtil.sqlExecute("DROP DATABASE IF EXISTS " & dbName, Conn)
         DBUtil.sqlExecute("CREATE DATABASE " & dbName & " CHARACTER SET utf8mb4", Conn)
         Conn.ChangeDatabase(dbName)
+        ConnectionString = server & ";database=" & dbName
         Dim sqlFolder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sql")
-        For Each fileName As String In {"schema.sql", "settings.sql"}
+        For Each fileName As String In {"schema.sql", "settings.sql", "products.sql"}
             Dim script As New MySqlScript(Conn, File.ReadAllText(Path.Combine(sqlFolder, fileName)))
             script.Execute()
         Next

@@ -7,7 +7,7 @@ dotnet build tests/POSManageOrderModule.Tests.vbproj -nologo -v:q -clp:NoSummary
 runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 export MONO_IOMAP=all
 status=0
-xvfb-run -a mono "$runner" tests/bin/Debug/net48/POSManageOrderModule.Tests.dll -parallel none -noshadow \
+xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" tests/bin/Debug/net48/POSManageOrderModule.Tests.dll -parallel none -noshadow \
     -xml tests/bin/test-results.xml "$@" || status=$?
 python3 - <<'PY'
 import xml.etree.ElementTree as ET
