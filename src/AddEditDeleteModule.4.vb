@@ -498,7 +498,7 @@ Partial Module AddEditDeleteModule
                     Return False
                 End If
 
-                selectCopyOrderID = selectCopyOrderIDForUpdateStatus + ", "
+                selectCopyOrderID &= selectCopyOrderIDForUpdateStatus + ", "
 
             Next
 

@@ -167,6 +167,12 @@ Partial Module AddEditDeleteModule
                     resultText = ""
                     Return False
                 End If
+                ' The dialog asks for the prices that were missing (-1): the fees are added at those prices.
+                For Each extentProduct As BuffetCalculateExtentProduct_Data In calculateExtentFeeData
+                    For Each extendKey In listOfOrderExtendKey
+                        If extendKey.ExtentProductID = extentProduct.ExtentProductID Then extendKey.ExtentPricePerUnit = extentProduct.ExtentPricePerUnit
+                    Next
+                Next
             End If
 
             ' Read after the dialog closes, while diffTime keeps the reading taken before it.

@@ -239,15 +239,14 @@ Partial Module CalculateDiscountModule
     ''' </summary>
     Private Function GetCouponVoucherNumberForWebService(ByVal clsVariable As ClassGlobalVariable, ByVal couponVoucherTypeID As Integer, ByVal noOfNumber As Integer) As Integer()
         Dim result As New List(Of Integer)
-        Dim maxList As List(Of MaxNumberOfCouponVoucher_Data) = ListMaxNumberOfCouponVoucher(clsVariable, New Integer() {couponVoucherTypeID})
-        If maxList.Count > 0 Then
-            For i As Integer = 0 To maxList(0).StartNo.Length - 1
-                For number As Integer = maxList(0).StartNo(i) To maxList(0).EndNo(i)
-                    If result.Count = noOfNumber Then Exit For
-                    result.Add(number)
-                Next
+        ' The ranges of every reuse kind (the limit list keeps them only for reusable types).
+        Dim dtRange As DataTable = POSDiscountMySQL.GetCouponVoucherAllRange(clsVariable.POSDBUtil, clsVariable.POSConn, CStr(couponVoucherTypeID))
+        For i As Integer = 0 To dtRange.Rows.Count - 1
+            For number As Integer = CInt(dtRange.Rows(i)("StartNo")) To CInt(dtRange.Rows(i)("EndNo"))
+                If result.Count = noOfNumber Then Exit For
+                result.Add(number)
             Next
-        End If
+        Next
         While result.Count < noOfNumber
             If result.Count = 0 Then result.Add(1) Else result.Add(result(result.Count - 1) + 1)
         End While

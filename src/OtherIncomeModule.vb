@@ -532,9 +532,7 @@ Friend Module OtherIncomeModule
                 Return False
             End Try
         Next
-        For Each curOtherIncomeData In tmpOtherIncomeList
-            transDetail.OtherIncomeList.Add(Data_OtherIncome.CopyOtherIncomeData(curOtherIncomeData))
-        Next
+        ' The incomes were added to tmpOtherIncomeList, which is transDetail.OtherIncomeList itself.
         CalculateOtherIncomeSummary(clsVariable, transDetail.TransactionID, transDetail.ComputerID, transDetail.OtherIncomeList, True, False, transDetail.TransactionSummary)
         resultText = ""
         Return True

@@ -66,7 +66,7 @@ Partial Class POSDiscountMySQL
             ' returned row carries the same discount values.
             strSQL = "Select OrderID, FoodAmount as ProductAmount, FoodMinimumPrice as MinimumPrice, " & _
                     dicPercent & " as DiscountPercent, " & dicAmount & " as DiscountAmount, CalculatePrice, od.SubmitOrderDateTime " & _
-                    "From OrderDetailPriceCalculateTemp opct, OrderDetail od " & _
+                    "From OrderDetailPriceCalculateTemp opct, OrderDetailFront od " & _
                     "Where od.OrderDetailID = opct.OrderID AND od.TransactionID = opct.TransactionID AND od.ComputerID = opct.ComputerID AND " & _
                     " opct.DiscountAllow = 1 AND (opct.FoodID In (" & _
                             strProduct & ") OR opct.FoodID = 0) AND " & _
@@ -221,12 +221,12 @@ Partial Class POSDiscountMySQL
                 Next
                 strProduct = "(" & Mid(strProduct, 1, Len(strProduct) - 2) & ")"
             End If
-            strSQL = "Select OrderID, FoodID, CalculatePrice, FoodMinimumPrice as MinimumPrice, VATType, od.SubmitOrderDateTime" & _
+            strSQL = "Select OrderID, FoodID, CalculatePrice, FoodMinimumPrice as MinimumPrice, opct.VATType, od.SubmitOrderDateTime" & _
                     " From OrderDetailPriceCalculateTemp opct, OrderDetailFront od" & _
                     " Where od.OrderDetailID = opct.OrderID AND od.ComputerID = opct.ComputerID AND od.TransactionID = opct.TransactionID AND " & _
                         " (FoodID IN " & strProduct & " OR FoodID = 0) AND " & _
                         "CalculatePrice <> 0 AND " & _
-                        " ((DiscountAllow = 1) OR (DiscountAllow = 0 AND DiscountAllowSameLV = 1)) AND  " & _
+                        " ((opct.DiscountAllow = 1) OR (opct.DiscountAllow = 0 AND DiscountAllowSameLV = 1)) AND  " & _
                         " opct.TransactionID = " & transID & _
                     " AND opct.ComputerID = " & transComID & " AND opct.CalculatePrice <> 0 " & strAdd & _
                     " Order by VATType ASC, CalculatePrice ASC "

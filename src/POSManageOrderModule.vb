@@ -688,9 +688,8 @@ Public Class POSManageOrderModule
         Try
             If deleteOrderID.Length > 0 Then
                 POSOrderMySQL.DeleteOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, deleteOrderID, transDetail.TransactionID, transDetail.ComputerID)
-                ' This passes order ID 0, the same ID GetCurrentCommentTransactionList uses for
-                ' transaction-level comments. It runs only when some row was deleted.
-                POSOrderMySQL.DeleteCommentForOrderInCommentLink(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, 0, transDetail.TransactionID, transDetail.ComputerID)
+                ' Only the links of the deleted rows go; the kept comments keep theirs.
+                POSOrderMySQL.DeleteOrderInCommentLink(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, String.Join(", ", deleteOrderID), transDetail.TransactionID, transDetail.ComputerID)
             End If
             For Each commentDetail As OrderCommentDetail_Data In orderCommentList
                 ' The print status depends on the comment's printer and on the PrintToKitchen
@@ -795,7 +794,11 @@ Public Class POSManageOrderModule
 
     Public Function CheckAndResetMemberPromotionPackageCurrentMemberAndReCalculateDiscount(ByRef transDetail As Data_TransactionDetail, ByVal newMemberID As Integer) As Boolean
         Dim changeMemberSuccess As Boolean
-        Return MemberPromotionPackage_CheckAndResetPromotionPackageAndReCalculateDiscountForCurrentMember(clsVariable, newMemberID, transDetail, changeMemberSuccess)
+        If MemberPromotionPackage_CheckAndResetPromotionPackageAndReCalculateDiscountForCurrentMember(clsVariable, newMemberID, transDetail, changeMemberSuccess) = False Then Return False
+        ' As the member dialog does: after a reset the remaining discounts are recalculated from the first priority.
+        Dim resultText As String = ""
+        If changeMemberSuccess = True Then Return CalculateDiscountModule.CalculateDiscountForNormalTransaction(clsVariable, transDetail, clsUtilData.CalculateDiscountPriority(0), True, resultText)
+        Return True
     End Function
 
 #End Region

@@ -12,14 +12,14 @@ Imports FrontUtil.clsUtilData
 Partial Friend Class POSOrderMySQL
 
     ''' <summary>
-    ''' The order line is reset to a plain order at the given price: status 1, no promotion,
-    ''' discount allowed. Its rows in OrderDetailPriceCalculateTemp are then deleted. The
-    ''' returned value comes from the delete only.
+    ''' The order line is reset to a plain order at the given price: status 1, discount allowed,
+    ''' keeping its N-promotion so that the next calculation gives it again. Its rows in
+    ''' OrderDetailPriceCalculateTemp are then deleted. The returned value comes from the delete only.
     ''' </summary>
     Public Shared Function ConverBonusProductBackToNormalOrder(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection, ByVal transID As Integer, ByVal transComID As Integer, ByVal orderID As Integer, ByVal price As Decimal) As Integer
         Dim strSQL As String
         strSQL = "Update OrderDetailFront Set Price = " & price & ", OrderStatusID = " & 1
-        strSQL &= ", PromotionNPriceID = 0, DiscountAllow = 1 "
+        strSQL &= ", DiscountAllow = 1 "
         strSQL &= "Where TransactionID = " & transID & " AND ComputerID = " & transComID & " AND OrderDetailID = " & orderID & " "
         dbUtil.sqlExecute(strSQL, objCnn)
 

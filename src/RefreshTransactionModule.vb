@@ -270,7 +270,7 @@ Module RefreshTransactionModule
             End If
 
             Select Case calDiscountFrom
-                Case CalculateDiscountProductBy.RetailPrice, CalculateDiscountProductBy.Coupon
+                Case CalculateDiscountProductBy.MainPrice, CalculateDiscountProductBy.Coupon
                     foodPrice = dtOrder.Rows(i).Item("Price")
 
                 Case CalculateDiscountProductBy.Price
@@ -1531,8 +1531,9 @@ Module RefreshTransactionModule
     End Function
 
     ''' <summary>
-    ''' Loads one transaction's orders, from the front tables or from completed transactions, and
-    ''' appends one entry per order. The load is tried three times and returns False after that.
+    ''' Loads one transaction's orders (those of the orderID list, or all when it is empty), from the
+    ''' front tables or from completed transactions, and appends one entry per order. The load is
+    ''' tried three times and returns False after that.
     ''' Process status defaults to 1 when no checker system is set or no process row is found.
     ''' </summary>
     Private Function InsertDataIntoOrderDetailAndProcessList(ByVal clsVariable As ClassGlobalVariable, ByVal transID As Integer, ByVal transComID As Integer, ByVal orderID As String, ByVal isInFrontTable As Boolean, ByRef orderAndProcessList As List(Of Data_OrderAndProcessDetail)) As Boolean
@@ -1557,9 +1558,9 @@ Module RefreshTransactionModule
                 'IsFrontTable  = False mean that Check In BackEnd Table
                 'Add TransactionID = 0 Mean Select All
                 If isInFrontTable = True Then
-                    dtOrderDetail = GetCurrentOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, "", POSComputerID, False, GetCurrentLangIDForProductName, POSLangIDForProductNameIn2dScreen, dtProductField)
+                    dtOrderDetail = GetCurrentOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, orderID, POSComputerID, False, GetCurrentLangIDForProductName, POSLangIDForProductNameIn2dScreen, dtProductField)
                 Else
-                    dtOrderDetail = GetCurrentOrderDetailFromCompleteTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, "", POSComputerID, False, GetCurrentLangIDForProductName, POSLangIDForProductNameIn2dScreen, dtProductField)
+                    dtOrderDetail = GetCurrentOrderDetailFromCompleteTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, orderID, POSComputerID, False, GetCurrentLangIDForProductName, POSLangIDForProductNameIn2dScreen, dtProductField)
                 End If
                 bComplete = True
 

@@ -297,7 +297,7 @@ Friend Class frmAddBuffetExtentProduct
                     extentProduct.ExtentPricePerUnit = insProductPrice.ProductPrice
 
                     ' Calculate total price
-                    extentProduct.ExtentTotalPrice = extentProduct.ExtentTotalAmount * extentProduct.ExtentAmountPerUnit
+                    extentProduct.ExtentTotalPrice = extentProduct.ExtentTotalAmount * extentProduct.ExtentPricePerUnit
 
                     ' Loop for setup another order product's price if user found that as same product
                     For Each orderProduct As BuffetCalculateExtentProduct_Data In _buffetExtentList
@@ -306,7 +306,7 @@ Friend Class frmAddBuffetExtentProduct
                         ' for only once.
                         If extentProduct.ExtentProductID = orderProduct.ExtentProductID And orderProduct.ExtentPricePerUnit = -1 Then
                             orderProduct.ExtentPricePerUnit = insProductPrice.ProductPrice
-                            orderProduct.ExtentTotalPrice = orderProduct.ExtentTotalAmount * orderProduct.ExtentAmountPerUnit
+                            orderProduct.ExtentTotalPrice = orderProduct.ExtentTotalAmount * orderProduct.ExtentPricePerUnit
                         End If
                     Next
                 End If

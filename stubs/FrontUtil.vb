@@ -12,14 +12,17 @@ Namespace FrontUtil
     Public Module clsUtilData
 
 #Region "Enums and constants"
-        ''' <summary>How an added amount is put into the order list (POSAmountWhenAddOrderType).</summary>
+        ''' <summary>
+        ''' How an added amount is put into the order list (POSAmountWhenAddOrderType): 0 adds it to a
+        ''' matching line, 1 adds one line per unit, other values add a new line with the whole amount.
+        ''' </summary>
         Public Enum AddAmountOrderType
             NotAddNewRow = 0
+            SeparateLineAllProduct = 0
             k1Amount1Unit = 1
             kMovedAmount = 2
             AddOrder = 3
             SearchProduct = 4
-            SeparateLineAllProduct = 5
         End Enum
 
         ''' <summary>What a product name is shown for; each maps to a language id of the session.</summary>

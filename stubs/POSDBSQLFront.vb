@@ -198,11 +198,14 @@ Namespace POSDBSQLFront
                                 "Order By pp.FromDate DESC", args)
         End Function
 
-        ''' <summary>Returns the products in a product set (ProductID, ProductAmount, ProductSet, ...) valid on a date.</summary>
+        ''' <summary>Returns the products in a product set (ProductID, ProductAmount, ProductSet, ProductPrice: main price in the sale mode or null, ...) valid on a date.</summary>
         Public Shared Function GetProductInProductSet(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection, ByVal productSetID As Integer, ByVal saleDate As Date, ByVal saleMode As Integer) As DataTable
             Dim args As New SqlArgs
             Dim d As String = args.Add(saleDate.Date)
-            Return SqlRun.Query(objCnn, Nothing, "Select p.ProductID, p.ProductCode, p.ProductName, p.ProductSet, p.VATType, p.PrinterID, pc.MaterialAmount as ProductAmount, pcg.PGroupID, pcg.SetGroupNo " & _
+            Return SqlRun.Query(objCnn, Nothing, "Select p.ProductID, p.ProductCode, p.ProductName, p.ProductName1, p.ProductName2, p.ProductName3, p.ProductSet, p.VATType, p.PrinterID, " & _
+                                "p.LimitDiscountPercent, p.LimitDiscountAmount, pc.MaterialAmount as ProductAmount, pcg.PGroupID, pcg.SetGroupNo, " & _
+                                "(Select pp.ProductPrice From ProductPrice pp Where pp.ProductID = p.ProductID AND pp.SaleMode = pcg.SaleMode AND pp.MainPrice = 1 AND pp.FromDate <= " & d & _
+                                " AND (pp.ToDate >= " & d & " OR pp.ToDate IS NULL) Order By pp.FromDate DESC Limit 1) as ProductPrice " & _
                                 "From PComponentGroup pcg, ProductComponent pc, Products p Where pcg.ProductID = " & args.Add(productSetID) & " AND pcg.SaleMode = " & args.Add(saleMode) & _
                                 " AND pcg.PGroupID = pc.PGroupID AND pcg.ProductID = pc.ProductID AND pcg.SaleMode = pc.SaleMode AND pc.MaterialID = p.ProductID AND p.Deleted = 0 " & _
                                 " AND pcg.StartDate <= " & d & " AND (pcg.EndDate IS NULL OR pcg.EndDate >= " & d & ") Order By pcg.SetGroupNo, pc.PComponentID", args)
@@ -292,7 +295,7 @@ Namespace POSDBSQLFront
                                 " (Select pp.ProductPrice From ProductPrice pp Where pp.ProductID = p.ProductID AND pp.SaleMode IN (" & args.Add(saleMode) & ", 1) AND pp.MainPrice = 1 " & _
                                 "   AND pp.FromDate <= " & d & " AND (pp.ToDate >= " & d & " OR pp.ToDate IS NULL) Order By (pp.SaleMode = 1), pp.FromDate DESC Limit 1) as ProductPrice " & _
                                 "From Products p, ProductDept pd, ProductGroup pg Where p.ProductDeptID = pd.ProductDeptID AND pd.ProductGroupID = pg.ProductGroupID " & _
-                                " AND p.Deleted = 0 AND pd.Deleted = 0 AND pg.Deleted = 0 AND (p.ProductExpireDateTime IS NULL OR p.ProductExpireDateTime >= " & d & ") " & _
+                                " AND p.SaleMode" & CInt(saleMode) & " = 1 AND p.Deleted = 0 AND pd.Deleted = 0 AND pg.Deleted = 0 AND (p.ProductExpireDateTime IS NULL OR p.ProductExpireDateTime >= " & d & ") " & _
                                 ShopGroupCondition(objCnn, shopID, args)
             If displayParam <> "" Then sql &= " AND p.ProductSet IN " & args.AddList(displayParam) & " "
             Return sql
@@ -303,7 +306,7 @@ Namespace POSDBSQLFront
         End Function
 
         ''' <summary>
-        ''' Finds the products of the shop whose code or bar code is the searched code (exactOnly), or
+        ''' Finds the products of the shop sold in the sale mode whose code or bar code is the searched code (exactOnly), or
         ''' starts with it, with their main price in the sale mode.
         ''' </summary>
         Public Shared Function SearchProductByCode(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection, ByVal searchCode As String, ByVal shopID As Integer, ByVal saleDate As String, _
@@ -320,7 +323,7 @@ Namespace POSDBSQLFront
         End Function
 
         ''' <summary>
-        ''' Finds the products of the shop whose code, bar code or name contains the searched word, with
+        ''' Finds the products of the shop sold in the sale mode whose code, bar code or name contains the searched word, with
         ''' their main price in the sale mode. With isUsePromotionCode the products of the promotion whose
         ''' code is promotionCode are found too; displayProductQuantity adds the stock left to the name.
         ''' </summary>
@@ -580,18 +583,25 @@ Namespace POSDBSQLFront
             Dim c As String = args.Add(transComID)
             Dim hasComment As String = "If(Exists(Select 1 From OrderCommentLinkFront oc Where oc.TransactionID = od.TransactionID AND oc.ComputerID = od.ComputerID " & _
                                        " AND oc.CommentForOrderID = od.OrderDetailID), od.OrderDetailID, 0)"
+            ' TotalAmount is what is left: the ordered lines with the returned lines (SubRoomID 1) of the same line taken off.
             Dim result As DataTable = SqlRun.Query(objCnn, Nothing, "Select od.ProductID, Max(" & pName & ") as ProductName, od.ProductSetType, Sum(od.Amount) as TotalAmount, " & _
-                                                   hasComment & " as OrderIDHasComment From " & od & " od LEFT OUTER JOIN Products p ON od.ProductID = p.ProductID " & _
-                                                   "Where od.TransactionID = " & t & " AND od.ComputerID = " & c & " AND od.Amount > 0 AND od.ProductSetType IN (0, 1) " & _
-                                                   " AND od.OrderStatusID NOT IN (3, 4, 5) AND od.Deleted = 0 AND od.SubRoomID = 0 " & _
-                                                   "Group By od.ProductID, od.OtherFoodName, od.ProductSetType, OrderIDHasComment Order By Min(od.OrderDetailID)", args)
-            oldReturnOrderDetail = SqlRun.Query(objCnn, Nothing, "Select od.OrderDetailID, od.ProductID, " & pName & " as ProductName, od.Amount as ReturnAmount, " & _
-                                                "(Select IfNull(Sum(o2.Amount), 0) From " & od & " o2 Where o2.TransactionID = od.TransactionID AND o2.ComputerID = od.ComputerID " & _
-                                                "   AND o2.ProductID = od.ProductID AND o2.Amount > 0 AND o2.OrderStatusID NOT IN (3, 4, 5)) as CurrentAmount, " & _
+                                                   "If(od.SubRoomID = 1, IfNull(rl.ReturnFromOrderDetailID, 0), " & hasComment & ") as OrderIDHasComment From " & od & " od LEFT OUTER JOIN Products p ON od.ProductID = p.ProductID " & _
+                                                   "LEFT OUTER JOIN OrderReturnProductLinkTemp rl ON rl.TransactionID = od.TransactionID AND rl.ComputerID = od.ComputerID AND rl.OrderDetailID = od.OrderDetailID " & _
+                                                   "Where od.TransactionID = " & t & " AND od.ComputerID = " & c & " AND od.ProductSetType IN (0, 1) " & _
+                                                   " AND od.OrderStatusID NOT IN (3, 4, 5) AND od.Deleted = 0 AND ((od.Amount > 0 AND od.SubRoomID = 0) OR (od.Amount < 0 AND od.SubRoomID = 1)) " & _
+                                                   "Group By od.ProductID, od.OtherFoodName, od.ProductSetType, OrderIDHasComment Having Max(od.Amount) > 0 Order By Min(od.OrderDetailID)", args)
+            oldReturnOrderDetail = SqlRun.Query(objCnn, Nothing, "Select od.OrderDetailID, od.ProductID, " & pName & " as ProductName, od.Amount as ReturnAmount, 0.0 as CurrentAmount, " & _
                                                 "IfNull(rl.ReturnFromOrderDetailID, 0) as ReturnFromOrderDetailID From " & od & " od LEFT OUTER JOIN Products p ON od.ProductID = p.ProductID " & _
                                                 "LEFT OUTER JOIN OrderReturnProductLinkTemp rl ON rl.TransactionID = od.TransactionID AND rl.ComputerID = od.ComputerID AND rl.OrderDetailID = od.OrderDetailID " & _
                                                 "Where od.TransactionID = " & t & " AND od.ComputerID = " & c & " AND od.SubRoomID = 1 AND od.Amount < 0 AND od.OrderStatusID NOT IN (3, 4) " & _
                                                 "Order By od.OrderDetailID", args)
+            For Each oldRow As DataRow In oldReturnOrderDetail.Rows
+                For Each row As DataRow In result.Rows
+                    If row("ProductID") = oldRow("ProductID") AndAlso row("OrderIDHasComment") = oldRow("ReturnFromOrderDetailID") AndAlso row("ProductName") = oldRow("ProductName") Then
+                        oldRow("CurrentAmount") = row("TotalAmount")
+                    End If
+                Next
+            Next
             Return result
         End Function
 

@@ -25,10 +25,10 @@ Namespace POSPrintJobOrder
     Public Class clsPrintJobOrder
         ''' <summary>
         ''' Starting OrderStatusID of a new order line: Printed (2) waits to be submitted and printed
-        ''' in the kitchen, NewStatus (0) needs no kitchen.
+        ''' in the kitchen, NewStatus (1, as any new line) needs no kitchen.
         ''' </summary>
         Public Enum OrderDetailStatus As Integer
-            NewStatus = 0
+            NewStatus = 1
             Printed = 2
         End Enum
     End Class
@@ -70,9 +70,10 @@ Namespace POSPrintJobOrder
 #Region "Submit and print"
 
         ''' <summary>
-        ''' Submits the new (2) and edited (7) lines of the transaction: they become 1 and 5. Unless
-        ''' isSaveOrderOnly, the submitted lines waiting for a printer (PrintStatus 1) are printed,
-        ''' one job per printer, and get PrintStatus 2.
+        ''' Submits the new (2) and edited (7) lines of the transaction: they become 1 and 5, and the
+        ''' new lines get the submit time, which makes them one order round. Unless isSaveOrderOnly,
+        ''' the submitted lines waiting for a printer (PrintStatus 1) are printed, one job per
+        ''' printer, and get PrintStatus 2 and the printers they were printed on.
         ''' </summary>
         Public Function SubmitAndPrintProduct(ByVal transID As Integer, ByVal transComID As Integer, ByVal saleMode As Integer, ByVal tableID As Integer, _
                                               ByVal staffID As Integer, ByVal staffCode As String, ByVal staffFirstName As String, ByVal staffLastName As String, _
@@ -81,7 +82,8 @@ Namespace POSPrintJobOrder
             Try
                 Dim dtOrder As DataTable = ListOrders(transID, transComID, Nothing, " AND od.OrderStatusID IN (2, 7) ")
 
-                ExecuteSQL("Update OrderDetailFront Set OrderStatusID = CASE OrderStatusID WHEN 2 THEN 1 ELSE 5 END " & _
+                ExecuteSQL("Update OrderDetailFront Set SubmitOrderDateTime = IF(OrderStatusID = 2, NOW(), SubmitOrderDateTime), " & _
+                           "OrderStatusID = CASE OrderStatusID WHEN 2 THEN 1 ELSE 5 END " & _
                            "Where TransactionID = @transID AND ComputerID = @comID AND OrderStatusID IN (2, 7)", _
                            "@transID", transID, "@comID", transComID)
 
@@ -95,7 +97,8 @@ Namespace POSPrintJobOrder
                     Dim printedOrderIDs As List(Of Integer) = PrintOrdersByPrinter(header, printRows, True, True)
                     If printedOrderIDs.Count > 0 Then
                         Using cmd As MySqlCommand = NewCommand("", "@transID", transID, "@comID", transComID)
-                            cmd.CommandText = "Update OrderDetailFront Set PrintStatus = 2 Where TransactionID = @transID AND ComputerID = @comID " & _
+                            cmd.CommandText = "Update OrderDetailFront Set PrintStatus = 2, PrinterID = IF(PrinterID IN ('', '0'), IFNULL((Select p.PrinterID " & _
+                                              "From Products p Where p.ProductID = OrderDetailFront.ProductID), ''), PrinterID) Where TransactionID = @transID AND ComputerID = @comID " & _
                                               "AND OrderDetailID IN (" & AddListParameters(cmd, "@order", printedOrderIDs) & ")"
                             cmd.ExecuteNonQuery()
                         End Using
@@ -480,11 +483,13 @@ Namespace POSPrintJobOrder
 
         ''' <summary>
         ''' Order lines of a transaction with their product names, limited to orderIDs unless Nothing;
-        ''' condition is fixed SQL text added to the Where.
+        ''' condition is fixed SQL text added to the Where. A catalogue line is stored with printer 0,
+        ''' so it prints on its product's printers.
         ''' </summary>
         Private Function ListOrders(ByVal transID As Integer, ByVal transComID As Integer, ByVal orderIDs As List(Of Integer), ByVal condition As String) As DataTable
             Using cmd As MySqlCommand = NewCommand("", "@transID", transID, "@comID", transComID)
-                Dim sql As String = "Select od.OrderDetailID, od.ProductID, od.Amount, od.Price, od.Comment, od.PrinterID, od.OrderStatusID, od.PrintStatus, " & _
+                Dim sql As String = "Select od.OrderDetailID, od.ProductID, od.Amount, od.Price, od.Comment, " & _
+                                    "IF(od.PrinterID IN ('', '0'), IFNULL(p.PrinterID, ''), od.PrinterID) As PrinterID, od.OrderStatusID, od.PrintStatus, " & _
                                     "od.OrderComputerID, IF(od.ProductID = 0, od.OtherFoodName, p.ProductName) As ProductName " & _
                                     "From OrderDetailFront od LEFT OUTER JOIN Products p ON p.ProductID = od.ProductID " & _
                                     "Where od.TransactionID = @transID AND od.ComputerID = @comID " & condition

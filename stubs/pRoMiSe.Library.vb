@@ -1,7 +1,8 @@
 ' Stand-in for the maker's pRoMiSe.Library, which is not to be had here: the parts that the project
 ' uses, a small working replacement. UtilCB holds the role modes of a computer (the PrintToKitchen
-' value of its computer property: 1 prints orders to kitchen printers, KDS sends them to the kitchen
-' display, Both does both); FormColor holds nothing that the project uses beyond its name.
+' value of its computer property: KDS (1) is the computer that sends orders to the kitchen, whose new
+' lines wait at status 2 to be submitted, as the project reads PrintToKitchen = 1 elsewhere; Both is
+' not told apart by any caller); FormColor holds nothing that the project uses beyond its name.
 
 Namespace pRoMiSe.Library
 
@@ -9,7 +10,7 @@ Namespace pRoMiSe.Library
     Public Class UtilCB
         ''' <summary>How a computer passes orders to the kitchen (the PrintToKitchen property).</summary>
         Public Enum ComputerRoleMode
-            KDS = 2
+            KDS = 1
             Both = 3
         End Enum
     End Class

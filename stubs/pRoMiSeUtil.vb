@@ -156,15 +156,17 @@ Namespace pRoMiSeUtil
         Public Class SIMConst
             ''' <summary>Order status values.</summary>
             Public Enum OrderStatusEnum
-                eNew = 1
-                ePrinted = 2
+                ''' <summary>Not submitted yet (on the bill only).</summary>
+                eNew = 2
+                ePrinted = 1
                 eChangeQty = 6
             End Enum
 
             ''' <summary>Product set types.</summary>
             Public Enum ProductSetTypeEnum
                 eNone = 0
-                eBuffet = 3
+                ''' <summary>A free order linked to the buffet order of its transaction.</summary>
+                eBuffet = -6
             End Enum
 
             ''' <summary>Transaction status values.</summary>

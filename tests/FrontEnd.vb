@@ -10,6 +10,7 @@ Public Class FrontEnd
     Public ReadOnly Trans As Data_TransactionDetail
 
     Public Sub New(ByVal db As TestDatabase, Optional ByVal saleMode As Integer = 1)
+        Dialogs.CancelPending()
         Session = New FrontEndSession(db.ConnectionString, 1, 1, 1)
         OrderModule = New POSManageOrderModule(Session.DBUtil, Session.Conn)
         Trans = Session.OpenTransaction(saleMode)
@@ -27,22 +28,62 @@ Public Class FrontEnd
     End Function
 End Class
 
-''' <summary>Answers a modal dialog by acting on it (clicking its buttons) once it is shown.</summary>
+''' <summary>
+''' Answers a modal dialog by acting on it (clicking its buttons) once it is shown. A dialog that no
+''' answer takes within 20 seconds is closed and named on the console, so that a run never hangs.
+''' </summary>
 Public NotInheritable Class Dialogs
+    Private Shared ReadOnly pending As New List(Of Timer)
+    Private Shared guard As Timer
+    Private Shared ReadOnly firstSeen As New Dictionary(Of Form, Date)
+
     ''' <summary>Runs answer on the next shown form of type T; call it before the job opens the dialog.</summary>
     Public Shared Sub Answer(Of T As Form)(ByVal answer As Action(Of T))
+        StartGuard()
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick,
             Sub()
                 For Each f As Form In Application.OpenForms
                     If TypeOf f Is T AndAlso f.Visible Then
-                        timer.Stop()
-                        timer.Dispose()
+                        Stop_(timer)
                         answer(DirectCast(f, T))
                         Return
                     End If
                 Next
             End Sub
+        pending.Add(timer)
         timer.Start()
+    End Sub
+
+    ''' <summary>Drops the answers that no dialog took, so they can't answer a later test's dialog.</summary>
+    Public Shared Sub CancelPending()
+        For Each timer As Timer In pending.ToArray()
+            Stop_(timer)
+        Next
+        StartGuard()
+    End Sub
+
+    Private Shared Sub Stop_(ByVal timer As Timer)
+        timer.Stop()
+        timer.Dispose()
+        pending.Remove(timer)
+    End Sub
+
+    Private Shared Sub StartGuard()
+        If guard IsNot Nothing Then Return
+        guard = New Timer With {.Interval = 1000}
+        AddHandler guard.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                    If Not f.Visible Then Continue For
+                    If Not firstSeen.ContainsKey(f) Then firstSeen(f) = Date.Now
+                    If (Date.Now - firstSeen(f)).TotalSeconds > 20 Then
+                        Console.WriteLine("Unanswered dialog closed: " & f.GetType().Name & " """ & f.Text & """")
+                        firstSeen.Remove(f)
+                        f.Close()
+                    End If
+                Next
+            End Sub
+        guard.Start()
     End Sub
 End Class

@@ -26,7 +26,7 @@ Module Program
         For Each order As Data_OrderDetail In transDetail.OrderList
             Console.WriteLine(String.Format("  {0,-10} {1,-30} {2,6:0.##} x {3,10:0.00} = {4,10:0.00}", order.szProductCode, order.szProductName, order.fAmount, order.fPricePerUnit, order.fTotalPrice))
         Next
-        Console.WriteLine(String.Format("Total {0:0.00}  VAT {1:0.00}", transDetail.TransactionSummary.fGrandTotalPrice, transDetail.TransactionSummary.fTransactionVAT))
+        Console.WriteLine(String.Format("Total {0:0.00}  VAT {1:0.00}", transDetail.TransactionSummary.fGrandTotalPrice, transDetail.TransactionSummary.TransactionProductVAT.fPriceIncludeVAT + transDetail.TransactionSummary.TransactionProductVAT.fPriceExcludeVAT))
         session.Conn.Close()
         Return exitCode
     End Function

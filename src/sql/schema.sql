@@ -258,7 +258,8 @@ CREATE TABLE OrderProductLinkDetail (
   OrderLinkID INT NULL DEFAULT 0,
   ProductID INT NULL DEFAULT 0,
   PGroupID INT NULL DEFAULT 0,
-  SetGroupNo INT NULL DEFAULT 0
+  SetGroupNo INT NULL DEFAULT 0,
+  AmountInFlexiblePerUnit DECIMAL(18,4) NULL DEFAULT 0
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
 CREATE TABLE OrderSpaProductSetLinkDetail (
@@ -740,7 +741,7 @@ CREATE TABLE PrintJobOrderDetail (
 CREATE TABLE OrderProcessDetailFront (
   ProcessID INT NOT NULL,
   ProductLevelID INT NOT NULL,
-  OrderDate INT NULL DEFAULT 0,
+  OrderDate DATE NULL,
   TransactionID INT NULL DEFAULT 0,
   ComputerID INT NULL DEFAULT 0,
   OrderDetailID INT NULL DEFAULT 0,
@@ -757,7 +758,7 @@ CREATE TABLE OrderProcessDetailFront (
 CREATE TABLE OrderProcessDetail (
   ProcessID INT NOT NULL,
   ProductLevelID INT NOT NULL,
-  OrderDate INT NULL DEFAULT 0,
+  OrderDate DATE NULL,
   TransactionID INT NULL DEFAULT 0,
   ComputerID INT NULL DEFAULT 0,
   OrderDetailID INT NULL DEFAULT 0,
@@ -956,7 +957,7 @@ CREATE TABLE SCDDiscount_Detail (
   ComputerID INT NULL DEFAULT 0,
   SCDID INT NULL DEFAULT 0,
   PriceGroupID INT NULL DEFAULT 0,
-  CitizenID INT NULL DEFAULT 0,
+  CitizenID VARCHAR(50) NULL DEFAULT '',
   FirstName VARCHAR(255) NULL DEFAULT '',
   LastName VARCHAR(255) NULL DEFAULT '',
   ZipCode VARCHAR(255) NULL DEFAULT ''
@@ -1181,7 +1182,7 @@ CREATE TABLE Products (
   VATType INT NULL DEFAULT 0,
   HasServiceCharge INT NULL DEFAULT 0,
   DiscountAllow INT NULL DEFAULT 0,
-  LimitDiscountPercent DECIMAL(18,4) NULL DEFAULT 0,
+  LimitDiscountPercent DECIMAL(18,4) NULL DEFAULT 100,
   LimitDiscountAmount DECIMAL(18,4) NULL DEFAULT 0,
   PrinterID VARCHAR(255) NULL DEFAULT '',
   DurationTime INT NULL DEFAULT 0,
@@ -1310,6 +1311,7 @@ CREATE TABLE ProductPrepaidSetting (
 CREATE TABLE ProductEVoucherSetting (
   ProductID INT NOT NULL,
   VoucherTypeID INT NOT NULL,
+  VoucherHeader VARCHAR(255) NULL DEFAULT '',
   PRIMARY KEY (ProductID, VoucherTypeID)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 

@@ -52,11 +52,13 @@ INSERT INTO ShopSaleMode(ShopID, SaleMode, HasServiceCharge, InsertKDSWhenAddOrd
 -- Languages: product names of language n are in Products.ProductNamen (0 is Products.ProductName).
 INSERT INTO Language(LangID, LangName, IsDefault) VALUES (0, 'Thai', 1), (1, 'English', 0);
 
--- Product types and the rounding of their line totals (RoundType 1: normal).
-INSERT INTO ProductType(ProductTypeID, ProductTypeName, ProductTotalPriceRoundingType) VALUES (0, 'Other', 1), (1, 'Food', 1), (2, 'Beverage', 1);
+-- Product types and the rounding of their line totals to whole baht (RoundType 0: not rounded, totals keep 2 digits).
+INSERT INTO ProductType(ProductTypeID, ProductTypeName, ProductTotalPriceRoundingType) VALUES (0, 'Other', 0), (1, 'Food', 0), (2, 'Beverage', 0);
 
 -- One staff (code 001, password 1234) whose role holds the permissions that the order module asks for.
 INSERT INTO StaffRole(StaffRoleID, StaffRoleName) VALUES (1, 'Manager');
 INSERT INTO StaffPermission(StaffRoleID, PermissionName) VALUES
     (1, 'Void_Order_Item'), (1, 'SkipCalculateMemberDiscount'), (1, 'SkipCalculateServiceCharge'), (1, 'SkipCalculateExcludeVAT'), (1, 'ManualKeyMember');
+INSERT INTO StaffPermission(StaffRoleID, PermissionName) VALUES (1, 'RedirectToOtherPrinter');
+INSERT INTO StaffPermission(StaffRoleID, PermissionName) VALUES (1, 'POS_AllowOtherDiscount'), (1, 'Member_Info');
 INSERT INTO Staffs(StaffID, StaffCode, StaffPassword, StaffFirstName, StaffLastName, StaffRoleID, Activated, Deleted) VALUES (1, '001', '1234', 'Admin', 'Staff', 1, 1, 0);
