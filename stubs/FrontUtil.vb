@@ -435,11 +435,14 @@ Namespace FrontUtil
 
     ''' <summary>Enums of the front screens.</summary>
     Public Class clsFrontEnum
-        ''' <summary>Kitchen state of an order line.</summary>
+        ''' <summary>
+        ''' Kitchen state of an order line. The kitchen states lie past the order statuses that the
+        ''' order SQL writes (1 submitted, 2 new, 3 void, 5-8 bonus and changed lines).
+        ''' </summary>
         Public Enum OrderDetailStatus
-            ConfirmReadyToKitchen = 1
-            SentWorkingByKitchen = 2
-            KitchenServing = 3
+            ConfirmReadyToKitchen = 9
+            SentWorkingByKitchen = 10
+            KitchenServing = 11
             OrderCancelMaster = 4
             OrderCancelChild = 5
         End Enum

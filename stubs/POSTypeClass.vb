@@ -41,6 +41,8 @@ Namespace POSTypeClass
         Other = 4
         Others = 4
         OtherDiscount = 4
+        ''' <summary>Percent and amount buttons of the fast discount: the other discount.</summary>
+        PDisc = 4
         OtherPercent = 4
         DiscountType_OtherPrice = 4
         CompressAllDiscount = 4
@@ -61,7 +63,6 @@ Namespace POSTypeClass
         ManageOrder = 8
         LastItem = 9
         ADisc = 10
-        PDisc = 11
         DataCapture = 12
         Transfer = 13
         BonusProduct = 14

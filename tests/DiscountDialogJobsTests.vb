@@ -1,13 +1,39 @@
 Imports POSTypeClass
 Imports POSAuthorizeAndMessageModule
+Imports System.Reflection
+Imports System.Drawing
 
-''' <summary>J25-J27: the discount dialogs, answered by clicking their buttons.</summary>
+''' <summary>
+''' J25-J27: the discount dialogs, answered by clicking their buttons. Each test inserts its own members, staff,
+''' promotions, coupons, vouchers, buttons and packages (ids 4000-4999); they are removed again after each test.
+''' </summary>
 <Collection("Database")>
 Public Class DiscountDialogJobsTests
+    Implements IDisposable
+
     Private ReadOnly db As TestDatabase
 
     Public Sub New(ByVal database As TestDatabase)
         db = database
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each sql As String In {
+            "DELETE FROM Members WHERE MemberID BETWEEN 4000 AND 4999", "DELETE FROM MemberGroup WHERE MemberGroupID BETWEEN 4000 AND 4999",
+            "DELETE FROM Staffs WHERE StaffID BETWEEN 4000 AND 4999", "DELETE FROM StaffRole WHERE StaffRoleID BETWEEN 4000 AND 4999",
+            "DELETE FROM PromotionPriceGroup WHERE PriceGroupID BETWEEN 4000 AND 4999", "DELETE FROM PromotionLink WHERE PriceGroupID BETWEEN 4000 AND 4999",
+            "DELETE FROM PromotionShopLink WHERE PriceGroupID BETWEEN 4000 AND 4999", "DELETE FROM PromotionDiscount WHERE PriceGroupID BETWEEN 4000 AND 4999",
+            "DELETE FROM VoucherDetail WHERE VoucherTypeID BETWEEN 4000 AND 4999", "DELETE FROM VoucherRange WHERE VoucherTypeID BETWEEN 4000 AND 4999",
+            "DELETE FROM Vouchers WHERE VoucherTypeID BETWEEN 4000 AND 4999", "DELETE FROM DiscountButton WHERE ID BETWEEN 4000 AND 4999",
+            "DELETE FROM MemberPromotionPackageSetting WHERE PromotionPackageID BETWEEN 4000 AND 4999",
+            "DELETE FROM MemberPromotionPackageMemberGroupSetting WHERE PromotionPackageID BETWEEN 4000 AND 4999",
+            "DELETE FROM MemberPromotionPackageComponentSetting WHERE PromotionPackageID BETWEEN 4000 AND 4999",
+            "DELETE FROM MemberPromotionPackageComponent WHERE PackageID IN (SELECT PackageID FROM MemberPromotionPackage WHERE MemberID BETWEEN 4000 AND 4999)",
+            "DELETE FROM MemberPromotionPackageDetail WHERE PackageID IN (SELECT PackageID FROM MemberPromotionPackage WHERE MemberID BETWEEN 4000 AND 4999)",
+            "DELETE FROM MemberPromotionPackage WHERE MemberID BETWEEN 4000 AND 4999"}
+            db.DBUtil.sqlExecute(sql, db.Conn)
+        Next
+        FrontUtil.clsUtilData.POSMemberPromotionPackageFeature = 0
     End Sub
 
     ''' <summary>Clicks a button and answers the message that the click shows, giving back its text.</summary>
@@ -21,8 +47,23 @@ Public Class DiscountDialogJobsTests
         Return message
     End Function
 
+    ''' <summary>Clicks a cell of a table as the mouse does (press and release inside it).</summary>
+    Private Shared Sub ClickCell(ByVal table As XPTable.Models.Table, ByVal row As Integer, ByVal column As Integer)
+        Dim x As Integer = 0
+        For c As Integer = 0 To column - 1
+            If table.ColumnModel.Columns(c).Visible Then x += table.ColumnModel.Columns(c).Width
+        Next
+        x += table.ColumnModel.Columns(column).Width \ 2
+        Dim rowHeight As Integer = If(table.TableModel.RowHeight < 1, 15, table.TableModel.RowHeight)
+        Dim y As Integer = If(table.HeaderStyle = ColumnHeaderStyle.None, 0, table.ColumnModel.HeaderHeight) + row * rowHeight + rowHeight \ 2
+        Dim args As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
+        For Each name As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(table, New Object() {args})
+        Next
+    End Sub
+
     Private Shared Function OtherDiscountRows(ByVal fe As FrontEnd) As DataTable
-        Return fe.Rows("SELECT OrderDetailID, DiscountPrice FROM OrderDiscountDetailFront WHERE TypeID = 6 AND TransactionID = " & fe.Trans.TransactionID & " ORDER BY OrderDetailID")
+        Return fe.Rows("SELECT OrderDetailID, DiscountPrice FROM OrderPromotionDiscountDetailFront WHERE TypeID = 6 AND TransactionID = " & fe.Trans.TransactionID & " ORDER BY OrderDetailID")
     End Function
 
     <Fact>
@@ -74,7 +115,7 @@ Public Class DiscountDialogJobsTests
         Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Other, 1, trans, resultText), resultText)
         Assert.Equal(20D, trans.TransactionDiscountDetail.OtherAmountDiscount)
         Assert.Equal(65.5D, trans.TransactionSummary.fGrandTotalPrice)
-        Assert.Equal(20D, OtherDiscountRows(fe).AsEnumerable().Sum(Function(r) CDec(r("DiscountPrice"))))
+        Assert.Equal(20D, OtherDiscountRows(fe).Rows.Cast(Of DataRow)().Sum(Function(r) CDec(r("DiscountPrice"))))
 
         Dim shownAmount As String = ""
         Dim shownTotal As String = ""
@@ -92,5 +133,349 @@ Public Class DiscountDialogJobsTests
         Assert.Equal(85.5D, trans.TransactionSummary.fGrandTotalPrice)
         Assert.Equal(0, OtherDiscountRows(fe).Rows.Count)
         Assert.Equal(0D, CDec(fe.Rows("SELECT OtherAmountDiscount FROM OrderTransactionFront WHERE TransactionID = " & trans.TransactionID).Rows(0)(0)))
+    End Sub
+    <Fact>
+    Public Sub OtherDiscountOfOneProductIsAppliedAfterAnAmountBelowItsMinimum()
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        Dim resultText As String = ""
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Dim message As String = ""
+        Dim shown As New List(Of String)
+        Dialogs.Answer(Of frmOtherDiscount)(
+            Sub(f)
+                f.cmdEachProductOtherDiscount.PerformClick()
+                Dialogs.Answer(Of frmEachProductOtherDiscount)(
+                    Sub(e)
+                        shown.Add(e.txtTotalPrice.Text)
+                        e.cmdOtherAmountDiscount.PerformClick()
+                        e.txtOtherAmountDiscount.Text = "60"
+                        message = ClickAndReadMessage(e.cmdCalculateOtherDiscount)
+                        e.cmdOtherPercentDiscount.PerformClick()
+                        e.txtOtherPercentDiscount.Text = "20"
+                        e.cmdCalculateOtherDiscount.PerformClick()
+                        shown.Add(e.txtSalePrice.Text)
+                        e.cmdCancel.PerformClick()
+                    End Sub)
+                ClickCell(f.xptDisplayOrderDetail, 0, 6)
+                shown.Add(f.lblSalePrice.Text)
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Other, 1, trans, resultText), resultText)
+        Assert.Equal({"50.00", "40.00", "75.50"}, shown.ToArray())
+        Assert.Contains("0.00", message)
+        Assert.True(trans.TransactionDiscountDetail.HasEachProductDiscount)
+        Assert.Equal(75.5D, trans.TransactionSummary.fGrandTotalPrice)
+        Dim rows As DataTable = fe.Rows("SELECT OrderDetailID, EachProductDiscountPercent, EachProductOtherDiscount FROM OrderDetailPriceOtherDiscountTemp WHERE TransactionID = " & trans.TransactionID)
+        Assert.Equal(1, rows.Rows.Count)
+        Assert.Equal(20D, CDec(rows.Rows(0)("EachProductDiscountPercent")))
+    End Sub
+
+    ''' <summary>
+    ''' Member group 4001 (member M4001, and M4002 whose card has expired) and staff role 4001 (staff S4001),
+    ''' each with a 10 % promotion on coffee only.
+    ''' </summary>
+    Private Sub AddMemberAndStaffPromotions()
+        For Each sql As String In {
+            "INSERT IGNORE INTO MemberGroup(MemberGroupID, MemberGroupName) VALUES (4001, 'Gold')",
+            "INSERT IGNORE INTO Members(MemberID, MemberCode, MemberFirstName, MemberLastName, MemberGroupID, MemberExpiration, Activated, Deleted) VALUES " &
+                "(4001, 'M4001', 'Ann', 'Lee', 4001, NULL, 1, 0), (4002, 'M4002', 'Bob', 'Old', 4001, '2001-01-01', 1, 0)",
+            "INSERT IGNORE INTO StaffRole(StaffRoleID, StaffRoleName) VALUES (4001, 'Waiter')",
+            "INSERT IGNORE INTO Staffs(StaffID, StaffCode, StaffPassword, StaffFirstName, StaffLastName, StaffRoleID, Activated, Deleted) VALUES (4001, 'S4001', '', 'Sam', 'Cook', 4001, 1, 0)",
+            "INSERT IGNORE INTO PromotionPriceGroup(PriceGroupID, TypeID, PromotionPriceName, AmountType, PercentDiscount, AllowOtherPromo, PriceFromDate, Activated, Deleted) VALUES " &
+                "(4001, 1, 'Member 10%', 0, 10, 1, '2000-01-01', 1, 0), (4002, 3, 'Staff 10%', 0, 10, 1, '2000-01-01', 1, 0)",
+            "INSERT IGNORE INTO PromotionLink(PriceGroupID, LinkID) VALUES (4001, 4001), (4002, 4001)",
+            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) SELECT g.id, 1, 0 FROM (SELECT 4001 AS id UNION SELECT 4002) g " &
+                "WHERE NOT EXISTS (SELECT 1 FROM PromotionDiscount WHERE PriceGroupID = g.id)"}
+            db.DBUtil.sqlExecute(sql, db.Conn)
+        Next
+    End Sub
+
+    Private Shared Function DiscountRows(ByVal fe As FrontEnd, ByVal typeID As Integer) As DataTable
+        Return fe.Rows("SELECT OrderDetailID, PriceGroupID, DiscountPrice FROM OrderPromotionDiscountDetailFront WHERE TypeID = " & typeID & " AND TransactionID = " & fe.Trans.TransactionID & " ORDER BY OrderDetailID")
+    End Function
+
+    <Fact>
+    Public Sub MemberDiscountIsAppliedAfterAnExpiredCardAndCleared()
+        AddMemberAndStaffPromotions()
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        Dim resultText As String = ""
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Dim message As String = ""
+        Dim shown As New List(Of String)
+        Dialogs.Answer(Of frmMemberStaffDiscount)(
+            Sub(f)
+                f.txtMemberStaffCode.Text = "M4002"
+                message = ClickAndReadMessage(f.cmdSubmitDiscount)
+                f.txtMemberStaffCode.Text = "M4001"
+                f.cmdSubmitDiscount.PerformClick()
+                shown.Add(f.txtMemberStaffName.Text & "/" & f.txtMemberStaffGroup.Text & "/" & f.lblSalePrice.Text)
+                shown.Add(f.lvwDisplayOrderDetail.Items(0).SubItems(5).Text)
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Member, 1, trans, resultText), resultText)
+        Assert.Contains("หมดอายุ", message)
+        Assert.Equal({"Ann  Lee/Gold/80.50", "5.00"}, shown.ToArray())
+        Assert.Equal(4001, trans.TransactionDiscountDetail.MemberDiscountID)
+        Assert.Equal(80.5D, trans.TransactionSummary.fGrandTotalPrice)
+        Dim rows As DataTable = DiscountRows(fe, 1)
+        Assert.Equal(1, rows.Rows.Count)
+        Assert.Equal(4001, CInt(rows.Rows(0)("PriceGroupID")))
+        Assert.Equal(5D, CDec(rows.Rows(0)("DiscountPrice")))
+        Assert.Equal(4001, CInt(fe.Rows("SELECT MemberDiscountID FROM OrderTransactionFront WHERE TransactionID = " & trans.TransactionID).Rows(0)(0)))
+
+        Dialogs.Answer(Of frmMemberStaffDiscount)(
+            Sub(f)
+                shown.Add(f.txtMemberStaffCode.Text)
+                f.cmdClearDiscount.PerformClick()
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Member, 1, trans, resultText), resultText)
+        Assert.Equal("M4001", shown(2))
+        Assert.Equal(0, trans.TransactionDiscountDetail.MemberDiscountID)
+        Assert.Equal(85.5D, trans.TransactionSummary.fGrandTotalPrice)
+        Assert.Equal(0, DiscountRows(fe, 1).Rows.Count)
+        Assert.Equal(0, CInt(fe.Rows("SELECT MemberDiscountID FROM OrderTransactionFront WHERE TransactionID = " & trans.TransactionID).Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub StaffDiscountIsAppliedAfterAnUnknownCode()
+        AddMemberAndStaffPromotions()
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        Dim resultText As String = ""
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Dim message As String = ""
+        Dim shown As String = ""
+        Dialogs.Answer(Of frmMemberStaffDiscount)(
+            Sub(f)
+                f.txtMemberStaffCode.Text = "NOBODY"
+                message = ClickAndReadMessage(f.cmdSubmitDiscount)
+                f.txtMemberStaffCode.Text = "S4001"
+                f.cmdSubmitDiscount.PerformClick()
+                shown = f.txtMemberStaffName.Text & "/" & f.txtMemberStaffGroup.Text & "/" & f.lblSalePrice.Text
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Staff, 1, trans, resultText), resultText)
+        Assert.Contains("ไม่พบพนักงาน", message)
+        Assert.Equal("Sam  Cook/Waiter/80.50", shown)
+        Assert.Equal(4001, trans.TransactionDiscountDetail.StaffDiscountID)
+        Assert.Equal(80.5D, trans.TransactionSummary.fGrandTotalPrice)
+        Assert.Equal(5D, CDec(Assert.Single(DiscountRows(fe, 3).Rows.Cast(Of DataRow)())("DiscountPrice")))
+        Assert.Equal(4001, CInt(fe.Rows("SELECT StaffDiscountID FROM OrderTransactionFront WHERE TransactionID = " & trans.TransactionID).Rows(0)(0)))
+    End Sub
+
+    ''' <summary>
+    ''' Coupon type 4001 (header CP4, numbers 1-100, number 2 already used) with 20 % off coffee, and
+    ''' voucher type 4002 (header VC4, numbers 1-100) worth 15 baht on both products.
+    ''' </summary>
+    Private Sub AddCouponAndVoucherPromotions()
+        For Each sql As String In {
+            "INSERT IGNORE INTO VoucherDetail(VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader, ReuseCoupon, Activated, Deleted) VALUES " &
+                "(4001, 4, 'Coupon 20%', 'CP4', 0, 1, 0), (4002, 5, 'Voucher 15', 'VC4', 0, 1, 0)",
+            "INSERT INTO VoucherRange(VoucherTypeID, StartNo, EndNo) SELECT t.id, 1, 100 FROM (SELECT 4001 AS id UNION SELECT 4002) t " &
+                "WHERE NOT EXISTS (SELECT 1 FROM VoucherRange WHERE VoucherTypeID = t.id)",
+            "INSERT INTO Vouchers(VoucherID, VoucherTypeID, ComputerID, Used) SELECT 2, 4001, 1, 1 FROM DUAL " &
+                "WHERE NOT EXISTS (SELECT 1 FROM Vouchers WHERE VoucherTypeID = 4001 AND VoucherID = 2)",
+            "INSERT IGNORE INTO PromotionPriceGroup(PriceGroupID, TypeID, PromotionPriceName, AmountType, PercentDiscount, DiscountAmount, AllowOtherPromo, PriceFromDate, Activated, Deleted) VALUES " &
+                "(4003, 4, 'Coupon 20%', 0, 20, 0, 1, '2000-01-01', 1, 0), (4004, 5, 'Voucher 15', 0, 0, 15, 1, '2000-01-01', 1, 0)",
+            "INSERT IGNORE INTO PromotionLink(PriceGroupID, LinkID) VALUES (4003, 4001), (4004, 4002)",
+            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) SELECT g.id, g.product, 0 FROM " &
+                "(SELECT 4003 AS id, 1 AS product UNION SELECT 4004, 1 UNION SELECT 4004, 2) g " &
+                "WHERE NOT EXISTS (SELECT 1 FROM PromotionDiscount WHERE PriceGroupID = g.id AND ProductID = g.product)"}
+            db.DBUtil.sqlExecute(sql, db.Conn)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CouponIsAppliedAfterAUsedNumberAndDeleted()
+        AddCouponAndVoucherPromotions()
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        Dim resultText As String = ""
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Dim message As String = ""
+        Dim shown As New List(Of String)
+        Dialogs.Answer(Of frmCouponVoucherDiscount)(
+            Sub(f)
+                f.txtCouponVoucherHeaderCode.Text = "CP4"
+                f.txtCouponVoucherNumber.Text = "2"
+                message = ClickAndReadMessage(f.cmdInsertCouponVoucher)
+                f.txtCouponVoucherHeaderCode.Text = "CP4"
+                f.txtCouponVoucherNumber.Text = "1"
+                f.cmdInsertCouponVoucher.PerformClick()
+                shown.Add(f.xptEditCouponVoucher.TableModel.Rows.Count & " " & f.xptEditCouponVoucher.TableModel.Rows(0).Cells(1).Text)
+                shown.Add(f.lblSalePrice.Text)
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Coupon, 1, trans, resultText), resultText)
+        Assert.Contains("ไม่สามารถใช้ได้แล้ว", message)
+        Assert.Equal({"1 CP4/1", "75.50"}, shown.ToArray())
+        Assert.Equal(1, trans.TransactionDiscountDetail.CouponDetailList.Count)
+        Assert.Equal(75.5D, trans.TransactionSummary.fGrandTotalPrice)
+        Dim rows As DataTable = DiscountRows(fe, 4)
+        Assert.Equal(1, rows.Rows.Count)
+        Assert.Equal(4003, CInt(rows.Rows(0)("PriceGroupID")))
+        Assert.Equal(10D, CDec(rows.Rows(0)("DiscountPrice")))
+        Assert.Equal(1, CInt(fe.Rows("SELECT SUM(Used) FROM Vouchers WHERE VoucherTypeID = 4001 AND VoucherID = 1").Rows(0)(0)))
+
+        Dialogs.Answer(Of frmCouponVoucherDiscount)(
+            Sub(f)
+                ClickCell(f.xptEditCouponVoucher, 0, 2)
+                shown.Add(f.xptEditCouponVoucher.TableModel.Rows.Count & " " & f.lblSalePrice.Text)
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Coupon, 1, trans, resultText), resultText)
+        Assert.Equal("0 85.50", shown(2))
+        Assert.Empty(trans.TransactionDiscountDetail.CouponDetailList)
+        Assert.Equal(85.5D, trans.TransactionSummary.fGrandTotalPrice)
+        Assert.Equal(0, DiscountRows(fe, 4).Rows.Count)
+        Assert.Equal(0, CInt(fe.Rows("SELECT COALESCE(SUM(Used), 0) FROM Vouchers WHERE VoucherTypeID = 4001 AND VoucherID = 1").Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub VoucherIsAppliedAfterAnUnknownHeader()
+        AddCouponAndVoucherPromotions()
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        Dim resultText As String = ""
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Dim message As String = ""
+        Dim shown As String = ""
+        Dialogs.Answer(Of frmCouponVoucherDiscount)(
+            Sub(f)
+                f.txtCouponVoucherHeaderCode.Text = "XX4"
+                f.txtCouponVoucherNumber.Text = "1"
+                message = ClickAndReadMessage(f.cmdInsertCouponVoucher)
+                f.txtCouponVoucherHeaderCode.Text = "VC4"
+                f.txtCouponVoucherNumber.Text = "1"
+                f.cmdInsertCouponVoucher.PerformClick()
+                shown = f.xptEditCouponVoucher.TableModel.Rows(0).Cells(1).Text & " " & f.lblSalePrice.Text
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Voucher, 1, trans, resultText), resultText)
+        Assert.Contains("ไม่พบ voucher", message)
+        Assert.Equal("VC4/1 70.50", shown)
+        Assert.Equal(1, trans.TransactionDiscountDetail.VoucherDetailList.Count)
+        Assert.Equal(70.5D, trans.TransactionSummary.fGrandTotalPrice)
+        Assert.Equal(15D, DiscountRows(fe, 5).Rows.Cast(Of DataRow)().Sum(Function(r) CDec(r("DiscountPrice"))))
+        Assert.Equal(1, CInt(fe.Rows("SELECT SUM(Used) FROM Vouchers WHERE VoucherTypeID = 4002 AND VoucherID = 1").Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub CouponOfAManualPromotionDiscountsOnlyTheChosenOrder()
+        For Each sql As String In {
+            "INSERT IGNORE INTO VoucherDetail(VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader, ReuseCoupon, Activated, Deleted) VALUES (4003, 4, 'Pick 20%', 'MS4', 1, 1, 0)",
+            "INSERT INTO VoucherRange(VoucherTypeID, StartNo, EndNo) SELECT 4003, 1, 100 FROM DUAL WHERE NOT EXISTS (SELECT 1 FROM VoucherRange WHERE VoucherTypeID = 4003)",
+            "INSERT IGNORE INTO PromotionPriceGroup(PriceGroupID, TypeID, PromotionPriceName, AmountType, PercentDiscount, AllowOtherPromo, IsManualSelectPromotion, PriceFromDate, Activated, Deleted) VALUES " &
+                "(4005, 4, 'Pick 20%', 0, 20, 1, 1, '2000-01-01', 1, 0)",
+            "INSERT IGNORE INTO PromotionLink(PriceGroupID, LinkID) VALUES (4005, 4003)",
+            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) SELECT 4005, p.id, 0 FROM (SELECT 1 AS id UNION SELECT 2) p " &
+                "WHERE NOT EXISTS (SELECT 1 FROM PromotionDiscount WHERE PriceGroupID = 4005)"}
+            db.DBUtil.sqlExecute(sql, db.Conn)
+        Next
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        Dim resultText As String = ""
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Dim shown As New List(Of String)
+        Dialogs.Answer(Of frmCouponVoucherDiscount)(
+            Sub(f)
+                f.txtCouponVoucherHeaderCode.Text = "MS4"
+                f.txtCouponVoucherNumber.Text = "1"
+                Dialogs.Answer(Of frmManualSelectOrderForPromotion)(Sub(m) m.cmdCancel.PerformClick())
+                f.cmdInsertCouponVoucher.PerformClick()
+                shown.Add(f.xptEditCouponVoucher.TableModel.Rows.Count.ToString())
+                f.txtCouponVoucherHeaderCode.Text = "MS4"
+                f.txtCouponVoucherNumber.Text = "1"
+                Dialogs.Answer(Of frmManualSelectOrderForPromotion)(
+                    Sub(m)
+                        For Each r As XPTable.Models.Row In m.xptManualSelectOrder.TableModel.Rows
+                            shown.Add(r.Cells(2).Text)
+                        Next
+                        ClickCell(m.xptManualSelectOrder, 1, 2)
+                        m.xcmdSubmit.PerformClick()
+                    End Sub)
+                f.cmdInsertCouponVoucher.PerformClick()
+                shown.Add(f.xptEditCouponVoucher.TableModel.Rows.Count & " " & f.lblSalePrice.Text)
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Coupon, 1, trans, resultText), resultText)
+        ' 20 % of the tea's 35.50 is rounded to whole baht.
+        Assert.Equal({"0", "Coffee", "Tea", "1 78.50"}, shown.ToArray())
+        Dim rows As DataTable = DiscountRows(fe, 4)
+        Assert.Equal(2, CInt(Assert.Single(rows.Rows.Cast(Of DataRow)())("OrderDetailID")))
+        Assert.Equal(2, CInt(Assert.Single(fe.Rows("SELECT OrderDetailID FROM OrderSelectPromotionTemp WHERE PriceGroupID = 4005 AND TransactionID = " & trans.TransactionID).Rows.Cast(Of DataRow)())(0)))
+    End Sub
+
+    ''' <summary>Fast discount buttons 4001-4003: 10 %, member M4002 (expired card) and member M4001.</summary>
+    Private Sub AddFastDiscountButtons()
+        AddMemberAndStaffPromotions()
+        For Each sql As String In {
+            "INSERT IGNORE INTO PromotionShopLink(PriceGroupID, ShopID) VALUES (4001, 1)",
+            "INSERT IGNORE INTO DiscountButton(ID, Type, Discount, MemberStaffCode, ButtonOrder, ButtonName, Deleted) VALUES " &
+                "(4001, 1, 10, '', 4001, 'Less 10%', 0), (4002, 3, 0, 'M4002', 4002, 'Bob', 0), (4003, 3, 0, 'M4001', 4003, 'Ann', 0)"}
+            db.DBUtil.sqlExecute(sql, db.Conn)
+        Next
+    End Sub
+
+    ''' <summary>The shown fast discount button with this caption.</summary>
+    Private Shared Function FastButton(ByVal f As frmFastDiscount, ByVal caption As String) As MyXPButton.MyXPButton
+        Return f.pnlFastDiscountButton.Controls.OfType(Of MyXPButton.MyXPButton)().First(Function(b) b.Visible AndAlso b.Text = caption)
+    End Function
+
+    <Fact>
+    Public Sub FastDiscountAppliesAPercentAndAMemberAfterAnExpiredCardAndClearsThem()
+        AddFastDiscountButtons()
+            Dim fe As New FrontEnd(db)
+            fe.Add("C001")
+            fe.Add("T002")
+            Dim resultText As String = ""
+            Dim trans As Data_TransactionDetail = fe.Trans
+            Dim message As String = ""
+            Dim shown As New List(Of String)
+            Dialogs.Answer(Of frmFastDiscount)(
+                Sub(f)
+                    shown.Add(f.lblSalePrice.Text)
+                    message = ClickAndReadMessage(FastButton(f, "Bob"))
+                    FastButton(f, "Less 10%").PerformClick()
+                    FastButton(f, "Ann").PerformClick()
+                    shown.Add(f.lblSalePrice.Text)
+                    f.cmdCancel.PerformClick()
+                End Sub)
+            Assert.True(fe.OrderModule.FastDiscountDialog(1, trans, resultText), resultText)
+            Assert.Contains("หมดอายุ", message)
+            ' Member 10 % on coffee (5), then the other 10 % on what is left: 4.50 and 3.55, each rounded to whole baht (5 and 4).
+            Assert.Equal({"85.50", "71.50"}, shown.ToArray())
+            Assert.Equal(4001, trans.TransactionDiscountDetail.MemberDiscountID)
+            Assert.Equal(10D, trans.TransactionDiscountDetail.OtherPercentDiscount)
+            Assert.Equal(71.5D, trans.TransactionSummary.fGrandTotalPrice)
+            Assert.Equal(5D, CDec(Assert.Single(DiscountRows(fe, 1).Rows.Cast(Of DataRow)())("DiscountPrice")))
+            Assert.Equal(2, DiscountRows(fe, 6).Rows.Count)
+            Dim header As DataRow = fe.Rows("SELECT MemberDiscountID, OtherPercentDiscount FROM OrderTransactionFront WHERE TransactionID = " & trans.TransactionID).Rows(0)
+            Assert.Equal(4001, CInt(header("MemberDiscountID")))
+            Assert.Equal(10D, CDec(header("OtherPercentDiscount")))
+
+            Dialogs.Answer(Of frmFastDiscount)(
+                Sub(f)
+                    shown.Add(FastButton(f, "Ann").ButtonColorB.ToArgb().ToString() & " " & FastButton(f, "Bob").ButtonColorB.ToArgb().ToString())
+                    f.cmdClearAllDiscount.PerformClick()
+                    shown.Add(f.lblSalePrice.Text)
+                    f.cmdCancel.PerformClick()
+                End Sub)
+            Assert.True(fe.OrderModule.FastDiscountDialog(1, trans, resultText), resultText)
+            ' The applied member's button is shown selected (green), the other one normal (yellow).
+            Assert.Equal(Color.FromArgb(143, 218, 141).ToArgb() & " " & Color.FromArgb(255, 255, 192).ToArgb(), shown(2))
+            Assert.Equal("85.50", shown(3))
+            Assert.Equal(0, trans.TransactionDiscountDetail.MemberDiscountID)
+            Assert.Equal(0D, trans.TransactionDiscountDetail.OtherPercentDiscount)
+            Assert.Equal(0, fe.Rows("SELECT * FROM OrderPromotionDiscountDetailFront WHERE TransactionID = " & trans.TransactionID).Rows.Count)
     End Sub
 End Class

@@ -17,6 +17,10 @@ Public Class ExampleTests
         Assert.Equal("No product found for code NOPE", resultText)
         Assert.True(fe.OrderModule.RefreshTransactionOrderAndDiscountDetail(fe.Trans))
         Assert.Equal(2, fe.Trans.OrderList.Count)
+        Assert.Equal({50D, 35.5D}, fe.Trans.OrderList.Select(Function(o) o.fPricePerUnit))
+        Assert.Equal({50D, 35.5D}, fe.Trans.OrderList.Select(Function(o) o.fTotalPrice))
+        Assert.Equal(85.5D, fe.Trans.TransactionSummary.fGrandTotalPrice)
+        Assert.Equal(5.5935D, fe.Trans.TransactionSummary.TransactionProductVAT.fPriceIncludeVAT)
         Assert.Equal(2, fe.Rows("SELECT * FROM OrderDetailFront WHERE TransactionID = " & fe.Trans.TransactionID).Rows.Count)
     End Sub
 End Class

@@ -62,6 +62,7 @@ Public Class FrontEndSession
         clsUtilData.dtProductField = Fields("Products")
         clsUtilData.dtHistoryOfChangeDetailField = Fields("HistoryOfChangeDetail")
         clsUtilData.dtHistoryOfMoveOrderDetailField = Fields("HistoryOfMoveOrderDetail")
+        pRoMiSeUtil.pRoMiSeUtil.dtSCDDiscountOrderDetailField = Fields("SCDDiscount_OrderDetail")
     End Sub
 
     ''' <summary>Opens a new transaction row of this computer and returns it as the library's transaction detail.</summary>
