@@ -270,7 +270,7 @@ Module RefreshTransactionModule
             End If
 
             Select Case calDiscountFrom
-                Case CalculateDiscountProductBy.MainPrice, CalculateDiscountProductBy.Coupon
+                Case CalculateDiscountProductBy.RetailPrice, CalculateDiscountProductBy.Coupon
                     foodPrice = dtOrder.Rows(i).Item("Price")
 
                 Case CalculateDiscountProductBy.Price

@@ -85,6 +85,7 @@ Namespace POSTypeClass
     Public Enum CalculateDiscountProductBy
         MainPrice = 0
         None = 0
+        RetailPrice = 0
         PriceAfterDisOrPromotion = 0
         AfterVAT = 1
         ByUnitPrice = 1
@@ -93,7 +94,6 @@ Namespace POSTypeClass
         Coupon = 1
         BeforeVAT = 2
         ByTotalPrice = 2
-        RetailPrice = 2
         Price = 2
         OriginalPrice = 2
         CalBaseProduct = 2

@@ -21,6 +21,7 @@ Public Class DiscountDialogJobsTests
         For Each sql As String In {
             "DELETE FROM Members WHERE MemberID BETWEEN 4000 AND 4999", "DELETE FROM MemberGroup WHERE MemberGroupID BETWEEN 4000 AND 4999",
             "DELETE FROM Staffs WHERE StaffID BETWEEN 4000 AND 4999", "DELETE FROM StaffRole WHERE StaffRoleID BETWEEN 4000 AND 4999",
+            "DELETE FROM StaffPermission WHERE StaffRoleID BETWEEN 4000 AND 4999",
             "DELETE FROM PromotionPriceGroup WHERE PriceGroupID BETWEEN 4000 AND 4999", "DELETE FROM PromotionLink WHERE PriceGroupID BETWEEN 4000 AND 4999",
             "DELETE FROM PromotionShopLink WHERE PriceGroupID BETWEEN 4000 AND 4999", "DELETE FROM PromotionDiscount WHERE PriceGroupID BETWEEN 4000 AND 4999",
             "DELETE FROM VoucherDetail WHERE VoucherTypeID BETWEEN 4000 AND 4999", "DELETE FROM VoucherRange WHERE VoucherTypeID BETWEEN 4000 AND 4999",
@@ -134,8 +135,9 @@ Public Class DiscountDialogJobsTests
         Assert.Equal(0, OtherDiscountRows(fe).Rows.Count)
         Assert.Equal(0D, CDec(fe.Rows("SELECT OtherAmountDiscount FROM OrderTransactionFront WHERE TransactionID = " & trans.TransactionID).Rows(0)(0)))
     End Sub
+
     <Fact>
-    Public Sub OtherDiscountOfOneProductIsAppliedAfterAnAmountBelowItsMinimum()
+    Public Sub OtherDiscountOfOneProductIsAppliedAfterAnAmountBelowItsMinimumAndCleared()
         Dim fe As New FrontEnd(db)
         fe.Add("C001")
         fe.Add("T002")
@@ -170,6 +172,23 @@ Public Class DiscountDialogJobsTests
         Dim rows As DataTable = fe.Rows("SELECT OrderDetailID, EachProductDiscountPercent, EachProductOtherDiscount FROM OrderDetailPriceOtherDiscountTemp WHERE TransactionID = " & trans.TransactionID)
         Assert.Equal(1, rows.Rows.Count)
         Assert.Equal(20D, CDec(rows.Rows(0)("EachProductDiscountPercent")))
+
+        Dialogs.Answer(Of frmOtherDiscount)(
+            Sub(f)
+                Dialogs.Answer(Of frmEachProductOtherDiscount)(
+                    Sub(e)
+                        shown.Add(e.txtOtherPercentDiscount.Text)
+                        e.cmdClearDiscount.PerformClick()
+                        e.cmdCancel.PerformClick()
+                    End Sub)
+                ClickCell(f.xptDisplayOrderDetail, 0, 6)
+                shown.Add(f.lblSalePrice.Text)
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Other, 1, trans, resultText), resultText)
+        Assert.Equal({"20", "85.50"}, shown.Skip(3).ToArray())
+        Assert.Equal(85.5D, trans.TransactionSummary.fGrandTotalPrice)
+        Assert.Equal(0, fe.Rows("SELECT * FROM OrderDetailPriceOtherDiscountTemp WHERE TransactionID = " & trans.TransactionID).Rows.Count)
     End Sub
 
     ''' <summary>
@@ -178,16 +197,15 @@ Public Class DiscountDialogJobsTests
     ''' </summary>
     Private Sub AddMemberAndStaffPromotions()
         For Each sql As String In {
-            "INSERT IGNORE INTO MemberGroup(MemberGroupID, MemberGroupName) VALUES (4001, 'Gold')",
-            "INSERT IGNORE INTO Members(MemberID, MemberCode, MemberFirstName, MemberLastName, MemberGroupID, MemberExpiration, Activated, Deleted) VALUES " &
+            "INSERT INTO MemberGroup(MemberGroupID, MemberGroupName) VALUES (4001, 'Gold')",
+            "INSERT INTO Members(MemberID, MemberCode, MemberFirstName, MemberLastName, MemberGroupID, MemberExpiration, Activated, Deleted) VALUES " &
                 "(4001, 'M4001', 'Ann', 'Lee', 4001, NULL, 1, 0), (4002, 'M4002', 'Bob', 'Old', 4001, '2001-01-01', 1, 0)",
-            "INSERT IGNORE INTO StaffRole(StaffRoleID, StaffRoleName) VALUES (4001, 'Waiter')",
-            "INSERT IGNORE INTO Staffs(StaffID, StaffCode, StaffPassword, StaffFirstName, StaffLastName, StaffRoleID, Activated, Deleted) VALUES (4001, 'S4001', '', 'Sam', 'Cook', 4001, 1, 0)",
-            "INSERT IGNORE INTO PromotionPriceGroup(PriceGroupID, TypeID, PromotionPriceName, AmountType, PercentDiscount, AllowOtherPromo, PriceFromDate, Activated, Deleted) VALUES " &
+            "INSERT INTO StaffRole(StaffRoleID, StaffRoleName) VALUES (4001, 'Waiter')",
+            "INSERT INTO Staffs(StaffID, StaffCode, StaffPassword, StaffFirstName, StaffLastName, StaffRoleID, Activated, Deleted) VALUES (4001, 'S4001', '4001', 'Sam', 'Cook', 4001, 1, 0)",
+            "INSERT INTO PromotionPriceGroup(PriceGroupID, TypeID, PromotionPriceName, AmountType, PercentDiscount, AllowOtherPromo, PriceFromDate, Activated, Deleted) VALUES " &
                 "(4001, 1, 'Member 10%', 0, 10, 1, '2000-01-01', 1, 0), (4002, 3, 'Staff 10%', 0, 10, 1, '2000-01-01', 1, 0)",
-            "INSERT IGNORE INTO PromotionLink(PriceGroupID, LinkID) VALUES (4001, 4001), (4002, 4001)",
-            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) SELECT g.id, 1, 0 FROM (SELECT 4001 AS id UNION SELECT 4002) g " &
-                "WHERE NOT EXISTS (SELECT 1 FROM PromotionDiscount WHERE PriceGroupID = g.id)"}
+            "INSERT INTO PromotionLink(PriceGroupID, LinkID) VALUES (4001, 4001), (4002, 4001)",
+            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) VALUES (4001, 1, 0), (4002, 1, 0)"}
             db.DBUtil.sqlExecute(sql, db.Conn)
         Next
     End Sub
@@ -275,18 +293,14 @@ Public Class DiscountDialogJobsTests
     ''' </summary>
     Private Sub AddCouponAndVoucherPromotions()
         For Each sql As String In {
-            "INSERT IGNORE INTO VoucherDetail(VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader, ReuseCoupon, Activated, Deleted) VALUES " &
+            "INSERT INTO VoucherDetail(VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader, ReuseCoupon, Activated, Deleted) VALUES " &
                 "(4001, 4, 'Coupon 20%', 'CP4', 0, 1, 0), (4002, 5, 'Voucher 15', 'VC4', 0, 1, 0)",
-            "INSERT INTO VoucherRange(VoucherTypeID, StartNo, EndNo) SELECT t.id, 1, 100 FROM (SELECT 4001 AS id UNION SELECT 4002) t " &
-                "WHERE NOT EXISTS (SELECT 1 FROM VoucherRange WHERE VoucherTypeID = t.id)",
-            "INSERT INTO Vouchers(VoucherID, VoucherTypeID, ComputerID, Used) SELECT 2, 4001, 1, 1 FROM DUAL " &
-                "WHERE NOT EXISTS (SELECT 1 FROM Vouchers WHERE VoucherTypeID = 4001 AND VoucherID = 2)",
-            "INSERT IGNORE INTO PromotionPriceGroup(PriceGroupID, TypeID, PromotionPriceName, AmountType, PercentDiscount, DiscountAmount, AllowOtherPromo, PriceFromDate, Activated, Deleted) VALUES " &
+            "INSERT INTO VoucherRange(VoucherTypeID, StartNo, EndNo) VALUES (4001, 1, 100), (4002, 1, 100)",
+            "INSERT INTO Vouchers(VoucherID, VoucherTypeID, ComputerID, Used) VALUES (2, 4001, 1, 1)",
+            "INSERT INTO PromotionPriceGroup(PriceGroupID, TypeID, PromotionPriceName, AmountType, PercentDiscount, DiscountAmount, AllowOtherPromo, PriceFromDate, Activated, Deleted) VALUES " &
                 "(4003, 4, 'Coupon 20%', 0, 20, 0, 1, '2000-01-01', 1, 0), (4004, 5, 'Voucher 15', 0, 0, 15, 1, '2000-01-01', 1, 0)",
-            "INSERT IGNORE INTO PromotionLink(PriceGroupID, LinkID) VALUES (4003, 4001), (4004, 4002)",
-            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) SELECT g.id, g.product, 0 FROM " &
-                "(SELECT 4003 AS id, 1 AS product UNION SELECT 4004, 1 UNION SELECT 4004, 2) g " &
-                "WHERE NOT EXISTS (SELECT 1 FROM PromotionDiscount WHERE PriceGroupID = g.id AND ProductID = g.product)"}
+            "INSERT INTO PromotionLink(PriceGroupID, LinkID) VALUES (4003, 4001), (4004, 4002)",
+            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) VALUES (4003, 1, 0), (4004, 1, 0), (4004, 2, 0)"}
             db.DBUtil.sqlExecute(sql, db.Conn)
         Next
     End Sub
@@ -339,7 +353,7 @@ Public Class DiscountDialogJobsTests
     End Sub
 
     <Fact>
-    Public Sub VoucherIsAppliedAfterAnUnknownHeader()
+    Public Sub VoucherIsAppliedAfterAnUnknownHeaderAndDeleted()
         AddCouponAndVoucherPromotions()
         Dim fe As New FrontEnd(db)
         fe.Add("C001")
@@ -366,18 +380,29 @@ Public Class DiscountDialogJobsTests
         Assert.Equal(70.5D, trans.TransactionSummary.fGrandTotalPrice)
         Assert.Equal(15D, DiscountRows(fe, 5).Rows.Cast(Of DataRow)().Sum(Function(r) CDec(r("DiscountPrice"))))
         Assert.Equal(1, CInt(fe.Rows("SELECT SUM(Used) FROM Vouchers WHERE VoucherTypeID = 4002 AND VoucherID = 1").Rows(0)(0)))
+
+        Dialogs.Answer(Of frmCouponVoucherDiscount)(
+            Sub(f)
+                ClickCell(f.xptEditCouponVoucher, 0, 2)
+                shown = f.xptEditCouponVoucher.TableModel.Rows.Count & " " & f.lblSalePrice.Text
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Voucher, 1, trans, resultText), resultText)
+        Assert.Equal("0 85.50", shown)
+        Assert.Empty(trans.TransactionDiscountDetail.VoucherDetailList)
+        Assert.Equal(0, DiscountRows(fe, 5).Rows.Count)
+        Assert.Equal(0, CInt(fe.Rows("SELECT COALESCE(SUM(Used), 0) FROM Vouchers WHERE VoucherTypeID = 4002 AND VoucherID = 1").Rows(0)(0)))
     End Sub
 
     <Fact>
     Public Sub CouponOfAManualPromotionDiscountsOnlyTheChosenOrder()
         For Each sql As String In {
-            "INSERT IGNORE INTO VoucherDetail(VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader, ReuseCoupon, Activated, Deleted) VALUES (4003, 4, 'Pick 20%', 'MS4', 1, 1, 0)",
-            "INSERT INTO VoucherRange(VoucherTypeID, StartNo, EndNo) SELECT 4003, 1, 100 FROM DUAL WHERE NOT EXISTS (SELECT 1 FROM VoucherRange WHERE VoucherTypeID = 4003)",
-            "INSERT IGNORE INTO PromotionPriceGroup(PriceGroupID, TypeID, PromotionPriceName, AmountType, PercentDiscount, AllowOtherPromo, IsManualSelectPromotion, PriceFromDate, Activated, Deleted) VALUES " &
+            "INSERT INTO VoucherDetail(VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader, ReuseCoupon, Activated, Deleted) VALUES (4003, 4, 'Pick 20%', 'MS4', 1, 1, 0)",
+            "INSERT INTO VoucherRange(VoucherTypeID, StartNo, EndNo) VALUES (4003, 1, 100)",
+            "INSERT INTO PromotionPriceGroup(PriceGroupID, TypeID, PromotionPriceName, AmountType, PercentDiscount, AllowOtherPromo, IsManualSelectPromotion, PriceFromDate, Activated, Deleted) VALUES " &
                 "(4005, 4, 'Pick 20%', 0, 20, 1, 1, '2000-01-01', 1, 0)",
-            "INSERT IGNORE INTO PromotionLink(PriceGroupID, LinkID) VALUES (4005, 4003)",
-            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) SELECT 4005, p.id, 0 FROM (SELECT 1 AS id UNION SELECT 2) p " &
-                "WHERE NOT EXISTS (SELECT 1 FROM PromotionDiscount WHERE PriceGroupID = 4005)"}
+            "INSERT INTO PromotionLink(PriceGroupID, LinkID) VALUES (4005, 4003)",
+            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) VALUES (4005, 1, 0), (4005, 2, 0)"}
             db.DBUtil.sqlExecute(sql, db.Conn)
         Next
         Dim fe As New FrontEnd(db)
@@ -419,8 +444,8 @@ Public Class DiscountDialogJobsTests
     Private Sub AddFastDiscountButtons()
         AddMemberAndStaffPromotions()
         For Each sql As String In {
-            "INSERT IGNORE INTO PromotionShopLink(PriceGroupID, ShopID) VALUES (4001, 1)",
-            "INSERT IGNORE INTO DiscountButton(ID, Type, Discount, MemberStaffCode, ButtonOrder, ButtonName, Deleted) VALUES " &
+            "INSERT INTO PromotionShopLink(PriceGroupID, ShopID) VALUES (4001, 1)",
+            "INSERT INTO DiscountButton(ID, Type, Discount, MemberStaffCode, ButtonOrder, ButtonName, Deleted) VALUES " &
                 "(4001, 1, 10, '', 4001, 'Less 10%', 0), (4002, 3, 0, 'M4002', 4002, 'Bob', 0), (4003, 3, 0, 'M4001', 4003, 'Ann', 0)"}
             db.DBUtil.sqlExecute(sql, db.Conn)
         Next
@@ -434,48 +459,321 @@ Public Class DiscountDialogJobsTests
     <Fact>
     Public Sub FastDiscountAppliesAPercentAndAMemberAfterAnExpiredCardAndClearsThem()
         AddFastDiscountButtons()
-            Dim fe As New FrontEnd(db)
-            fe.Add("C001")
-            fe.Add("T002")
-            Dim resultText As String = ""
-            Dim trans As Data_TransactionDetail = fe.Trans
-            Dim message As String = ""
-            Dim shown As New List(Of String)
-            Dialogs.Answer(Of frmFastDiscount)(
-                Sub(f)
-                    shown.Add(f.lblSalePrice.Text)
-                    message = ClickAndReadMessage(FastButton(f, "Bob"))
-                    FastButton(f, "Less 10%").PerformClick()
-                    FastButton(f, "Ann").PerformClick()
-                    shown.Add(f.lblSalePrice.Text)
-                    f.cmdCancel.PerformClick()
-                End Sub)
-            Assert.True(fe.OrderModule.FastDiscountDialog(1, trans, resultText), resultText)
-            Assert.Contains("หมดอายุ", message)
-            ' Member 10 % on coffee (5), then the other 10 % on what is left: 4.50 and 3.55, each rounded to whole baht (5 and 4).
-            Assert.Equal({"85.50", "71.50"}, shown.ToArray())
-            Assert.Equal(4001, trans.TransactionDiscountDetail.MemberDiscountID)
-            Assert.Equal(10D, trans.TransactionDiscountDetail.OtherPercentDiscount)
-            Assert.Equal(71.5D, trans.TransactionSummary.fGrandTotalPrice)
-            Assert.Equal(5D, CDec(Assert.Single(DiscountRows(fe, 1).Rows.Cast(Of DataRow)())("DiscountPrice")))
-            Assert.Equal(2, DiscountRows(fe, 6).Rows.Count)
-            Dim header As DataRow = fe.Rows("SELECT MemberDiscountID, OtherPercentDiscount FROM OrderTransactionFront WHERE TransactionID = " & trans.TransactionID).Rows(0)
-            Assert.Equal(4001, CInt(header("MemberDiscountID")))
-            Assert.Equal(10D, CDec(header("OtherPercentDiscount")))
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        Dim resultText As String = ""
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Dim message As String = ""
+        Dim shown As New List(Of String)
+        Dialogs.Answer(Of frmFastDiscount)(
+            Sub(f)
+                shown.Add(f.lblSalePrice.Text)
+                message = ClickAndReadMessage(FastButton(f, "Bob"))
+                FastButton(f, "Less 10%").PerformClick()
+                FastButton(f, "Ann").PerformClick()
+                shown.Add(f.lblSalePrice.Text)
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.FastDiscountDialog(1, trans, resultText), resultText)
+        Assert.Contains("หมดอายุ", message)
+        ' Member 10 % on coffee (5), then the other 10 % on what is left: 4.50 and 3.55, each rounded to whole baht (5 and 4).
+        Assert.Equal({"85.50", "71.50"}, shown.ToArray())
+        Assert.Equal(4001, trans.TransactionDiscountDetail.MemberDiscountID)
+        Assert.Equal(10D, trans.TransactionDiscountDetail.OtherPercentDiscount)
+        Assert.Equal(71.5D, trans.TransactionSummary.fGrandTotalPrice)
+        Assert.Equal(5D, CDec(Assert.Single(DiscountRows(fe, 1).Rows.Cast(Of DataRow)())("DiscountPrice")))
+        Assert.Equal(2, DiscountRows(fe, 6).Rows.Count)
+        Dim header As DataRow = fe.Rows("SELECT MemberDiscountID, OtherPercentDiscount FROM OrderTransactionFront WHERE TransactionID = " & trans.TransactionID).Rows(0)
+        Assert.Equal(4001, CInt(header("MemberDiscountID")))
+        Assert.Equal(10D, CDec(header("OtherPercentDiscount")))
 
-            Dialogs.Answer(Of frmFastDiscount)(
-                Sub(f)
-                    shown.Add(FastButton(f, "Ann").ButtonColorB.ToArgb().ToString() & " " & FastButton(f, "Bob").ButtonColorB.ToArgb().ToString())
-                    f.cmdClearAllDiscount.PerformClick()
-                    shown.Add(f.lblSalePrice.Text)
-                    f.cmdCancel.PerformClick()
-                End Sub)
-            Assert.True(fe.OrderModule.FastDiscountDialog(1, trans, resultText), resultText)
-            ' The applied member's button is shown selected (green), the other one normal (yellow).
-            Assert.Equal(Color.FromArgb(143, 218, 141).ToArgb() & " " & Color.FromArgb(255, 255, 192).ToArgb(), shown(2))
-            Assert.Equal("85.50", shown(3))
-            Assert.Equal(0, trans.TransactionDiscountDetail.MemberDiscountID)
-            Assert.Equal(0D, trans.TransactionDiscountDetail.OtherPercentDiscount)
-            Assert.Equal(0, fe.Rows("SELECT * FROM OrderPromotionDiscountDetailFront WHERE TransactionID = " & trans.TransactionID).Rows.Count)
+        Dialogs.Answer(Of frmFastDiscount)(
+            Sub(f)
+                shown.Add(FastButton(f, "Ann").ButtonColorB.ToArgb().ToString() & " " & FastButton(f, "Bob").ButtonColorB.ToArgb().ToString())
+                f.cmdClearAllDiscount.PerformClick()
+                shown.Add(f.lblSalePrice.Text)
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.FastDiscountDialog(1, trans, resultText), resultText)
+        ' The applied member's button is shown selected (green), the other one normal (yellow).
+        Assert.Equal(Color.FromArgb(143, 218, 141).ToArgb() & " " & Color.FromArgb(255, 255, 192).ToArgb(), shown(2))
+        Assert.Equal("85.50", shown(3))
+        Assert.Equal(0, trans.TransactionDiscountDetail.MemberDiscountID)
+        Assert.Equal(0D, trans.TransactionDiscountDetail.OtherPercentDiscount)
+        Assert.Equal(0, fe.Rows("SELECT * FROM OrderPromotionDiscountDetailFront WHERE TransactionID = " & trans.TransactionID).Rows.Count)
     End Sub
+
+    <Fact>
+    Public Sub ManageDiscountOpensTheMemberAndCouponDialogsAndListsThePromotions()
+        AddMemberAndStaffPromotions()
+        AddCouponAndVoucherPromotions()
+        db.DBUtil.sqlExecute("INSERT INTO PromotionShopLink(PriceGroupID, ShopID) VALUES (4001, 1), (4004, 1)", db.Conn)
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        Dim resultText As String = ""
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Dim message As String = ""
+        Dim shown As New List(Of String)
+        Dialogs.Answer(Of frmManageDiscount)(
+            Sub(f)
+                shown.Add(f.lblSalePrice.Text)
+                Dialogs.Answer(Of frmMemberStaffDiscount)(
+                    Sub(m)
+                        m.txtMemberStaffCode.Text = "M4001"
+                        m.cmdSubmitDiscount.PerformClick()
+                        m.cmdCancel.PerformClick()
+                    End Sub)
+                f.cmdMemberDiscount.PerformClick()
+                Dialogs.Answer(Of frmCouponVoucherDiscount)(
+                    Sub(c)
+                        c.txtCouponVoucherHeaderCode.Text = "XX4"
+                        c.txtCouponVoucherNumber.Text = "1"
+                        message = ClickAndReadMessage(c.cmdInsertCouponVoucher)
+                        c.txtCouponVoucherHeaderCode.Text = "VC4"
+                        c.txtCouponVoucherNumber.Text = "1"
+                        c.cmdInsertCouponVoucher.PerformClick()
+                        c.cmdCancel.PerformClick()
+                    End Sub)
+                f.cmdCouponVoucherDiscount.PerformClick()
+                shown.Add(f.lblSalePrice.Text)
+                ' Coffee's row: its member discount column.
+                shown.Add(f.lvwDisplayOrderDetail.Items(0).SubItems(5).Text)
+                Dialogs.Answer(Of frmListPromotion)(
+                    Sub(l)
+                        For Each item As ListViewItem In l.lvwPromotionDetail.Items
+                            If item.SubItems(1).Text.StartsWith("Member 10%") OrElse item.SubItems(1).Text.StartsWith("Voucher 15") Then shown.Add(item.SubItems(1).Text)
+                        Next
+                        l.cmdCancel.PerformClick()
+                    End Sub)
+                f.xcmdListPromotion.PerformClick()
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.ManageTransactionDiscount(1, trans, resultText), resultText)
+        Assert.Contains("ไม่พบรหัสโปรโมชั่น", message)
+        Assert.Equal({"85.50", "65.50", "5.00", "Member 10%", "Voucher 15"}, shown.ToArray())
+        Assert.Equal(4001, trans.TransactionDiscountDetail.MemberDiscountID)
+        Assert.Equal(1, trans.TransactionDiscountDetail.VoucherDetailList.Count)
+        Assert.Equal(65.5D, trans.TransactionSummary.fGrandTotalPrice)
+        Assert.Equal(5D, CDec(Assert.Single(DiscountRows(fe, 1).Rows.Cast(Of DataRow)())("DiscountPrice")))
+        Assert.Equal(15D, DiscountRows(fe, 5).Rows.Cast(Of DataRow)().Sum(Function(r) CDec(r("DiscountPrice"))))
+    End Sub
+
+    <Fact>
+    Public Sub ManageDiscountUsesAndCancelsACouponOfTheMembersPromotionPackage()
+        AddMemberAndStaffPromotions()
+        AddCouponAndVoucherPromotions()
+        For Each sql As String In {
+            "INSERT INTO MemberPromotionPackageSetting(PromotionPackageID, PromotionPackageName, ForMemberBirthday, Activated, Deleted) VALUES (4001, 'Welcome', 0, 1, 0)",
+            "INSERT INTO MemberPromotionPackageMemberGroupSetting(PromotionPackageID, MemberGroupID) VALUES (4001, 4001)",
+            "INSERT INTO MemberPromotionPackageComponentSetting(PromotionPackageID, VoucherTypeID, NoOfVoucher) VALUES (4001, 4001, 1)"}
+            db.DBUtil.sqlExecute(sql, db.Conn)
+        Next
+        FrontUtil.clsUtilData.POSMemberPromotionPackageFeature = 1
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        Dim resultText As String = ""
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Dim shown As New List(Of String)
+        ' Without a member on the bill the manager offers no package.
+        Dialogs.Answer(Of frmManageDiscount)(
+            Sub(f)
+                shown.Add(f.cmdPromotionPackageDiscount.Visible.ToString())
+                Dialogs.Answer(Of frmMemberStaffDiscount)(
+                    Sub(m)
+                        m.txtMemberStaffCode.Text = "M4001"
+                        m.cmdSubmitDiscount.PerformClick()
+                        m.cmdCancel.PerformClick()
+                    End Sub)
+                f.cmdMemberDiscount.PerformClick()
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.ManageTransactionDiscount(1, trans, resultText), resultText)
+        Dialogs.Answer(Of frmManageDiscount)(
+            Sub(f)
+                shown.Add(f.cmdPromotionPackageDiscount.Visible.ToString())
+                Dialogs.Answer(Of frmMemberPromotionPackageDiscount)(
+                    Sub(p)
+                        shown.Add(p.cboPromotionPackage.Text & "/" & p.txtMemberCode.Text & "/" & p.xptDisplayPackageDetail.TableModel.Rows(0).Cells(1).Text)
+                        ClickCell(p.xptDisplayPackageDetail, 0, 4)
+                        shown.Add(p.xptDisplayPackageDetail.TableModel.Rows(0).Cells(3).Text)
+                        p.cmdCancel.PerformClick()
+                    End Sub)
+                f.cmdPromotionPackageDiscount.PerformClick()
+                shown.Add(f.lblSalePrice.Text)
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.ManageTransactionDiscount(1, trans, resultText), resultText)
+        ' Member 5 off coffee, then the package's coupon 20 % of the 45 left.
+        Assert.Equal({"False", "True", "Welcome/M4001/Coupon 20%", "Main Shop", "71.50"}, shown.ToArray())
+        Assert.Equal(1, trans.TransactionDiscountDetail.CouponDetailList.Count)
+        Assert.Equal(9D, CDec(Assert.Single(DiscountRows(fe, 4).Rows.Cast(Of DataRow)())("DiscountPrice")))
+        Dim detail As DataRow = Assert.Single(fe.Rows("SELECT d.* FROM MemberPromotionPackageDetail d, MemberPromotionPackage p WHERE p.PackageID = d.PackageID AND p.MemberID = 4001").Rows.Cast(Of DataRow)())
+        Assert.Equal(1, CInt(detail("PackageStatus")))
+        Assert.Equal(trans.TransactionID, CInt(detail("TransactionID")))
+
+        Dialogs.Answer(Of frmManageDiscount)(
+            Sub(f)
+                Dialogs.Answer(Of frmMemberPromotionPackageDiscount)(
+                    Sub(p)
+                        ClickCell(p.xptDisplayPackageDetail, 0, 4)
+                        p.cmdCancel.PerformClick()
+                    End Sub)
+                f.cmdPromotionPackageDiscount.PerformClick()
+                shown.Add(f.lblSalePrice.Text)
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.ManageTransactionDiscount(1, trans, resultText), resultText)
+        Assert.Equal("80.50", shown(5))
+        Assert.Empty(trans.TransactionDiscountDetail.CouponDetailList)
+        Assert.Equal(0, DiscountRows(fe, 4).Rows.Count)
+        Assert.Equal(0, CInt(fe.Rows("SELECT d.PackageStatus FROM MemberPromotionPackageDetail d, MemberPromotionPackage p WHERE p.PackageID = d.PackageID AND p.MemberID = 4001").Rows(0)(0)))
+    End Sub
+
+#Region "Rules the discount dialogs rest on"
+    <Fact>
+    Public Sub OtherDiscountIsNotOpenedForAStaffWithoutThePermission()
+        AddMemberAndStaffPromotions()
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        FrontUtil.clsUtilData.POSStaffData = FrontUtil.clsUtilData.RetrieveStaffDetail(fe.Session.DBUtil, fe.Session.Conn, 4001)
+        Dim opened As Boolean = False
+        Dim message As String = ""
+        Dialogs.Answer(Of frmOtherDiscount)(Sub(f)
+                                               opened = True
+                                               f.cmdCancel.PerformClick()
+                                           End Sub)
+        Dialogs.Answer(Of FormMessageDialog)(Sub(m)
+                                                 message = m.lblMessage.Text
+                                                 m.cmdOK.PerformClick()
+                                             End Sub)
+        Dim resultText As String = "unchanged"
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Other, 4001, trans, resultText))
+        Assert.Equal("unchanged", resultText)
+        Assert.False(opened)
+        Assert.Contains("ส่วนลดอื่น", message)
+        Assert.Same(fe.Trans, trans)
+    End Sub
+
+    <Fact>
+    Public Sub OtherDiscountAfterTheBillPrintNeedsAnAuthorizerWhenTheShopLocksIt()
+        AddMemberAndStaffPromotions()
+        db.DBUtil.sqlExecute("INSERT INTO StaffPermission(StaffRoleID, PermissionName) VALUES (4001, 'AuthorizeDiscountPromotion')", db.Conn)
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        FrontUtil.clsUtilData.POSShopProperty("LockEditOrderAfterPrintBillDetail") = 1
+        Dim trans As Data_TransactionDetail = fe.Trans
+        trans.NoPrintBillDetail = 1
+        Dim shown As New List(Of String)
+        Dim authorize As Action(Of Boolean) =
+            Sub(wrongPasswordFirst As Boolean)
+                Dialogs.Answer(Of FormAuthorize)(
+                    Sub(a)
+                        a.txtStaffCode.Text = "S4001"
+                        If wrongPasswordFirst Then
+                            a.txtPassword.Text = "0000"
+                            a.cmdOK.PerformClick()
+                            shown.Add(a.lblError.Text)
+                        End If
+                        a.txtPassword.Text = "4001"
+                        a.txtReason.Text = "regular guest"
+                        a.cmdOK.PerformClick()
+                    End Sub)
+            End Sub
+        Dialogs.Answer(Of frmOtherDiscount)(
+            Sub(f)
+                Dialogs.Answer(Of FormAuthorize)(Sub(a) a.cmdCancel.PerformClick())
+                f.cmdOtherPercentDiscount.PerformClick()
+                shown.Add(f.txtOtherPercentDiscount.Enabled.ToString())
+                authorize(True)
+                f.cmdOtherPercentDiscount.PerformClick()
+                shown.Add(f.txtOtherPercentDiscount.Enabled.ToString())
+                f.txtOtherPercentDiscount.Text = "10"
+                authorize(False)
+                f.cmdAddOtherDiscount.PerformClick()
+                shown.Add(f.lblSalePrice.Text)
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Dim resultText As String = ""
+        Try
+            Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Other, 1, trans, resultText), resultText)
+        Finally
+            FrontUtil.clsUtilData.POSShopProperty("LockEditOrderAfterPrintBillDetail") = 0
+        End Try
+        Assert.Equal({"False", "The staff code or password is not correct.", "True", "76.50"}, shown.ToArray())
+        Assert.Equal(10D, trans.TransactionDiscountDetail.OtherPercentDiscount)
+    End Sub
+
+    <Fact>
+    Public Sub OtherAmountAboveWhatTheLinesAllowIsCutDown()
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        Dim shown As New List(Of String)
+        Dialogs.Answer(Of frmOtherDiscount)(
+            Sub(f)
+                f.cmdOtherAmountDiscount.PerformClick()
+                f.txtOtherAmountDiscount.Text = "100"
+                f.cmdAddOtherDiscount.PerformClick()
+                shown.Add(f.txtOtherAmountDiscount.Text)
+                shown.Add(f.lblSalePrice.Text)
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Dim resultText As String = ""
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Other, 1, trans, resultText), resultText)
+        Assert.Equal({"85.50", "0.00"}, shown.ToArray())
+        Assert.Equal(85.5D, trans.TransactionDiscountDetail.OtherAmountDiscount)
+        Assert.Equal(85.5D, OtherDiscountRows(fe).Rows.Cast(Of DataRow)().Sum(Function(r) CDec(r("DiscountPrice"))))
+    End Sub
+
+    <Fact>
+    Public Sub MemberAndCouponBelowTheirMinimumSpendAreRefused()
+        For Each sql As String In {
+            "INSERT INTO MemberGroup(MemberGroupID, MemberGroupName) VALUES (4002, 'Silver')",
+            "INSERT INTO Members(MemberID, MemberCode, MemberFirstName, MemberLastName, MemberGroupID, Activated, Deleted) VALUES (4003, 'M4003', 'Cy', 'Low', 4002, 1, 0)",
+            "INSERT INTO VoucherDetail(VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader, ReuseCoupon, Activated, Deleted) VALUES (4004, 4, 'Big spender', 'OP4', 1, 1, 0)",
+            "INSERT INTO VoucherRange(VoucherTypeID, StartNo, EndNo) VALUES (4004, 1, 100)",
+            "INSERT INTO PromotionPriceGroup(PriceGroupID, TypeID, PromotionPriceName, AmountType, PercentDiscount, OverPrice, AllowOtherPromo, PriceFromDate, Activated, Deleted) VALUES " &
+                "(4006, 1, 'Silver 10%', 0, 10, 100, 1, '2000-01-01', 1, 0), (4007, 4, 'Big spender 10%', 0, 10, 100, 1, '2000-01-01', 1, 0)",
+            "INSERT INTO PromotionLink(PriceGroupID, LinkID) VALUES (4006, 4002), (4007, 4004)",
+            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) VALUES (4006, 1, 0), (4006, 2, 0), (4007, 1, 0), (4007, 2, 0)"}
+            db.DBUtil.sqlExecute(sql, db.Conn)
+        Next
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Dim resultText As String = ""
+        Dim messages As New List(Of String)
+        Dialogs.Answer(Of frmMemberStaffDiscount)(
+            Sub(f)
+                f.txtMemberStaffCode.Text = "M4003"
+                messages.Add(ClickAndReadMessage(f.cmdSubmitDiscount))
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Member, 1, trans, resultText), resultText)
+        Dialogs.Answer(Of frmCouponVoucherDiscount)(
+            Sub(f)
+                f.txtCouponVoucherHeaderCode.Text = "OP4"
+                f.txtCouponVoucherNumber.Text = "1"
+                messages.Add(ClickAndReadMessage(f.cmdInsertCouponVoucher))
+                messages.Add(f.xptEditCouponVoucher.TableModel.Rows.Count.ToString())
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Coupon, 1, trans, resultText), resultText)
+        Assert.Contains("100.00", messages(0))
+        Assert.Contains("100.00", messages(1))
+        Assert.Equal("0", messages(2))
+        Assert.Equal(0, trans.TransactionDiscountDetail.MemberDiscountID)
+        Assert.Empty(trans.TransactionDiscountDetail.CouponDetailList)
+        Assert.Equal(85.5D, trans.TransactionSummary.fGrandTotalPrice)
+        Assert.Equal(0, fe.Rows("SELECT * FROM OrderPromotionDiscountDetailFront WHERE TransactionID = " & trans.TransactionID).Rows.Count)
+    End Sub
+#End Region
 End Class
