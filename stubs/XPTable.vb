@@ -430,17 +430,6 @@ Namespace XPTable.Models
             _owner = owner
         End Sub
 
-        ''' <summary>Selects the row (and column) given, as a click on that cell does.</summary>
-        Public Sub SelectCell(ByVal row As Integer, ByVal column As Integer)
-            If row < 0 OrElse row >= _owner.Rows.Count Then Exit Sub
-            SetSelection(_owner.Rows(row), column)
-        End Sub
-
-        ''' <summary>Clears the selection.</summary>
-        Public Sub Clear()
-            SetSelection(Nothing, -1)
-        End Sub
-
         ''' <summary>The selected rows (none or one).</summary>
         Public ReadOnly Property SelectedItems() As Row()
             Get
