@@ -91,22 +91,10 @@ Namespace POSEVoucherModule
         Public Function UseEVoucher_SetStatusAndInsertUseInfoForEVoucherData(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, _
                                                                                     ByVal transDetail As POSTypeClass.Data_TransactionDetail, ByVal eVoucherData As EVoucher_Data, _
                                                                                     ByRef resultText As String) As Boolean
-            Try
-                Using cmd As New MySqlCommand("Insert INTO EVoucher_UseVoucherDetailFront(TransactionID, ComputerID, VoucherSerialNumber, VoucherNo, PromoCode, " & _
-                                              "UseDateTime) Values(@transID, @comID, @serial, @voucherNo, @promoCode, NOW())", objCnn)
-                    cmd.Parameters.AddWithValue("@transID", transDetail.TransactionID)
-                    cmd.Parameters.AddWithValue("@comID", transDetail.ComputerID)
-                    cmd.Parameters.AddWithValue("@serial", eVoucherData.EVoucherNumber)
-                    cmd.Parameters.AddWithValue("@voucherNo", eVoucherData.VoucherNo)
-                    cmd.Parameters.AddWithValue("@promoCode", eVoucherData.PromoCode)
-                    cmd.ExecuteNonQuery()
-                End Using
-            Catch ex As Exception
-                resultText = ex.Message
-                Return False
-            End Try
-            resultText = ""
-            Return True
+            Dim args As New POSMySQL.SqlArgs
+            Return RunStatement(objCnn, "Insert INTO EVoucher_UseVoucherDetailFront(TransactionID, ComputerID, VoucherSerialNumber, VoucherNo, PromoCode, UseDateTime) " & _
+                                "Values(" & args.Add(transDetail.TransactionID) & ", " & args.Add(transDetail.ComputerID) & ", " & args.Add(eVoucherData.EVoucherNumber) & ", " & _
+                                args.Add(eVoucherData.VoucherNo) & ", " & args.Add(eVoucherData.PromoCode) & ", NOW())", args, resultText)
         End Function
 
         ''' <summary>Takes one e-voucher off this sale: deletes its row in EVoucher_UseVoucherDetailFront.</summary>
@@ -124,20 +112,13 @@ Namespace POSEVoucherModule
                 resultText = ""
                 Return True
             End If
-            Try
-                Using cmd As New MySqlCommand("", objCnn)
-                    cmd.CommandText = "Delete From EVoucher_UseVoucherDetailFront Where TransactionID = @transID AND ComputerID = @comID " & _
-                                      "AND VoucherSerialNumber IN (" & AddListParameters(cmd, "@serial", eVoucherNumber) & ")"
-                    cmd.Parameters.AddWithValue("@transID", transDetail.TransactionID)
-                    cmd.Parameters.AddWithValue("@comID", transDetail.ComputerID)
-                    cmd.ExecuteNonQuery()
-                End Using
-            Catch ex As Exception
-                resultText = ex.Message
-                Return False
-            End Try
-            resultText = ""
-            Return True
+            Dim args As New POSMySQL.SqlArgs
+            Dim serials As New List(Of String)
+            For Each serial As String In eVoucherNumber
+                serials.Add(args.Add(serial))
+            Next
+            Return RunStatement(objCnn, "Delete From EVoucher_UseVoucherDetailFront Where TransactionID = " & args.Add(transDetail.TransactionID) & _
+                                " AND ComputerID = " & args.Add(transDetail.ComputerID) & " AND VoucherSerialNumber IN (" & String.Join(", ", serials) & ")", args, resultText)
         End Function
 
 #End Region
@@ -152,46 +133,21 @@ Namespace POSEVoucherModule
                                                                                               ByVal transDetail As POSTypeClass.Data_TransactionDetail, ByVal orderID As Integer, _
                                                                                               ByVal customerName As String, ByVal voucherHeader As String, _
                                                                                               ByVal eVoucherData As EVoucher_Data, ByRef resultText As String) As Boolean
-            Try
-                Using cmd As New MySqlCommand("Insert INTO EVoucher_PurchaseVoucherDetailFront(TransactionID, ComputerID, OrderDetailID, VoucherSerialNumber, " & _
-                                              "VoucherNo, VoucherHeader, CustomerName, InsertDateTime) " & _
-                                              "Values(@transID, @comID, @orderID, @serial, @voucherNo, @header, @customerName, NOW())", objCnn)
-                    cmd.Parameters.AddWithValue("@transID", transDetail.TransactionID)
-                    cmd.Parameters.AddWithValue("@comID", transDetail.ComputerID)
-                    cmd.Parameters.AddWithValue("@orderID", orderID)
-                    cmd.Parameters.AddWithValue("@serial", eVoucherData.EVoucherNumber)
-                    cmd.Parameters.AddWithValue("@voucherNo", eVoucherData.VoucherNo)
-                    cmd.Parameters.AddWithValue("@header", voucherHeader)
-                    cmd.Parameters.AddWithValue("@customerName", customerName)
-                    cmd.ExecuteNonQuery()
-                End Using
-            Catch ex As Exception
-                resultText = ex.Message
-                Return False
-            End Try
-            resultText = ""
-            Return True
+            Dim args As New POSMySQL.SqlArgs
+            Return RunStatement(objCnn, "Insert INTO EVoucher_PurchaseVoucherDetailFront(TransactionID, ComputerID, OrderDetailID, VoucherSerialNumber, " & _
+                                "VoucherNo, VoucherHeader, CustomerName, InsertDateTime) Values(" & args.Add(transDetail.TransactionID) & ", " & args.Add(transDetail.ComputerID) & ", " & _
+                                args.Add(orderID) & ", " & args.Add(eVoucherData.EVoucherNumber) & ", " & args.Add(eVoucherData.VoucherNo) & ", " & args.Add(voucherHeader) & ", " & _
+                                args.Add(customerName) & ", NOW())", args, resultText)
         End Function
 
         ''' <summary>Takes one sold e-voucher off the order line: deletes its row in EVoucher_PurchaseVoucherDetailFront.</summary>
         Public Function PurchaseEVoucher_ReSetStatusAndDeletePurchaseInfoWhenDeletePurchaseVoucherByVoucherNumber(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, _
                                                                                                                          ByVal transDetail As POSTypeClass.Data_TransactionDetail, ByVal orderID As Integer, _
                                                                                                                          ByVal eVoucherNumber As String, ByRef resultText As String) As Boolean
-            Try
-                Using cmd As New MySqlCommand("Delete From EVoucher_PurchaseVoucherDetailFront Where TransactionID = @transID AND ComputerID = @comID " & _
-                                              "AND OrderDetailID = @orderID AND VoucherSerialNumber = @serial", objCnn)
-                    cmd.Parameters.AddWithValue("@transID", transDetail.TransactionID)
-                    cmd.Parameters.AddWithValue("@comID", transDetail.ComputerID)
-                    cmd.Parameters.AddWithValue("@orderID", orderID)
-                    cmd.Parameters.AddWithValue("@serial", eVoucherNumber)
-                    cmd.ExecuteNonQuery()
-                End Using
-            Catch ex As Exception
-                resultText = ex.Message
-                Return False
-            End Try
-            resultText = ""
-            Return True
+            Dim args As New POSMySQL.SqlArgs
+            Return RunStatement(objCnn, "Delete From EVoucher_PurchaseVoucherDetailFront Where TransactionID = " & args.Add(transDetail.TransactionID) & _
+                                " AND ComputerID = " & args.Add(transDetail.ComputerID) & " AND OrderDetailID = " & args.Add(orderID) & _
+                                " AND VoucherSerialNumber = " & args.Add(eVoucherNumber), args, resultText)
         End Function
 
         ''' <summary>
@@ -201,40 +157,27 @@ Namespace POSEVoucherModule
         Public Function PurchaseEVoucher_ReSetStatusAndDeletePurchaseInfoWhenDeletePurchaseVoucherByOrderID(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, _
                                                                                                                    ByVal transDetail As POSTypeClass.Data_TransactionDetail, ByVal groupOfOrderID As String, _
                                                                                                                    ByRef resultText As String) As Boolean
-            Dim orderIDs As New List(Of Integer)
-            For Each part As String In groupOfOrderID.Split(","c)
-                If Trim(part) <> "" Then orderIDs.Add(CInt(Trim(part)))
-            Next
-            If orderIDs.Count = 0 Then
+            If Trim(Replace(groupOfOrderID, ",", "")) = "" Then
                 resultText = ""
                 Return True
             End If
+            Dim args As New POSMySQL.SqlArgs
+            Return RunStatement(objCnn, "Delete From EVoucher_PurchaseVoucherDetailFront Where TransactionID = " & args.Add(transDetail.TransactionID) & _
+                                " AND ComputerID = " & args.Add(transDetail.ComputerID) & " AND OrderDetailID IN " & args.AddList(groupOfOrderID), args, resultText)
+        End Function
+
+#End Region
+
+        ''' <summary>Runs one statement; a database error comes back as False with its message in resultText.</summary>
+        Private Function RunStatement(ByVal objCnn As MySqlConnection, ByVal sql As String, ByVal args As POSMySQL.SqlArgs, ByRef resultText As String) As Boolean
             Try
-                Using cmd As New MySqlCommand("", objCnn)
-                    cmd.CommandText = "Delete From EVoucher_PurchaseVoucherDetailFront Where TransactionID = @transID AND ComputerID = @comID " & _
-                                      "AND OrderDetailID IN (" & AddListParameters(cmd, "@order", orderIDs.ToArray()) & ")"
-                    cmd.Parameters.AddWithValue("@transID", transDetail.TransactionID)
-                    cmd.Parameters.AddWithValue("@comID", transDetail.ComputerID)
-                    cmd.ExecuteNonQuery()
-                End Using
+                POSMySQL.SqlRun.Execute(objCnn, Nothing, sql, args)
             Catch ex As Exception
                 resultText = ex.Message
                 Return False
             End Try
             resultText = ""
             Return True
-        End Function
-
-#End Region
-
-        ''' <summary>Adds one parameter per value and returns their names joined for an IN list.</summary>
-        Private Function AddListParameters(Of T)(ByVal cmd As MySqlCommand, ByVal prefix As String, ByVal values() As T) As String
-            Dim names As New List(Of String)
-            For i As Integer = 0 To values.Length - 1
-                names.Add(prefix & i)
-                cmd.Parameters.AddWithValue(prefix & i, values(i))
-            Next
-            Return String.Join(", ", names)
         End Function
 
     End Module
