@@ -1,9 +1,11 @@
 ' Stand-in for the maker's POSEVoucherModule library: e-vouchers, whose numbers are looked up and checked
-' at the e-voucher server (the maker's or a third party's) on another machine. That server cannot be
-' reached from here, so the look-ups and checks fail with a message, the way the callers handle a server
-' that does not answer; no e-voucher is ever made up. What the callers keep in the local database is
-' done there for real: the e-vouchers sold on an order line (EVoucher_PurchaseVoucherDetailFront) and
-' the e-vouchers used as a discount in a sale (EVoucher_UseVoucherDetailFront).
+' at the e-voucher server (the maker's or a third party's) on another machine. The maker's server is
+' replaced by its table EVoucher_ServerVoucher (stubs/evoucher.sql): a number is found there with what it
+' gives, and the server refuses an e-voucher already used as a discount in a sale. What the callers keep
+' in the local database is done there for real: the e-vouchers sold on an order line
+' (EVoucher_PurchaseVoucherDetailFront, where the callers find the numbers already sold) and the
+' e-vouchers used as a discount in a sale (EVoucher_UseVoucherDetailFront). A third party's server
+' cannot be reached, so its look-ups fail with a message; no e-voucher is ever made up.
 Imports MySql.Data.MySqlClient
 
 Namespace POSEVoucherModule
@@ -13,7 +15,6 @@ Namespace POSEVoucherModule
 
         ''' <summary>What the e-voucher is for.</summary>
         Public Enum EVoucherTypeFor As Integer
-            None = 0
             VoucherDiscountAmountForCustomer = 1
         End Enum
 
@@ -25,7 +26,7 @@ Namespace POSEVoucherModule
         Public PromoCode As String = ""
         ''' <summary>The promotion (PriceGroupID) the e-voucher was applied with.</summary>
         Public VoucherID As Integer
-        Public EVoucherType As EVoucherTypeFor = EVoucherTypeFor.None
+        Public EVoucherType As EVoucherTypeFor
         ''' <summary>True when the number was keyed in by hand instead of read from the server.</summary>
         Public FromManualEVoucher As Boolean
         ''' <summary>Why the last look-up failed.</summary>
@@ -47,19 +48,34 @@ Namespace POSEVoucherModule
         End Enum
 
         ''' <summary>Text given back when the e-voucher server cannot be reached.</summary>
-        Public Const MSG_SERVER_NOT_REACHABLE As String = "The e-voucher server cannot be reached. The e-voucher cannot be checked."
+        Private Const MSG_SERVER_NOT_REACHABLE As String = "The e-voucher server cannot be reached. The e-voucher cannot be checked."
+        ''' <summary>Text given back for a number that the e-voucher server does not know.</summary>
+        Private Const MSG_UNKNOWN_EVOUCHER As String = "The e-voucher server does not know this e-voucher number."
+        ''' <summary>Text given back for an e-voucher already used as a discount in a sale.</summary>
+        Private Const MSG_EVOUCHER_USED As String = "This e-voucher has already been used."
 
 #Region "Server look-ups"
 
         ''' <summary>
-        ''' Reads an e-voucher from the e-voucher server by its number. The server is not
-        ''' reachable: returns False with the reason in eVoucherData.ErrorMessage.
+        ''' Reads an e-voucher from the e-voucher server (EVoucher_ServerVoucher) by its number. An
+        ''' unknown number returns False with the reason in eVoucherData.ErrorMessage.
         ''' </summary>
         Public Function RetrieveEVoucherDataFromCode(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, _
                                                             ByVal eVoucherCode As String, ByRef eVoucherData As EVoucher_Data) As Boolean
             If eVoucherData Is Nothing Then eVoucherData = New EVoucher_Data
-            eVoucherData.ErrorMessage = MSG_SERVER_NOT_REACHABLE
-            Return False
+            Dim args As New POSMySQL.SqlArgs
+            Dim dtVoucher As DataTable = POSMySQL.SqlRun.Query(objCnn, Nothing, "Select VoucherSerialNumber, VoucherNo, PromoCode, EVoucherType From EVoucher_ServerVoucher " & _
+                                                               "Where VoucherSerialNumber = " & args.Add(eVoucherCode), args)
+            If dtVoucher.Rows.Count = 0 Then
+                eVoucherData.ErrorMessage = MSG_UNKNOWN_EVOUCHER
+                Return False
+            End If
+            eVoucherData.EVoucherNumber = dtVoucher.Rows(0)("VoucherSerialNumber")
+            eVoucherData.VoucherNo = dtVoucher.Rows(0)("VoucherNo")
+            eVoucherData.PromoCode = dtVoucher.Rows(0)("PromoCode")
+            eVoucherData.EVoucherType = dtVoucher.Rows(0)("EVoucherType")
+            eVoucherData.ErrorMessage = ""
+            Return True
         End Function
 
         ''' <summary>
@@ -74,13 +90,24 @@ Namespace POSEVoucherModule
         End Sub
 
         ''' <summary>
-        ''' Asks the e-voucher server whether the e-voucher may be sold or used now. The server is
-        ''' not reachable: returns False with the reason in resultText.
+        ''' Asks the e-voucher server whether the e-voucher that a look-up found may be sold or used
+        ''' now: not when the look-up failed (its reason comes back), nor when the e-voucher is
+        ''' already used as a discount in a sale. Returns False with the reason in resultText.
         ''' </summary>
         Public Function ValidateEVoucherData(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, ByVal transDetail As POSTypeClass.Data_TransactionDetail, _
                                                     ByVal validateType As ValidateVoucherType, ByVal eVoucherData As EVoucher_Data, ByRef resultText As String) As Boolean
-            resultText = MSG_SERVER_NOT_REACHABLE
-            Return False
+            If eVoucherData.ErrorMessage <> "" Then
+                resultText = eVoucherData.ErrorMessage
+                Return False
+            End If
+            Dim args As New POSMySQL.SqlArgs
+            If POSMySQL.SqlRun.Query(objCnn, Nothing, "Select VoucherSerialNumber From EVoucher_UseVoucherDetailFront Where VoucherSerialNumber = " & _
+                                     args.Add(eVoucherData.EVoucherNumber), args).Rows.Count > 0 Then
+                resultText = MSG_EVOUCHER_USED
+                Return False
+            End If
+            resultText = ""
+            Return True
         End Function
 
 #End Region

@@ -283,22 +283,30 @@ Public Class OrderAddJobsTests
                  "(1040, 'J3GV', 'J3 Gift voucher', 1, 0, 0, 1, 1), (1041, 'J3FISH', 'J3 Market fish', 1, 1, 0, 1, 1)")
         Exec(fe, "INSERT INTO ProductPrice(ProductID, SaleMode, ProductPrice, FromDate, ToDate, MainPrice) VALUES (1040, 1, 500, '2000-01-01', '2099-12-31', 1)")
         Exec(fe, "INSERT INTO ProductEVoucherSetting(ProductID, VoucherTypeID, VoucherHeader) VALUES (1040, 1, 'GV')")
+        Exec(fe, "INSERT INTO EVoucher_ServerVoucher(VoucherSerialNumber, VoucherNo, PromoCode) VALUES ('GV0001', 'R-0001', 'GV'), ('GV0002', 'R-0002', 'GV')")
+        Exec(fe, "INSERT INTO EVoucher_PurchaseVoucherDetail(TransactionID, ComputerID, OrderDetailID, VoucherSerialNumber) VALUES (1998, 1, 1, 'GV0002')")
         Dim resultText As String = ""
-        Dim shown As String = "", message As String = ""
+        Dim shown As String = ""
+        Dim messages As New List(Of String)
 
-        ' E-voucher product: the dialog shows the voucher and its price; the e-voucher server
-        ' cannot be reached, so no number is taken and closing adds nothing.
+        ' E-voucher product: the dialog shows the voucher and its price. A number that the
+        ' e-voucher server knows is taken; an unknown one and one sold before are refused with a
+        ' message. The line holds the one voucher taken.
         Try
             clsUtilData.POSEVoucherSetting.HasEVoucherFeature = True
             Dialogs.Answer(Of frmAddEVoucherNumber)(Sub(f)
                                                         shown = f.txtVoucherName.Text & " " & f.txtProductPrice.Text
                                                         f.txtCustomerName.Text = "Ann"
-                                                        f.txtEVoucherNumber.Text = "gv0001"
-                                                        Dialogs.Answer(Of POSAuthorizeAndMessageModule.FormMessageDialog)(Sub(m)
-                                                                                                                             message = m.lblMessage.Text
-                                                                                                                             m.cmdOK.PerformClick()
-                                                                                                                         End Sub)
-                                                        f.cmdInsertEVoucher.PerformClick()
+                                                        For Each number As String In {"gv0001", "GV0404", "GV0002"}
+                                                            If number <> "gv0001" Then
+                                                                Dialogs.Answer(Of POSAuthorizeAndMessageModule.FormMessageDialog)(Sub(m)
+                                                                                                                                     messages.Add(m.lblMessage.Text)
+                                                                                                                                     m.cmdOK.PerformClick()
+                                                                                                                                 End Sub)
+                                                            End If
+                                                            f.txtEVoucherNumber.Text = number
+                                                            f.cmdInsertEVoucher.PerformClick()
+                                                        Next
                                                         f.cmdCancel.PerformClick()
                                                     End Sub)
             Assert.True(AddProduct(fe, 1040, 1, resultText), resultText)
@@ -306,8 +314,9 @@ Public Class OrderAddJobsTests
             clsUtilData.POSEVoucherSetting.HasEVoucherFeature = False
         End Try
         Assert.Equal("J3 Gift voucher 500.00", shown)
-        Assert.NotEqual("", message)
-        Assert.Equal(0, Orders(fe).Rows.Count)
+        Assert.Equal({"The e-voucher server does not know this e-voucher number.", "หมายเลข Voucher นี้มีการขายไปแล้ว"}, messages)
+        Dim sold As DataRow = fe.Rows("SELECT * FROM EVoucher_PurchaseVoucherDetailFront WHERE TransactionID = " & fe.Trans.TransactionID).Rows(0)
+        Assert.Equal({"GV0001", "R-0001", "GV", "Ann", CStr(Orders(fe).Rows(0)("OrderDetailID"))}, {sold("VoucherSerialNumber"), sold("VoucherNo"), sold("VoucherHeader"), sold("CustomerName"), CStr(sold("OrderDetailID"))})
 
         ' A product without a price asks for one. Cancelled: nothing is added, and the empty
         ' text tells the caller that it is no fault.
@@ -321,8 +330,8 @@ Public Class OrderAddJobsTests
         Assert.True(AddProduct(fe, 1041, 2, resultText), resultText)
 
         Dim rows As DataTable = Orders(fe)
-        Assert.Equal({"1041:2:120.5"}, rows.Rows.Cast(Of DataRow).Select(Function(r) r("ProductID") & ":" & CDec(r("Amount")).ToString("0.##") & ":" & CDec(r("Price")).ToString("0.##")).ToArray())
-        Assert.Equal(241D, fe.Trans.TransactionSummary.fGrandTotalPrice)
+        Assert.Equal({"1040:1:500", "1041:2:120.5"}, rows.Rows.Cast(Of DataRow).Select(Function(r) r("ProductID") & ":" & CDec(r("Amount")).ToString("0.##") & ":" & CDec(r("Price")).ToString("0.##")).ToArray())
+        Assert.Equal(741D, fe.Trans.TransactionSummary.fGrandTotalPrice)
     End Sub
     <Fact>
     Public Sub J2_SeatAndGroupNamesGoBeforeTheProductName()

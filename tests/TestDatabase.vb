@@ -2,8 +2,9 @@ Imports System.IO
 Imports POSMySQL.POSControl
 
 ''' <summary>
-''' A fresh MariaDB database made from src/sql/schema.sql and src/sql/settings.sql, with the example's products, opened once for
-''' the whole test run. POS_TEST_DB_CONNECTION names the server (no database); POS_TEST_DB_NAME the
+''' A fresh MariaDB database made from src/sql/schema.sql and src/sql/settings.sql, with the e-voucher
+''' server's table (stubs/evoucher.sql) and the example's products, opened once for the whole test run.
+''' POS_TEST_DB_CONNECTION names the server (no database); POS_TEST_DB_NAME the
 ''' database that is dropped and made again.
 ''' </summary>
 Public Class TestDatabase
@@ -26,7 +27,7 @@ Public Class TestDatabase
         Conn.ChangeDatabase(dbName)
         ConnectionString = server & ";database=" & dbName
         Dim sqlFolder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sql")
-        For Each fileName As String In {"schema.sql", "settings.sql", "products.sql"}
+        For Each fileName As String In {"schema.sql", "settings.sql", "evoucher.sql", "products.sql"}
             Dim script As New MySqlScript(Conn, File.ReadAllText(Path.Combine(sqlFolder, fileName)))
             script.Execute()
         Next
