@@ -9,9 +9,10 @@ Public Class FrontEnd
     Public ReadOnly OrderModule As POSManageOrderModule
     Public ReadOnly Trans As Data_TransactionDetail
 
-    Public Sub New(ByVal db As TestDatabase, Optional ByVal saleMode As Integer = 1)
+    ''' <summary>A session of the shipped settings' computer 1 (no kitchen printing) or 2 (prints to the kitchen).</summary>
+    Public Sub New(ByVal db As TestDatabase, Optional ByVal saleMode As Integer = 1, Optional ByVal computerID As Integer = 1)
         Dialogs.CancelPending()
-        Session = New FrontEndSession(db.ConnectionString, 1, 1, 1)
+        Session = New FrontEndSession(db.ConnectionString, 1, computerID, 1)
         OrderModule = New POSManageOrderModule(Session.DBUtil, Session.Conn)
         Trans = Session.OpenTransaction(saleMode)
     End Sub

@@ -17,14 +17,9 @@ Public Class KitchenJobsTests
         db = database
     End Sub
 
-    ''' <summary>A front end of a computer whose PrintToKitchen is set; the row is put back once the session has read it.</summary>
-    Private Function KitchenFrontEnd(Optional ByVal printToKitchen As Integer = 1) As FrontEnd
-        db.DBUtil.sqlExecute("UPDATE ComputerProperty SET PrintToKitchen = " & printToKitchen & " WHERE ComputerID = 1", db.Conn)
-        Try
-            Return New FrontEnd(db)
-        Finally
-            db.DBUtil.sqlExecute("UPDATE ComputerProperty SET PrintToKitchen = 0 WHERE ComputerID = 1", db.Conn)
-        End Try
+    ''' <summary>A front end of computer 2 of the shipped settings, which prints to the kitchen.</summary>
+    Private Function KitchenFrontEnd() As FrontEnd
+        Return New FrontEnd(db, 1, 2)
     End Function
 
     ''' <summary>The texts of the print jobs that the action writes.</summary>
@@ -46,7 +41,7 @@ Public Class KitchenJobsTests
     End Function
 
     Private Shared Function OrderRows(ByVal fe As FrontEnd) As DataRow()
-        Return fe.Rows("SELECT * FROM OrderDetailFront WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 1 ORDER BY OrderDetailID").Select()
+        Return fe.Rows("SELECT * FROM OrderDetailFront WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 2 ORDER BY OrderDetailID").Select()
     End Function
 
     Private Shared Function CountOf(ByVal text As String, ByVal part As String) As Integer
@@ -79,7 +74,7 @@ Public Class KitchenJobsTests
         fe.Add("C001")
         fe.Add("T002", 2)
         Assert.All(OrderRows(fe), Sub(r) Assert.Equal(2, CInt(r("OrderStatusID"))))
-        Dim printsBefore As Integer = fe.OrderModule.GetNumberOfPrintNoInPrintJobOrder("1")
+        Dim printsBefore As Integer = fe.OrderModule.GetNumberOfPrintNoInPrintJobOrder("2")
         Dim jobs As List(Of String) = Submit(fe, True, True)
 
         Assert.All(fe.Trans.OrderList, Sub(o) Assert.Equal(1, o.iOrderStatus))
@@ -92,12 +87,12 @@ Public Class KitchenJobsTests
         Assert.Contains("Printer     : 1", job)
         Assert.Contains("Coffee", job)
         Assert.Contains("Tea", job)
-        Assert.Equal(printsBefore + 1, fe.OrderModule.GetNumberOfPrintNoInPrintJobOrder("1"))
-        Assert.Equal(2, fe.Rows("SELECT * FROM PrintJobOrderDetailFront WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 1").Rows.Count)
+        Assert.Equal(printsBefore + 1, fe.OrderModule.GetNumberOfPrintNoInPrintJobOrder("2"))
+        Assert.Equal(2, fe.Rows("SELECT * FROM PrintJobOrderDetailFront WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 2").Rows.Count)
 
         ' Nothing new to submit: no second job; a computer that took no orders has no prints.
         Assert.Empty(Submit(fe))
-        Assert.Equal(printsBefore + 1, fe.OrderModule.GetNumberOfPrintNoInPrintJobOrder("1"))
+        Assert.Equal(printsBefore + 1, fe.OrderModule.GetNumberOfPrintNoInPrintJobOrder("2"))
         Assert.Equal(0, fe.OrderModule.GetNumberOfPrintNoInPrintJobOrder("3999"))
 
         ' An order added after the submit is a new line of its own, printed alone in the next round.
@@ -131,9 +126,9 @@ Public Class KitchenJobsTests
         Assert.Contains("Tea", job)
 
         fe.OrderModule.InsertKDSRefreshDataForDisplayQueueAndSendMessage(fe.Trans.TransactionID, fe.Trans.ComputerID)
-        Dim refresh As DataTable = fe.Rows("SELECT * FROM KDS_RefreshDisplayData WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 1")
+        Dim refresh As DataTable = fe.Rows("SELECT * FROM KDS_RefreshDisplayData WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 2")
         Assert.Equal(1, refresh.Rows.Count)
-        Assert.Equal(1, CInt(refresh.Rows(0)("FromComputerID")))
+        Assert.Equal(2, CInt(refresh.Rows(0)("FromComputerID")))
     End Sub
 #End Region
 
@@ -198,12 +193,12 @@ Public Class KitchenJobsTests
         Dim staff As Data_StaffDetail = clsUtilData.POSStaffData
 
         ' An empty list has nothing to print.
-        Assert.Empty(NewJobs(Sub() Assert.True(fe.OrderModule.PrintChangeOrder(fe.Trans.TransactionID, 1, 3001, 3002, 8, "", staff.iStaffID, staff.szStaffCode,
+        Assert.Empty(NewJobs(Sub() Assert.True(fe.OrderModule.PrintChangeOrder(fe.Trans.TransactionID, 2, 3001, 3002, 8, "", staff.iStaffID, staff.szStaffCode,
                                                                                 staff.szStaffFirstName, staff.szStaffLastName, "", resultText))))
 
         ' The third order is not submitted yet and an unknown id is left out.
         Dim jobs As List(Of String) = NewJobs(
-            Sub() Assert.True(fe.OrderModule.PrintChangeOrder(fe.Trans.TransactionID, 1, 3001, 3002, 8, String.Join(", ", ids) & ", 3999", staff.iStaffID, staff.szStaffCode,
+            Sub() Assert.True(fe.OrderModule.PrintChangeOrder(fe.Trans.TransactionID, 2, 3001, 3002, 8, String.Join(", ", ids) & ", 3999", staff.iStaffID, staff.szStaffCode,
                                                               staff.szStaffFirstName, staff.szStaffLastName, "guest moved", resultText), resultText))
         Dim job As String = Assert.Single(jobs)
         Assert.StartsWith("ย้ายรายการทั้งหมด", job)
@@ -211,7 +206,7 @@ Public Class KitchenJobsTests
         Assert.Contains("Reason      : guest moved", job)
         Assert.Equal(1, CountOf(job, "Coffee"))
         Assert.Contains("Tea", job)
-        Assert.Equal(1, fe.Rows("SELECT * FROM OrderPrintNoRecordFront WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 1 AND FrontFunctionID = 8").Rows.Count)
+        Assert.Equal(1, fe.Rows("SELECT * FROM OrderPrintNoRecordFront WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 2 AND FrontFunctionID = 8").Rows.Count)
     End Sub
 #End Region
 
@@ -235,9 +230,9 @@ Public Class KitchenJobsTests
                           processID += 1
                           db.DBUtil.sqlExecute("INSERT INTO OrderProcessDetailFront(ProcessID, ProductLevelID, OrderDate, TransactionID, ComputerID, OrderDetailID, TableID, " &
                                                "ProductAmount, ProcessStatus, SubmitOrderDateTime, FinishDateTime) VALUES (" & processID & ", 1, CURDATE(), " &
-                                               trans.Trans.TransactionID & ", 1, " & orderID & ", 3001, " & amount & ", " & status & ", NOW(), " & finish & ")", db.Conn)
+                                               trans.Trans.TransactionID & ", 2, " & orderID & ", 3001, " & amount & ", " & status & ", NOW(), " & finish & ")", db.Conn)
                           db.DBUtil.sqlExecute("UPDATE OrderDetailFront SET ProcessID = " & processID & " WHERE TransactionID = " & trans.Trans.TransactionID &
-                                               " AND ComputerID = 1 AND OrderDetailID = " & orderID, db.Conn)
+                                               " AND ComputerID = 2 AND OrderDetailID = " & orderID, db.Conn)
                       End Sub
         process(fe, ids(0), 2, 0, "NULL")
         process(fe, ids(1), 1, 2, "'2030-01-02 10:20:30'")
@@ -247,7 +242,7 @@ Public Class KitchenJobsTests
         POSDBSQLFront.POSUtilSQL.POSJobOrderToDBFeature = 1
         Try
             Dim list As List(Of Data_OrderAndProcessDetail) = Nothing
-            Assert.True(fe.OrderModule.GetTransactionOrderAndProcessList(fe.Trans.TransactionID, 1, True, 3001, False, list))
+            Assert.True(fe.OrderModule.GetTransactionOrderAndProcessList(fe.Trans.TransactionID, 2, True, 3001, False, list))
             Assert.Equal(2, list.Count)
             Dim coffee As Data_OrderAndProcessDetail = list.Single(Function(o) o.OrderID = ids(0))
             Dim tea As Data_OrderAndProcessDetail = list.Single(Function(o) o.OrderID = ids(1))
@@ -262,19 +257,19 @@ Public Class KitchenJobsTests
             Assert.Equal(New Date(2030, 1, 2, 10, 20, 30), tea.FinishDateTime)
 
             ' With the table's other bills: the other bill's waiting order comes first, its done one not at all.
-            Assert.True(fe.OrderModule.GetTransactionOrderAndProcessList(fe.Trans.TransactionID, 1, True, 3001, True, list))
+            Assert.True(fe.OrderModule.GetTransactionOrderAndProcessList(fe.Trans.TransactionID, 2, True, 3001, True, list))
             Assert.Equal(3, list.Count)
             Assert.Equal(other.Trans.TransactionID, list(0).TransactionID)
             Assert.Equal(otherIDs(0), list(0).OrderID)
             Assert.All(list.Skip(1), Sub(o) Assert.Equal(fe.Trans.TransactionID, o.TransactionID))
 
             ' Unprocessed amount of the seat (0): the two coffees; another seat has none.
-            Assert.Equal(2, fe.OrderModule.GetCurrentNoProcessOrderForTableBarCodeID(fe.Trans.TransactionID, 1, 0, True))
-            Assert.Equal(0, fe.OrderModule.GetCurrentNoProcessOrderForTableBarCodeID(fe.Trans.TransactionID, 1, 3001, True))
+            Assert.Equal(2, fe.OrderModule.GetCurrentNoProcessOrderForTableBarCodeID(fe.Trans.TransactionID, 2, 0, True))
+            Assert.Equal(0, fe.OrderModule.GetCurrentNoProcessOrderForTableBarCodeID(fe.Trans.TransactionID, 2, 3001, True))
 
             ' Without a checker system there are no process rows: every order counts as in process (1).
             clsUtilData.POSShopProperty("HasCheckerSystem") = 0
-            Assert.True(fe.OrderModule.GetTransactionOrderAndProcessList(fe.Trans.TransactionID, 1, True, 0, False, list))
+            Assert.True(fe.OrderModule.GetTransactionOrderAndProcessList(fe.Trans.TransactionID, 2, True, 0, False, list))
             Assert.All(list, Sub(o) Assert.Equal(1, o.ProcessStatus))
         Finally
             POSDBSQLFront.POSUtilSQL.POSJobOrderToDBFeature = 0
@@ -311,7 +306,7 @@ Public Class KitchenJobsTests
         Assert.Contains("Tea", job)
         Assert.DoesNotContain("Coffee", job)
         Assert.Contains("Reason      : paper jam", job)
-        Assert.Equal(1, fe.Rows("SELECT * FROM OrderPrintNoRecordFront WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 1 AND FrontFunctionID = 14").Rows.Count)
+        Assert.Equal(1, fe.Rows("SELECT * FROM OrderPrintNoRecordFront WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 2 AND FrontFunctionID = 14").Rows.Count)
     End Sub
 
     <Fact>
@@ -375,13 +370,15 @@ Public Class KitchenJobsTests
 
     <Fact>
     Public Sub KDSJumpPutsTheTickedOrderFirstInTheKitchenDisplay()
-        Dim fe As FrontEnd = KitchenFrontEnd(3)
-        ' A KDS shop whose eat-in orders go to the kitchen display when they are added.
+        Dim fe As FrontEnd = KitchenFrontEnd()
+        ' A KDS shop whose eat-in orders go to the kitchen display when they are added, from a computer that
+        ' prints and sends to the display both (3).
         clsUtilData.POSShopProperty("HasCheckerSystem") = 3
+        clsUtilData.POSComputerProperty("PrintToKitchen") = 3
         clsUtilData.POSKDSSaleModeProperty.Select("SaleMode = 1")(0)("InsertKDSWhenAddOrder") = 1
         fe.Add("C001")
         fe.Add("T002")
-        Dim kds As DataTable = fe.Rows("SELECT * FROM KDS_OrderProcessDetailFront WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 1 ORDER BY OrderDetailID")
+        Dim kds As DataTable = fe.Rows("SELECT * FROM KDS_OrderProcessDetailFront WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 2 ORDER BY OrderDetailID")
         Assert.Equal(2, kds.Rows.Count)
         Dim teaID As Integer = CInt(kds.Rows(1)("OrderDetailID"))
         Dim shown As New List(Of String)
@@ -409,7 +406,7 @@ Public Class KitchenJobsTests
                                        "AND k.ComputerID = ot.ComputerID AND ot.SaleDate = CURDATE() ORDER BY k.DisplayOrdering, k.OrderDetailID LIMIT 1").Rows(0)
         Assert.Equal(fe.Trans.TransactionID, CInt(first("TransactionID")))
         Assert.Equal(teaID, CInt(first("OrderDetailID")))
-        Dim history As DataTable = fe.Rows("SELECT * FROM HistoryOfMoveOrderDetail WHERE FromTransactionID = " & fe.Trans.TransactionID & " AND FromComputerID = 1")
+        Dim history As DataTable = fe.Rows("SELECT * FROM HistoryOfMoveOrderDetail WHERE FromTransactionID = " & fe.Trans.TransactionID & " AND FromComputerID = 2")
         Assert.Equal(1, history.Rows.Count)
         Assert.Equal(teaID, CInt(history.Rows(0)("ToOrderDetailID")))
         Assert.Equal("VIP", history.Rows(0)("ReasonText"))

@@ -1,4 +1,4 @@
--- Settings rows of one shop, one computer and one staff, loaded after schema.sql:
+-- Settings rows of one shop, two computers and one staff, loaded after schema.sql:
 --   mysql DB < src/sql/schema.sql; mysql DB < src/sql/settings.sql
 -- Settings only: no products, members or orders.
 
@@ -19,9 +19,12 @@ VALUES (1, 'Main Shop', '127.0.0.1', 1, 0, 0,
     0, 7, 0, 0, 4, 2,
     1, 1, 1, 1, 1, 1);
 
--- Computer 1 of shop 1 (FrontUtil.clsUtilData.POSComputerProperty): no kitchen printing.
-INSERT INTO ComputerProperty(ComputerID, ShopID, ComputerName, PrintToKitchen, PrintVoidOrderOption, RecordInOrderBook) VALUES (1, 1, 'POS 1', 0, 0, 0);
-INSERT INTO ComputerAccess(ComputerID, ProductLevelID) VALUES (1, 1);
+-- Computers of shop 1 (FrontUtil.clsUtilData.POSComputerProperty): computer 1 does no kitchen printing; computer 2
+-- prints to the kitchen (PrintToKitchen 1): its new lines wait at status 2 until they are submitted and printed.
+INSERT INTO ComputerProperty(ComputerID, ShopID, ComputerName, PrintToKitchen, PrintVoidOrderOption, RecordInOrderBook) VALUES
+    (1, 1, 'POS 1', 0, 0, 0),
+    (2, 1, 'POS 2', 1, 0, 0);
+INSERT INTO ComputerAccess(ComputerID, ProductLevelID) VALUES (1, 1), (2, 1);
 
 -- System-wide property.
 INSERT INTO Property(PropertyID, KitchenPrinterInSystem) VALUES (1, 0);
