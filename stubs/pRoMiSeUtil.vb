@@ -9,11 +9,11 @@ Namespace pRoMiSeUtil
     Public Module pRoMiSeUtil
 
 #Region "Constants"
-        ''' <summary>Order status values kept in OrderDetailFront.OrderStatusID (a printed or not-yet-printed line is a normal order, 1).</summary>
+        ''' <summary>Order status values kept in OrderDetailFront.OrderStatusID: a new line waits for the kitchen at 2 and is 1 once submitted; a submitted paid line holds 5.</summary>
         Public Enum OrderStatusType
-            PrintJobOrder = 1
+            PrintJobOrder = 2
             AlreadyPrintJobOrder = 1
-            PaidOrder = 2
+            PaidOrder = 5
             SaleClosed = 4
         End Enum
 

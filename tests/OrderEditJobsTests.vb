@@ -72,7 +72,7 @@ Public Class OrderEditJobsTests
         Assert.Equal(0, OrderRows(fe, " AND ProductID IN (2001, 2002)").Rows.Count)
     End Sub
 
-    ''' <summary>J8: the orders of another transaction are cloned into this one; an unknown transaction clones nothing.</summary>
+    ''' <summary>J8: the orders of another transaction are cloned into this one; an unknown transaction clones nothing; on a kitchen computer they reach the kitchen.</summary>
     <Fact>
     Public Sub ClonesOrdersOfAnotherTransaction()
         ' A paid bill 2001 in the tables of completed transactions: two coffees with a priced comment, and a tea.
@@ -97,6 +97,15 @@ Public Class OrderEditJobsTests
         Dim empty As New FrontEnd(db)
         Assert.True(empty.OrderModule.CloneOrderFromOtherTransaction(99999, 1, False, 1, "NOW()", empty.Trans, resultText), resultText)
         Assert.Empty(empty.Trans.OrderList)
+
+        ' On the kitchen computer the cloned lines wait for the kitchen (2); the submit prints the two with a printer and makes all 1.
+        Dim kitchen As New FrontEnd(db, 1, 2)
+        Dim statuses = Function() OrderRows(kitchen).Rows.Cast(Of DataRow).Select(Function(r) CInt(r("OrderStatusID"))).ToArray()
+        Assert.True(kitchen.OrderModule.CloneOrderFromOtherTransaction(2001, 1, False, 1, "NOW()", kitchen.Trans, resultText), resultText)
+        Assert.Equal({2, 2, 2}, statuses())
+        Assert.True(kitchen.OrderModule.SubmitAndPrintProduct(True, FrontUtil.clsUtilData.POSStaffData, False, kitchen.Trans, resultText), resultText)
+        Assert.Equal({1, 1, 1}, statuses())
+        Assert.Equal(2, kitchen.Rows("SELECT * FROM PrintJobOrderDetailFront WHERE TransactionID = " & kitchen.Trans.TransactionID & " AND ComputerID = 2").Rows.Count)
     End Sub
 
     ''' <summary>J12: all orders of a sale are deleted, keeping or dropping the transaction's extras; printed orders block it when kitchen printing is on.</summary>
