@@ -16,9 +16,18 @@ Public Class FrontEndSession
         LoadSessionState(shopID, computerID, staffID)
     End Sub
 
+    ''' <summary>The rows of a query whose @id is the given value.</summary>
+    Private Function List(ByVal sql As String, ByVal id As Integer) As DataTable
+        Dim cmd As New MySqlCommand(sql, Conn)
+        cmd.Parameters.AddWithValue("@id", id)
+        Dim dt As New DataTable
+        Dim adapter As New MySqlDataAdapter(cmd)
+        adapter.Fill(dt)
+        Return dt
+    End Function
+
     Private Function Row(ByVal sql As String, ByVal id As Integer) As DataRow
-        Dim dt As DataTable = DBUtil.List(sql & id, Conn)
-        Return dt.Rows(0)
+        Return List(sql, id).Rows(0)
     End Function
 
     Private Function Fields(ByVal tableName As String) As DataTable
@@ -32,12 +41,12 @@ Public Class FrontEndSession
         clsUtilData.POSCurrentDate = Date.Today
         clsUtilData.POSCurrentDateTime = Date.Now
         clsUtilData.POSStaffData = clsUtilData.RetrieveStaffDetail(DBUtil, Conn, staffID)
-        clsUtilData.POSShopProperty = Row("SELECT * FROM ShopProperty WHERE ShopID = ", shopID)
-        clsUtilData.POSComputerProperty = Row("SELECT * FROM ComputerProperty WHERE ComputerID = ", computerID)
+        clsUtilData.POSShopProperty = Row("SELECT * FROM ShopProperty WHERE ShopID = @id", shopID)
+        clsUtilData.POSComputerProperty = Row("SELECT * FROM ComputerProperty WHERE ComputerID = @id", computerID)
         clsUtilData.POSProgramPropertyList = DBUtil.List("SELECT ProgramPropertyID, PropertyValue, PropertyTextValue FROM ProgramProperty", Conn)
-        clsUtilData.POSShopSaleModeProperty = DBUtil.List("SELECT sm.*, ssm.* FROM ShopSaleMode ssm INNER JOIN SaleMode sm ON sm.SaleModeID = ssm.SaleMode WHERE ssm.ShopID = " & shopID & " ORDER BY ssm.SaleMode", Conn)
-        clsUtilData.POSKDSSaleModeProperty = DBUtil.List("SELECT SaleMode, InsertKDSWhenAddOrder FROM ShopSaleMode WHERE ShopID = " & shopID, Conn)
-        POSLanguageFunction.POSLanguageTextData = DBUtil.List("SELECT PageID, TextID, LangText FROM LanguageText WHERE LangID = " & clsUtilData.POSCurrentLangID, Conn)
+        clsUtilData.POSShopSaleModeProperty = List("SELECT sm.*, ssm.* FROM ShopSaleMode ssm INNER JOIN SaleMode sm ON sm.SaleModeID = ssm.SaleMode WHERE ssm.ShopID = @id ORDER BY ssm.SaleMode", shopID)
+        clsUtilData.POSKDSSaleModeProperty = List("SELECT SaleMode, InsertKDSWhenAddOrder FROM ShopSaleMode WHERE ShopID = @id", shopID)
+        POSLanguageFunction.POSLanguageTextData = List("SELECT PageID, TextID, LangText FROM LanguageText WHERE LangID = @id", clsUtilData.POSCurrentLangID)
         POSDBSQLFront.POSUtilSQL.LoadOtherIncomeSetting(DBUtil, Conn, shopID)
 
         Dim shop As DataRow = clsUtilData.POSShopProperty
@@ -104,7 +113,7 @@ Public Class FrontEndSession
             resultText = "No product found for code " & productCode
             Return False
         End If
-        Dim product As DataRow = Row("SELECT * FROM Products WHERE ProductID = ", found(0).ProductID)
+        Dim product As DataRow = Row("SELECT * FROM Products WHERE ProductID = @id", found(0).ProductID)
         Return orderModule.AddNewProductProcess(0, 0, 0, transDetail.SaleMode, product("ProductSet"), product("ProductID"), product("ProductCode"), product("ProductName"),
                                                 product("ProductName"), product("VATType"), amount, product("DurationTime"), product("HasServiceCharge"), product("PrinterID"),
                                                 product("IsOutOfStock"), ProductEnableExpireForAdd_Data.NewProductEnableExpireTime(product), True, transDetail, resultText)
