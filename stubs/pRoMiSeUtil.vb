@@ -17,9 +17,9 @@ Namespace pRoMiSeUtil
             SaleClosed = 4
         End Enum
 
-        ''' <summary>Order status values used by the order SQL (OrderStatusID).</summary>
+        ''' <summary>Order status values used by the order SQL (OrderStatusID); a paid line holds 5, as in OrderStatusType.</summary>
         Public Enum Order_Status
-            Payed = 2
+            Payed = 5
             Void = 3
         End Enum
 
