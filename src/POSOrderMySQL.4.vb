@@ -483,6 +483,27 @@ Partial Friend Class POSOrderMySQL
         Return dbUtil.List(sql, objCnn)
 
     End Function
+    ''' <summary>
+    ''' The sizes of a size product: its component products in the sale mode, from the component
+    ''' group active on saleDate, in component order.
+    ''' </summary>
+    Public Shared Function ListProductSize(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, ByVal productID As Integer, ByVal saleMode As Integer, ByVal saleDate As Date) As DataTable
+        Dim sql As String = "Select p.* From Products p, PComponentGroup pcg, ProductComponent pc " & _
+              "Where pcg.ProductID = @productID AND pcg.SaleMode = @saleMode AND pcg.StartDate <= @saleDate " & _
+              "AND (pcg.EndDate IS NULL OR pcg.EndDate >= @saleDate) AND pc.PGroupID = pcg.PGroupID " & _
+              "AND pc.ProductID = pcg.ProductID AND pc.SaleMode = pcg.SaleMode AND p.ProductID = pc.MaterialID " & _
+              "AND p.Deleted = 0 Order by pc.PComponentID"
+        Dim dtResult As New DataTable
+        Using cmd As New MySqlCommand(sql, objCnn)
+            cmd.Parameters.AddWithValue("@productID", productID)
+            cmd.Parameters.AddWithValue("@saleMode", saleMode)
+            cmd.Parameters.AddWithValue("@saleDate", saleDate.Date)
+            Using adapter As New MySqlDataAdapter(cmd)
+                adapter.Fill(dtResult)
+            End Using
+        End Using
+        Return dtResult
+    End Function
     Public Shared Function HasKitchenPrinterSystem(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection) As Boolean
         Dim sql As String
         Dim dtProperty As DataTable

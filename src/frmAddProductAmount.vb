@@ -1,11 +1,10 @@
+Imports FrontUtil
 ''' <summary>
 ''' Asks the amount of one product. The caller reads ClickCancel and, when it is False,
 ''' ProductAmount, which is always above 0.
 ''' </summary>
 Friend Class frmAddProductAmount
 
-    Private clsVariable As ClassGlobalVariable
-    Private _productID As Integer
     Private _clickCancel As Boolean = True
     Private _productAmount As Decimal = 0
 
@@ -26,27 +25,26 @@ Friend Class frmAddProductAmount
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        clsVariable = clsGlobalVariable
-        _productID = productID
         lblHeader.Text = productName
+        lblAmount.Text = POSLanguageFunction.GetLanguageText(7, 3, "จำนวน")
+        xcmdOk.Text = POSLanguageFunction.GetLanguageText(8, 1, "ตกลง")
+        xcmdCancel.Text = POSLanguageFunction.GetLanguageText(8, 2, "ยกเลิก")
+        Me.Text = POSLanguageFunction.GetLanguageText(5, 9, "จำนวนสินค้า")
     End Sub
 
-    Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
+    Private Sub xcmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xcmdOk.Click
         ' A blank, non-numeric or non-positive amount keeps the dialog open.
         If IsNumeric(txtAmount.Text) = False OrElse CDec(txtAmount.Text) <= 0 Then
-            lblMessage.Text = "Please input an amount greater than 0."
+            POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(POSLanguageFunction.GetLanguageText(7, 24, "จำนวนสินค้าต้องมากกว่า 0"), POSLanguageFunction.GetLanguageText(7, 21, "ไม่สามารถดำเนินการต่อได้"), MessageBoxIcon.Exclamation)
             txtAmount.Select()
             Exit Sub
         End If
         _productAmount = CDec(txtAmount.Text)
         _clickCancel = False
-        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 
-    Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-        _clickCancel = True
-        Me.DialogResult = DialogResult.Cancel
+    Private Sub xcmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xcmdCancel.Click
         Me.Close()
     End Sub
 

@@ -1,62 +1,22 @@
+Imports FrontUtil
 ''' <summary>
-''' Asks the new amount of an order line, or its new price when isChangePrice is set, starting from
-''' the current value. The caller reads ClickCancel and, when it is False, ChangeValue. An amount
-''' must be above 0; a price may be 0.
+''' Asks the new amount of an order line, starting from its current amount. The caller reads
+''' ClickCancel and, when it is False, ChangeValue, which is always above 0. Both callers pass
+''' isChangePrice False, so the form changes amounts only.
 ''' </summary>
 Friend Class frmChangeProductAmount
-
-    Private clsVariable As ClassGlobalVariable
-    Private _isChangePrice As Boolean
-    Private _clickCancel As Boolean = True
-    Private _changeValue As Decimal
-
-    Public ReadOnly Property ClickCancel() As Boolean
-        Get
-            Return _clickCancel
-        End Get
-    End Property
+    Inherits frmAddProductAmount
 
     Public ReadOnly Property ChangeValue() As Decimal
         Get
-            Return _changeValue
+            Return ProductAmount
         End Get
     End Property
 
     Public Sub New(ByVal clsGlobalVariable As ClassGlobalVariable, ByVal productName As String, ByVal isChangePrice As Boolean, ByVal currentValue As Decimal)
-
-        ' This call is required by the Windows Form Designer.
-        InitializeComponent()
-
-        clsVariable = clsGlobalVariable
-        _isChangePrice = isChangePrice
-        _changeValue = currentValue
-        lblHeader.Text = productName
-        If isChangePrice = True Then
-            lblAmount.Text = "Price"
-            txtAmount.Text = Format(currentValue, FrontUtil.clsUtilData.StringFormat_Price)
-        Else
-            lblAmount.Text = "Amount"
-            txtAmount.Text = Format(currentValue, FrontUtil.clsUtilData.StringFormat_Amount)
-        End If
-    End Sub
-
-    Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
-        ' An invalid value keeps the dialog open.
-        If IsNumeric(txtAmount.Text) = False OrElse CDec(txtAmount.Text) < 0 OrElse (_isChangePrice = False And CDec(txtAmount.Text) = 0) Then
-            lblMessage.Text = "Please input a valid value."
-            txtAmount.Select()
-            Exit Sub
-        End If
-        _changeValue = CDec(txtAmount.Text)
-        _clickCancel = False
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
-    End Sub
-
-    Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-        _clickCancel = True
-        Me.DialogResult = DialogResult.Cancel
-        Me.Close()
+        MyBase.New(clsGlobalVariable, productName, 0)
+        txtAmount.Text = Format(currentValue, clsUtilData.StringFormat_Amount)
+        Me.Text = POSLanguageFunction.GetLanguageText(6, 14, "แก้ไขจำนวนสินค้า")
     End Sub
 
 End Class

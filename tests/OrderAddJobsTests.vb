@@ -181,37 +181,40 @@ Public Class OrderAddJobsTests
 
         ' Size product: the sizes are shown and the picked one is added with its own price.
         Dialogs.Answer(Of frmAddProductSize)(Sub(f)
-                                                 shown = f.pnlProductSize.Controls.Cast(Of Control).Select(Function(c) c.Text).ToArray()
-                                                 CType(f.pnlProductSize.Controls(1), Button).PerformClick()
+                                                 shown = f.pnlSelectButton.Controls.Cast(Of Control).Select(Function(c) c.Text).ToArray()
+                                                 CType(f.pnlSelectButton.Controls(1), Button).PerformClick()
                                              End Sub)
         Assert.True(AddProduct(fe, 1010, 2, resultText))
         Assert.Equal({"Latte S", "Latte L"}, shown)
-        Dialogs.Answer(Of frmAddProductSize)(Sub(f) f.cmdCancel.PerformClick())
+        Dialogs.Answer(Of frmAddProductSize)(Sub(f) f.xcmdCancel.PerformClick())
         Assert.True(AddProduct(fe, 1010, 1, resultText))
 
         ' Amounted product: the typed amount replaces the caller's; 0 is refused in the dialog.
         Dialogs.Answer(Of frmAddProductAmount)(Sub(f)
                                                    f.txtAmount.Text = "0"
-                                                   f.cmdOk.PerformClick()
-                                                   message = f.lblMessage.Text
+                                                   Dialogs.Answer(Of POSAuthorizeAndMessageModule.FormMessageDialog)(Sub(m)
+                                                                                                                        message = m.lblMessage.Text
+                                                                                                                        m.cmdOK.PerformClick()
+                                                                                                                    End Sub)
+                                                   f.xcmdOk.PerformClick()
                                                    f.txtAmount.Text = "1.5"
-                                                   f.cmdOk.PerformClick()
+                                                   f.xcmdOk.PerformClick()
                                                End Sub)
         Assert.True(AddProduct(fe, 1013, 1, resultText))
         Assert.NotEqual("", message)
-        Dialogs.Answer(Of frmAddProductAmount)(Sub(f) f.cmdCancel.PerformClick())
+        Dialogs.Answer(Of frmAddProductAmount)(Sub(f) f.xcmdCancel.PerformClick())
         Assert.True(AddProduct(fe, 1013, 1, resultText))
 
         ' Amount buttons of the production program.
         Try
             clsUtilData.POSFrontProgramFor = 1
             Dialogs.Answer(Of frmProductAmountButton)(Sub(f)
-                                                          shown = f.pnlAmountButton.Controls.Cast(Of Control).Select(Function(c) c.Text).ToArray()
-                                                          CType(f.pnlAmountButton.Controls(1), Button).PerformClick()
+                                                          shown = f.pnlSelectButton.Controls.Cast(Of Control).Select(Function(c) c.Text).ToArray()
+                                                          CType(f.pnlSelectButton.Controls(1), Button).PerformClick()
                                                       End Sub)
             Assert.True(AddProduct(fe, 1014, 1, resultText))
             Assert.Equal(2, shown.Length)
-            Dialogs.Answer(Of frmProductAmountButton)(Sub(f) f.cmdCancel.PerformClick())
+            Dialogs.Answer(Of frmProductAmountButton)(Sub(f) f.xcmdCancel.PerformClick())
             Assert.True(AddProduct(fe, 1014, 1, resultText))
         Finally
             clsUtilData.POSFrontProgramFor = 0

@@ -315,7 +315,7 @@ Public Class OrderEditJobsTests
         Dialogs.Answer(Of frmChangeProductAmount)(Sub(f)
                                                       shownAmount = f.lblHeader.Text & " " & f.txtAmount.Text
                                                       f.txtAmount.Text = "3"
-                                                      f.cmdOk.PerformClick()
+                                                      f.xcmdOk.PerformClick()
                                                   End Sub)
         Assert.True(fe.OrderModule.EditAmountOrDetailOfFlexibleProduct(lunch.iOrderID, fe.Trans, resultText), resultText)
         Assert.Equal("Lunch set 1", shownAmount)
@@ -480,7 +480,7 @@ Public Class OrderEditJobsTests
         Dialogs.Answer(Of frmChangeProductAmount)(Sub(f)
                                                       Dialogs.Answer(Of POSAuthorizeAndMessageModule.FormAuthorize)(Sub(a) a.cmdOK.PerformClick())
                                                       f.txtAmount.Text = "4"
-                                                      f.cmdOk.PerformClick()
+                                                      f.xcmdOk.PerformClick()
                                                   End Sub)
         Assert.True(fe.OrderModule.EditOrderAmount(coffee.iOrderID, 1, fe.Trans, resultText), resultText)
         Assert.Equal(4D, CDec(OrderRows(fe, " AND ProductID = 1").Rows(0)("Amount")))
