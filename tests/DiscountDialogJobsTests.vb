@@ -350,6 +350,39 @@ Public Class DiscountDialogJobsTests
         Assert.Equal(85.5D, trans.TransactionSummary.fGrandTotalPrice)
         Assert.Equal(0, DiscountRows(fe, 4).Rows.Count)
         Assert.Equal(0, CInt(fe.Rows("SELECT COALESCE(SUM(Used), 0) FROM Vouchers WHERE VoucherTypeID = 4001 AND VoucherID = 1").Rows(0)(0)))
+
+        ' CP4 (letting other coupons share its lines), then a manual coupon of lower ids on the tea: a refresh
+        ' reads them back in the order given, each with its discount.
+        For Each sql As String In {
+            "INSERT INTO VoucherDetail(VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader, ReuseCoupon, Activated, Deleted) VALUES (4000, 4, 'Pick 20%', 'MN4', 1, 1, 0)",
+            "INSERT INTO VoucherRange(VoucherTypeID, StartNo, EndNo) VALUES (4000, 1, 100)",
+            "INSERT INTO PromotionPriceGroup(PriceGroupID, TypeID, PromotionPriceName, AmountType, PercentDiscount, AllowOtherPromo, IsManualSelectPromotion, PriceFromDate, Activated, Deleted) VALUES " &
+                "(4000, 4, 'Pick 20%', 0, 20, 1, 1, '2000-01-01', 1, 0)",
+            "INSERT INTO PromotionLink(PriceGroupID, LinkID) VALUES (4000, 4000)",
+            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) VALUES (4000, 1, 0), (4000, 2, 0)",
+            "UPDATE PromotionPriceGroup SET AllowOtherPromoSameLV = 1 WHERE PriceGroupID = 4003"}
+            db.DBUtil.sqlExecute(sql, db.Conn)
+        Next
+        Dialogs.Answer(Of frmCouponVoucherDiscount)(
+            Sub(f)
+                f.txtCouponVoucherHeaderCode.Text = "CP4"
+                f.txtCouponVoucherNumber.Text = "1"
+                f.cmdInsertCouponVoucher.PerformClick()
+                f.txtCouponVoucherHeaderCode.Text = "MN4"
+                f.txtCouponVoucherNumber.Text = "1"
+                Dialogs.Answer(Of frmManualSelectOrderForPromotion)(
+                    Sub(m)
+                        ClickCell(m.xptManualSelectOrder, 1, 2)
+                        m.xcmdSubmit.PerformClick()
+                    End Sub)
+                f.cmdInsertCouponVoucher.PerformClick()
+                f.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Coupon, 1, trans, resultText), resultText)
+        Assert.True(fe.OrderModule.RefreshTransactionDiscountDetailAndSummary(True, True, trans))
+        Assert.Equal({"CP4", "MN4"}, trans.TransactionDiscountDetail.CouponDetailList.Select(Function(c) c.CouponHeader).ToArray())
+        Assert.Equal({"1 4003 10.00", "2 4000 7.00"}, DiscountRows(fe, 4).Rows.Cast(Of DataRow)().Select(Function(r) r(0) & " " & r(1) & " " & CDec(r(2)).ToString("0.00")).ToArray())
+        Assert.Equal(68.5D, trans.TransactionSummary.fGrandTotalPrice)
     End Sub
 
     <Fact>
