@@ -1,4 +1,3 @@
-Imports MySql.Data.MySqlClient
 Imports POSTypeClass
 Imports POSAuthorizeAndMessageModule
 
@@ -151,24 +150,9 @@ Partial Module CalculateDiscountModule
     ''' </summary>
     Friend Sub SaveSkipCalculatePriceToHistoryTable(ByVal clsVariable As ClassGlobalVariable, ByVal transDetail As Data_TransactionDetail, ByVal priceBeforeChange As Decimal, _
                                                     ByVal skipType As Integer, ByVal authorizeStaffID As Integer, ByVal reasonText As String, ByVal historyType As Integer)
-        Dim strSQL As String = "Insert INTO SkipCalculatePriceHistory(TransactionID, ComputerID, ShopID, SaleDate, HistoryType, SkipType, " & _
-                               "PriceBeforeChange, PriceAfterChange, StaffID, AuthorizeStaffID, ReasonText, FromComputerID, InsertDateTime) " & _
-                               "Values(@transID, @comID, @shopID, @saleDate, @historyType, @skipType, @priceBefore, @priceAfter, @staffID, @authorizeStaffID, @reasonText, @fromComID, Now())"
-        Using cmd As New MySqlCommand(strSQL, clsVariable.POSConn)
-            cmd.Parameters.AddWithValue("@transID", transDetail.TransactionID)
-            cmd.Parameters.AddWithValue("@comID", transDetail.ComputerID)
-            cmd.Parameters.AddWithValue("@shopID", FrontUtil.clsUtilData.POSShopID)
-            cmd.Parameters.AddWithValue("@saleDate", transDetail.SaleDate)
-            cmd.Parameters.AddWithValue("@historyType", historyType)
-            cmd.Parameters.AddWithValue("@skipType", skipType)
-            cmd.Parameters.AddWithValue("@priceBefore", priceBeforeChange)
-            cmd.Parameters.AddWithValue("@priceAfter", transDetail.TransactionSummary.fTotalSalePrice)
-            cmd.Parameters.AddWithValue("@staffID", FrontUtil.clsUtilData.POSStaffData.iStaffID)
-            cmd.Parameters.AddWithValue("@authorizeStaffID", authorizeStaffID)
-            cmd.Parameters.AddWithValue("@reasonText", reasonText)
-            cmd.Parameters.AddWithValue("@fromComID", FrontUtil.clsUtilData.POSComputerID)
-            cmd.ExecuteNonQuery()
-        End Using
+        POSDiscountMySQL.InsertSkipCalculatePriceHistory(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, FrontUtil.clsUtilData.POSShopID, _
+                                                         transDetail.SaleDate, historyType, skipType, priceBeforeChange, transDetail.TransactionSummary.fTotalSalePrice, _
+                                                         FrontUtil.clsUtilData.POSStaffData.iStaffID, authorizeStaffID, reasonText, FrontUtil.clsUtilData.POSComputerID)
     End Sub
 
 #Region "Web service"

@@ -44,4 +44,28 @@ Partial Friend Class POSDiscountMySQL
         Return dbUtil.sqlExecute(strSQL, objCnn)
     End Function
 
+    Public Shared Function InsertSkipCalculatePriceHistory(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection, ByVal transID As Integer, ByVal transComID As Integer, _
+                                                           ByVal shopID As Integer, ByVal saleDate As Date, ByVal historyType As Integer, ByVal skipType As Integer, _
+                                                           ByVal priceBeforeChange As Decimal, ByVal priceAfterChange As Decimal, ByVal staffID As Integer, _
+                                                           ByVal authorizeStaffID As Integer, ByVal reasonText As String, ByVal fromComID As Integer) As Integer
+        Dim strSQL As String = "Insert INTO SkipCalculatePriceHistory(TransactionID, ComputerID, ShopID, SaleDate, HistoryType, SkipType, " & _
+                               "PriceBeforeChange, PriceAfterChange, StaffID, AuthorizeStaffID, ReasonText, FromComputerID, InsertDateTime) " & _
+                               "Values(@transID, @comID, @shopID, @saleDate, @historyType, @skipType, @priceBefore, @priceAfter, @staffID, @authorizeStaffID, @reasonText, @fromComID, Now())"
+        Using cmd As New MySqlCommand(strSQL, objCnn)
+            cmd.Parameters.AddWithValue("@transID", transID)
+            cmd.Parameters.AddWithValue("@comID", transComID)
+            cmd.Parameters.AddWithValue("@shopID", shopID)
+            cmd.Parameters.AddWithValue("@saleDate", saleDate)
+            cmd.Parameters.AddWithValue("@historyType", historyType)
+            cmd.Parameters.AddWithValue("@skipType", skipType)
+            cmd.Parameters.AddWithValue("@priceBefore", priceBeforeChange)
+            cmd.Parameters.AddWithValue("@priceAfter", priceAfterChange)
+            cmd.Parameters.AddWithValue("@staffID", staffID)
+            cmd.Parameters.AddWithValue("@authorizeStaffID", authorizeStaffID)
+            cmd.Parameters.AddWithValue("@reasonText", reasonText)
+            cmd.Parameters.AddWithValue("@fromComID", fromComID)
+            Return cmd.ExecuteNonQuery()
+        End Using
+    End Function
+
 End Class
