@@ -172,6 +172,14 @@ Partial Module CalculateDiscountModule
             Dim buttonList As List(Of DiscountButton_Data) = LoadFastDiscountIntoButtonList(clsVariable, 1, True)
             Dim calDiscountType As DiscountType = DiscountType.Coupon
             If FrontUtil.clsUtilData.CalculateDiscountPriority.Length > 0 Then calDiscountType = FrontUtil.clsUtilData.CalculateDiscountPriority(0)
+            ' The numbers this sale holds ("type/number") stay its own when it asks for them again.
+            Dim heldNumber As New List(Of String)
+            For Each coupon As CouponDetail_Data In transDetail.TransactionDiscountDetail.CouponDetailList
+                heldNumber.Add(coupon.CouponTypeID & "/" & coupon.CouponID)
+            Next
+            For Each voucher As VoucherDetail_Data In transDetail.TransactionDiscountDetail.VoucherDetailList
+                heldNumber.Add(voucher.VoucherTypeID & "/" & voucher.VoucherID)
+            Next
 
             ClearCouponDiscountData(clsVariable, transDetail)
             ClearVoucherDiscountData(clsVariable, transDetail)
@@ -191,9 +199,14 @@ Partial Module CalculateDiscountModule
                     Return False
                 End If
 
-                Dim numberList As Integer() = GetCouponVoucherNumberForWebService(clsVariable, button.CouponTypeID, applied.NoCouponVoucher)
+                Dim numberList As List(Of Integer) = GetCouponVoucherNumberForWebService(clsVariable, button.CouponTypeID, applied.NoCouponVoucher, heldNumber)
+                If numberList.Count < applied.NoCouponVoucher Then
+                    resultText = FrontUtil.POSLanguageFunction.GetLanguageText(10, 24, "คูปองใบนี้ไม่สามารถใช้ได้แล้ว") & " (" & button.CouponHeader & ")"
+                    Return False
+                End If
                 For i As Integer = 0 To applied.NoCouponVoucher - 1
-                    If AddCouponVoucherForWebService(clsVariable, transDetail, button, dtPromotion.Rows(0), numberList(i), applied.ReferenceNo(i), Not isClearPromotionAfterApplied, resultText) = False Then
+                    If AddCouponVoucherForWebService(clsVariable, transDetail, button, dtPromotion.Rows(0), numberList(i), heldNumber.Contains(button.CouponTypeID & "/" & numberList(i)), _
+                                                     applied.ReferenceNo(i), Not isClearPromotionAfterApplied, resultText) = False Then
                         Return False
                     End If
                 Next
@@ -218,32 +231,35 @@ Partial Module CalculateDiscountModule
     End Function
 
     ''' <summary>
-    ''' The first noOfNumber numbers of the type's ranges, in order; past the ranges (or with none)
-    ''' the numbers go on one by one from the last.
+    ''' The first noOfNumber numbers of the type's ranges, in order, that are not used yet or that
+    ''' this sale holds (heldNumber); fewer when the ranges have no more.
     ''' </summary>
-    Private Function GetCouponVoucherNumberForWebService(ByVal clsVariable As ClassGlobalVariable, ByVal couponVoucherTypeID As Integer, ByVal noOfNumber As Integer) As Integer()
+    Private Function GetCouponVoucherNumberForWebService(ByVal clsVariable As ClassGlobalVariable, ByVal couponVoucherTypeID As Integer, ByVal noOfNumber As Integer, _
+                                                         ByVal heldNumber As List(Of String)) As List(Of Integer)
         Dim result As New List(Of Integer)
+        Dim usedNumber As New List(Of Integer)
+        For Each rUsed As DataRow In POSDiscountMySQL.GetUsedCouponVoucherNumber(clsVariable.POSDBUtil, clsVariable.POSConn, couponVoucherTypeID).Rows
+            usedNumber.Add(CInt(rUsed("VoucherID")))
+        Next
         ' The ranges of every reuse kind (the limit list keeps them only for reusable types).
         Dim dtRange As DataTable = POSDiscountMySQL.GetCouponVoucherAllRange(clsVariable.POSDBUtil, clsVariable.POSConn, CStr(couponVoucherTypeID))
         For i As Integer = 0 To dtRange.Rows.Count - 1
             For number As Integer = CInt(dtRange.Rows(i)("StartNo")) To CInt(dtRange.Rows(i)("EndNo"))
                 If result.Count = noOfNumber Then Exit For
-                result.Add(number)
+                If usedNumber.Contains(number) = False OrElse heldNumber.Contains(couponVoucherTypeID & "/" & number) Then result.Add(number)
             Next
         Next
-        While result.Count < noOfNumber
-            If result.Count = 0 Then result.Add(1) Else result.Add(result(result.Count - 1) + 1)
-        End While
-        Return result.ToArray()
+        Return result
     End Function
 
     ''' <summary>
     ''' Adds one coupon or voucher number of a discount button to the transaction with the given
-    ''' promotion row and reference number. A number already used up is refused; with markUsed the
-    ''' number is marked used as a cashier's entry would be.
+    ''' promotion row and reference number. A number already used up is refused, unless the sale
+    ''' holds it (isHeldNumber); with markUsed a number not held is marked used as a cashier's entry
+    ''' would be.
     ''' </summary>
     Private Function AddCouponVoucherForWebService(ByVal clsVariable As ClassGlobalVariable, ByVal transDetail As Data_TransactionDetail, ByVal button As DiscountButton_Data, _
-                                                   ByVal rPromotion As DataRow, ByVal couponVoucherNumber As Integer, ByVal refNo As String, ByVal markUsed As Boolean, _
+                                                   ByVal rPromotion As DataRow, ByVal couponVoucherNumber As Integer, ByVal isHeldNumber As Boolean, ByVal refNo As String, ByVal markUsed As Boolean, _
                                                    ByRef resultText As String) As Boolean
         Dim isCoupon As Boolean = (button.DiscountButtonType = DiscountButton_Data.DiscountType.Coupon)
         Dim linkTypeID As Integer = If(isCoupon, 4, 5)
@@ -258,11 +274,11 @@ Partial Module CalculateDiscountModule
         Select Case reuseCoupon
             Case 1, 3, 5
             Case Else
-                If CInt(rCouponVoucher("Used")) <> 0 Then
+                If CInt(rCouponVoucher("Used")) <> 0 AndAlso isHeldNumber = False Then
                     resultText = FrontUtil.POSLanguageFunction.GetLanguageText(10, 24, "คูปองใบนี้ไม่สามารถใช้ได้แล้ว") & " (" & button.CouponHeader & "/" & couponVoucherNumber & ")"
                     Return False
                 End If
-                If markUsed = True Then
+                If markUsed = True AndAlso isHeldNumber = False Then
                     POSDiscountMySQL.InsertUpdateUseStatusVoucherCoupon(clsVariable.POSDBUtil, clsVariable.POSConn, CStr(button.CouponTypeID), couponVoucherNumber, FrontUtil.clsUtilData.POSComputerID)
                 End If
         End Select

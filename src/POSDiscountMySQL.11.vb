@@ -68,4 +68,17 @@ Partial Friend Class POSDiscountMySQL
         End Using
     End Function
 
+    Public Shared Function GetUsedCouponVoucherNumber(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection, ByVal voucherTypeID As Integer) As DataTable
+        ' A number is used while the uses of all computers (Vouchers.Used) add up to more than 0.
+        Dim strSQL As String = "Select VoucherID From Vouchers Where VoucherTypeID = @voucherTypeID Group By VoucherID Having Sum(Used) > 0"
+        Dim dtResult As New DataTable
+        Using cmd As New MySqlCommand(strSQL, objCnn)
+            cmd.Parameters.AddWithValue("@voucherTypeID", voucherTypeID)
+            Using adapter As New MySqlDataAdapter(cmd)
+                adapter.Fill(dtResult)
+            End Using
+        End Using
+        Return dtResult
+    End Function
+
 End Class

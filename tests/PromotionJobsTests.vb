@@ -324,9 +324,9 @@ Public Class PromotionJobsTests
             Assert.Equal(2, button.TotalApplied)
             Assert.Equal({"R1", "R2"}, button.AppliedReferenceNoList.OrderBy(Function(r) r))
 
-            ' A voucher of 30 (number 7 of 1-10, used once) next to the coupon, on its own button.
+            ' A voucher of 30 (numbers 7-8, not reusable) next to the coupon, on its own button.
             Exec("INSERT INTO VoucherDetail(VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader, Activated) VALUES (5042, 5, 'Voucher 5042', 'V5042', 1)")
-            Exec("INSERT INTO VoucherRange(VoucherTypeID, StartNo, EndNo) VALUES (5042, 7, 10)")
+            Exec("INSERT INTO VoucherRange(VoucherTypeID, StartNo, EndNo) VALUES (5042, 7, 8)")
             AddPromotion(5042, 5, 5042, 0, ", DiscountAmount", ", 30")
             Exec("INSERT INTO DiscountButton(ID, Type, Discount, CouponHeader, CouponTypeName, ButtonOrder, ButtonName) VALUES (5042, 6, 0, 'V5042', 'Voucher 5042', 2, 'Voucher 30')")
             Assert.True(fe.OrderModule.AppliedDiscountForTransactionSummaryForWebService(fe.Trans, {5041, 5042}, {"R1", ""}, False, resultText), resultText)
@@ -337,9 +337,17 @@ Public Class PromotionJobsTests
             button = buttons.Single(Function(b) b.PriceGroupID = 5042)
             Assert.Equal(5, button.PriceGroupMode)
             Assert.Equal(1, button.TotalApplied)
-            ' Its number is used now: applied again, it is refused.
-            Assert.False(fe.OrderModule.AppliedDiscountForTransactionSummaryForWebService(fe.Trans, {5042}, {""}, False, resultText))
-            Assert.Contains("V5042/7", resultText)
+            ' Applied again, the sale keeps its own number 7; a second sale gets 8, a third none.
+            Assert.True(fe.OrderModule.AppliedDiscountForTransactionSummaryForWebService(fe.Trans, {5042}, {""}, False, resultText), resultText)
+            Assert.Equal("V5042/7", Assert.Single(fe.Trans.TransactionDiscountDetail.VoucherDetailList).VoucherNo)
+            Dim second As New FrontEnd(db)
+            second.Add("P5001")
+            Assert.True(second.OrderModule.AppliedDiscountForTransactionSummaryForWebService(second.Trans, {5042}, {""}, False, resultText), resultText)
+            Assert.Equal("V5042/8", Assert.Single(second.Trans.TransactionDiscountDetail.VoucherDetailList).VoucherNo)
+            Dim third As New FrontEnd(db)
+            third.Add("P5001")
+            Assert.False(third.OrderModule.AppliedDiscountForTransactionSummaryForWebService(third.Trans, {5042}, {""}, False, resultText))
+            Assert.Contains("(V5042)", resultText)
 
             ' An unknown promotion is refused and named.
             Assert.False(fe.OrderModule.AppliedDiscountForTransactionSummaryForWebService(fe.Trans, {5999}, {""}, False, resultText))
