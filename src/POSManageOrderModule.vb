@@ -1162,7 +1162,7 @@ Public Class POSManageOrderModule
     Public Function ReprintOrder(ByVal transDetail As Data_TransactionDetail, ByVal reprintReason As String, ByVal reprintStaffID As Integer) As Boolean
         Dim frmReprint As New frmReprintOrder(clsVariable, transDetail, reprintStaffID, reprintReason)
         frmReprint.ShowDialog()
-
+        Return True
     End Function
 #End Region
 

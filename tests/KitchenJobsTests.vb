@@ -305,7 +305,7 @@ Public Class KitchenJobsTests
                 shown.Add(f.xptReprintOrderDetail.TableModel.Rows.Count & " " & f.xptReprintOrderDetail.TableModel.Rows(0).Cells(2).Text)
                 f.xcmdOk.PerformClick()
             End Sub)
-        Dim job As String = Assert.Single(NewJobs(Sub() fe.OrderModule.ReprintOrder(fe.Trans, "paper jam", 1)))
+        Dim job As String = Assert.Single(NewJobs(Sub() Assert.True(fe.OrderModule.ReprintOrder(fe.Trans, "paper jam", 1))))
         Assert.Equal({"Coffee", "Tea", "1 Tea"}, shown.ToArray())
         Assert.StartsWith("REPRINT ORDER", job)
         Assert.Contains("Tea", job)
