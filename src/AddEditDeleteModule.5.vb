@@ -375,6 +375,8 @@ Partial Module AddEditDeleteModule
                     Try
                         UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, backUpMySQLConn, otherProductOrderDetail.iOrderID, _
                                     transDetail.TransactionID, transDetail.ComputerID, newOtherProductAmount, otherProductOrderDetail.szOrderComment)
+                        POSDiscountMySQL.UpdatePriceAndAmountInOrderDetailPriceCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, backUpMySQLConn, otherProductOrderDetail.iOrderID, _
+                                    transDetail.TransactionID, transDetail.ComputerID, addOtherProductForm.OtherProductAmount, addOtherProductForm.OtherProductAmount * otherProductOrderDetail.fPricePerUnit, addOtherProductForm.OtherProductAmount * otherProductOrderDetail.fRetailPricePerUnit)
                         backUpMySQLConn.Commit()
                         isBackUpComplete = True
                     Catch ex As Exception

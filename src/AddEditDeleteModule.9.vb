@@ -98,7 +98,7 @@ Partial Module AddEditDeleteModule
                                 totalConvertCommission = Format(priceCommission + vatCommission, "0")
                                 If totalConvertCommission <> priceCommission + vatCommission Then
                                     priceCommission = Format(totalConvertCommission, "0")
-                                    vatCommission = CalculateProductPriceExcludeVAT(priceCommission, clsUtilData.POSShopVAT)
+                                    vatCommission = priceCommission - CalculateProductPriceExcludeVAT(priceCommission, clsUtilData.POSShopVAT)
                                     priceCommission = priceCommission - vatCommission
                                 End If
                             End If

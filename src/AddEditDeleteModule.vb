@@ -552,7 +552,7 @@ Partial Module AddEditDeleteModule
                                                       orderID, transDetail.TransactionID, transDetail.ComputerID, _
                                                       orderData.ProductID, orderData.Amount, orderData.RetailPrice, orderData.ProductPrice, orderData.MinimumPrice, _
                                                       0, "", orderData.VATType, orderData.PromotionID, orderData.PromotionNID, _
-                                                     -1, orderData.OrderStatus, orderData.SaleMode, orderData.PrintStatus, orderData.HasServiceCharge, FrontUtil.clsUtilData.POSStaffData.iStaffID, FrontUtil.clsUtilData.POSComputerID, transDetail.TableID, selSeatID, selGroupNo, dateNow, totalPriceRoundingType, _
+                                                     -1, orderData.OrderStatus, orderData.SaleMode, orderData.HasServiceCharge, orderData.PrintStatus, FrontUtil.clsUtilData.POSStaffData.iStaffID, FrontUtil.clsUtilData.POSComputerID, transDetail.TableID, selSeatID, selGroupNo, dateNow, totalPriceRoundingType, _
                                                      FrontUtil.clsUtilData.dtOrderDetailField)
 
                                 ' The link row stores the parent's order ID, which is how later

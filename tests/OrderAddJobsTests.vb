@@ -224,8 +224,10 @@ Public Class OrderAddJobsTests
     <Fact>
     Public Sub J3_SetProductAddsItsItemsAndGrowsThemTogether()
         Dim fe As New FrontEnd(db)
-        Exec(fe, "INSERT INTO Products(ProductID, ProductCode, ProductName, ProductDeptID, ProductTypeID, ProductSet, VATType, SaleMode1) VALUES " &
-                 "(1020, 'J3SET', 'J3 Set lunch', 1, 1, 1, 1, 1), (1021, 'J3SOUP', 'Soup', 1, 1, 0, 1, 1), (1022, 'J3RICE2', 'Rice', 1, 1, 0, 1, 1)")
+        ' A computer that prints to the kitchen, as its ComputerProperty row gives it to the session.
+        clsUtilData.POSComputerProperty("PrintToKitchen") = 1
+        Exec(fe, "INSERT INTO Products(ProductID, ProductCode, ProductName, ProductDeptID, ProductTypeID, ProductSet, VATType, SaleMode1, PrinterID) VALUES " &
+                 "(1020, 'J3SET', 'J3 Set lunch', 1, 1, 1, 1, 1, '1'), (1021, 'J3SOUP', 'Soup', 1, 1, 0, 1, 1, '1'), (1022, 'J3RICE2', 'Rice', 1, 1, 0, 1, 1, '1')")
         Exec(fe, "INSERT INTO ProductPrice(ProductID, SaleMode, ProductPrice, FromDate, ToDate, MainPrice) VALUES " &
                  "(1020, 1, 99, '2000-01-01', '2099-12-31', 1), (1021, 1, 30, '2000-01-01', '2099-12-31', 1), (1022, 1, 20, '2000-01-01', '2099-12-31', 1)")
         Exec(fe, "INSERT INTO PComponentGroup(PGroupID, ProductID, SaleMode, SetGroupNo, StartDate) VALUES (1020, 1020, 1, 1, '2000-01-01')")
@@ -240,10 +242,16 @@ Public Class OrderAddJobsTests
         End Try
         Dim rows As DataTable = Orders(fe)
         Assert.Equal({"1020:2:99:1", "1021:2:0:-1", "1022:4:0:-1"}, rows.Rows.Cast(Of DataRow).Select(Function(r) r("ProductID") & ":" & CDec(r("Amount")).ToString("0.##") & ":" & CDec(r("Price")).ToString("0.##") & ":" & r("ProductSetType")).ToArray())
+        ' The items have no service charge and are to be printed.
+        Assert.Equal({"0:1", "0:1"}, rows.Rows.Cast(Of DataRow).Skip(1).Select(Function(r) r("HasServiceCharge") & ":" & r("PrintStatus")).ToArray())
+        ' The set's 99 by weight (ex-VAT 28.04 and 37.38): the soup's 42.43 + VAT 2.97 rounded to 45, its VAT
+        ' 45 - 45 / 1.07; the rice the rest of 99 and of VAT 6.93; doubled with the second set.
+        Assert.Equal({"84.1122/5.8878", "113.8878/7.9722"}, fe.Rows("SELECT CommissionPrice, CommissionPriceVAT FROM OrderProductSetLinkDetailFront WHERE TransactionID = " & fe.Trans.TransactionID &
+                     " AND ComputerID = 1 ORDER BY OrderDetailID").Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0)).ToString("0.####") & "/" & CDec(r(1)).ToString("0.####")).ToArray())
         Assert.Equal(198D, fe.Trans.TransactionSummary.fGrandTotalPrice)
         Assert.True(fe.OrderModule.RefreshTransactionOrderAndDiscountDetail(fe.Trans))
         Assert.Equal(198D, fe.Trans.TransactionSummary.fGrandTotalPrice)
-        Assert.Equal(3, fe.Trans.OrderList.Count)
+        Assert.Equal({False, False, False}, fe.Trans.OrderList.Select(Function(o) o.bHasServiceCharge).ToArray())
     End Sub
     <Fact>
     Public Sub J3_FlexibleProductAddsThePickedItemsWithTheSet()
@@ -436,12 +444,24 @@ Public Class OrderAddJobsTests
         ' Cancelled: nothing more and no fault.
         Dialogs.Answer(Of frmAddOtherProduct)(Sub(f) f.xcmdCancel.PerformClick())
         Assert.True(fe.OrderModule.AddOtherProductInTransaction(0, 0, 0, 1, fe.Trans, resultText), resultText)
+        ' One more of the same goes onto its line; on a bill of two orders (one order's price rows are made anew).
+        fe.Add("C001")
+        Dialogs.Answer(Of frmAddOtherProduct)(Sub(f)
+                                                  f.txtOtherProductName.Text = "Birthday candle"
+                                                  f.txtOtherProductAmount.Text = "1"
+                                                  f.txtOtherProductPrice.Text = "12.5"
+                                                  f.txtOtherProductComment.Text = "blue"
+                                                  f.xcmdSubmitOtherProduct.PerformClick()
+                                              End Sub)
+        Assert.True(fe.OrderModule.AddOtherProductInTransaction(0, 0, 0, 1, fe.Trans, resultText), resultText)
 
         Dim rows As DataTable = Orders(fe)
-        Assert.Equal({"0:3:12.5"}, Lines(rows))
+        Assert.Equal({"0:4:12.5", "1:1:50"}, Lines(rows))
         Assert.Equal({"Birthday candle", "blue"}, {CStr(rows.Rows(0)("OtherFoodName")), CStr(rows.Rows(0)("Comment"))})
-        Assert.Equal(37.5D, fe.Trans.TransactionSummary.fGrandTotalPrice)
+        Assert.Equal(100D, fe.Trans.TransactionSummary.fGrandTotalPrice)
+        Assert.Equal(50D, CDec(fe.Rows("SELECT FoodTotalPrice FROM OrderDetailPriceCalculateTemp WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 1 AND OrderID = 1").Rows(0)(0)))
         Assert.True(fe.OrderModule.RefreshTransactionOrderAndDiscountDetail(fe.Trans))
-        Assert.Equal({"Birthday candle:37.5"}, fe.Trans.OrderList.Select(Function(o) o.szProductName & ":" & o.fTotalPrice.ToString("0.##")).ToArray())
+        Assert.Equal({"Birthday candle:50", "Coffee:50"}, fe.Trans.OrderList.Select(Function(o) o.szProductName & ":" & o.fTotalPrice.ToString("0.##")).ToArray())
+        Assert.Equal(100D, fe.Trans.TransactionSummary.fGrandTotalPrice)
     End Sub
 End Class
