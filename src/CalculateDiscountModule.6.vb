@@ -94,6 +94,8 @@ Partial Module CalculateDiscountModule
             If couponDetail.IsManualSelectPromotion = 1 Then
                 'Find Order For Each Promotion Group
                 transOrderID = POSDiscountMySQL.GetOrderApplyForThisPriceGroupInSelectPromotion(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, orderIDApply, discountCalculateID, couponDetail.PriceGroupID, couponDetailCount)
+            Else
+                transOrderID = orderIDApply
             End If
 
             ' OverPrice 0 means no minimum spend, so the coupon always applies. Otherwise the

@@ -369,7 +369,7 @@ Friend Class frmCouponVoucherDiscount
                 ' Only the first row of the promotion detail for the entry's price group is handed
                 ' to the selection dialog. If none is found, the sub exits below.
                 tbPromotionDetail = POSDiscountMySQL.GetPromotionDetail(clsVariable.POSDBUtil, clsVariable.POSConn, couponDetail.PriceGroupID)
-                calDiscountType = POSTypeClass.DiscountType.Voucher
+                calDiscountType = POSTypeClass.DiscountType.Coupon
             Case CV_TYPE_VOUCHER
                 Dim voucherDetail As VoucherDetail_Data
                 couponIndex = -1

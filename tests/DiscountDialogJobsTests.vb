@@ -397,12 +397,12 @@ Public Class DiscountDialogJobsTests
     <Fact>
     Public Sub CouponOfAManualPromotionDiscountsOnlyTheChosenOrder()
         For Each sql As String In {
-            "INSERT INTO VoucherDetail(VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader, ReuseCoupon, Activated, Deleted) VALUES (4003, 4, 'Pick 20%', 'MS4', 1, 1, 0)",
-            "INSERT INTO VoucherRange(VoucherTypeID, StartNo, EndNo) VALUES (4003, 1, 100)",
+            "INSERT INTO VoucherDetail(VoucherTypeID, TypeID, VoucherTypeName, VoucherHeader, ReuseCoupon, Activated, Deleted) VALUES (4003, 4, 'Pick 20%', 'MS4', 1, 1, 0), (4004, 4, 'Tea 20%', 'TE4', 1, 1, 0)",
+            "INSERT INTO VoucherRange(VoucherTypeID, StartNo, EndNo) VALUES (4003, 1, 100), (4004, 1, 100)",
             "INSERT INTO PromotionPriceGroup(PriceGroupID, TypeID, PromotionPriceName, AmountType, PercentDiscount, AllowOtherPromo, IsManualSelectPromotion, PriceFromDate, Activated, Deleted) VALUES " &
-                "(4005, 4, 'Pick 20%', 0, 20, 1, 1, '2000-01-01', 1, 0)",
-            "INSERT INTO PromotionLink(PriceGroupID, LinkID) VALUES (4005, 4003)",
-            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) VALUES (4005, 1, 0), (4005, 2, 0)"}
+                "(4005, 4, 'Pick 20%', 0, 20, 1, 1, '2000-01-01', 1, 0), (4006, 4, 'Tea 20%', 0, 20, 1, 0, '2000-01-01', 1, 0)",
+            "INSERT INTO PromotionLink(PriceGroupID, LinkID) VALUES (4005, 4003), (4006, 4004)",
+            "INSERT INTO PromotionDiscount(PriceGroupID, ProductID, SaleMode) VALUES (4005, 1, 0), (4005, 2, 0), (4006, 2, 0)"}
             db.DBUtil.sqlExecute(sql, db.Conn)
         Next
         Dim fe As New FrontEnd(db)
@@ -430,14 +430,30 @@ Public Class DiscountDialogJobsTests
                     End Sub)
                 f.cmdInsertCouponVoucher.PerformClick()
                 shown.Add(f.xptEditCouponVoucher.TableModel.Rows.Count & " " & f.lblSalePrice.Text)
+                ' MS4's order picked again: the coffee in place of the tea.
+                Dialogs.Answer(Of frmManualSelectOrderForPromotion)(
+                    Sub(m)
+                        ClickCell(m.xptManualSelectOrder, 0, 2)
+                        ClickCell(m.xptManualSelectOrder, 1, 2)
+                        m.xcmdSubmit.PerformClick()
+                    End Sub)
+                ClickCell(f.xptEditCouponVoucher, 0, 3)
+                shown.Add(f.lblSalePrice.Text)
+                ' A coupon that is not picked by hand works on every order: TE4 on the tea.
+                f.txtCouponVoucherHeaderCode.Text = "TE4"
+                f.txtCouponVoucherNumber.Text = "1"
+                f.cmdInsertCouponVoucher.PerformClick()
+                shown.Add(f.lblSalePrice.Text)
                 f.cmdCancel.PerformClick()
             End Sub)
         Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Coupon, 1, trans, resultText), resultText)
-        ' 20 % of the tea's 35.50 is rounded to whole baht.
-        Assert.Equal({"0", "Coffee", "Tea", "1 78.50"}, shown.ToArray())
+        ' 20 % of the tea's 35.50 is rounded to whole baht; 20 % of the coffee's 50 is 10.
+        Assert.Equal({"0", "Coffee", "Tea", "1 78.50", "75.50", "68.50"}, shown.ToArray())
         Dim rows As DataTable = DiscountRows(fe, 4)
-        Assert.Equal(2, CInt(Assert.Single(rows.Rows.Cast(Of DataRow)())("OrderDetailID")))
-        Assert.Equal(2, CInt(Assert.Single(fe.Rows("SELECT OrderDetailID FROM OrderSelectPromotionTemp WHERE PriceGroupID = 4005 AND TransactionID = " & trans.TransactionID).Rows.Cast(Of DataRow)())(0)))
+        Assert.Equal({"1:4005:10", "2:4006:7"}, rows.Rows.Cast(Of DataRow)().Select(Function(r) r("OrderDetailID") & ":" & r("PriceGroupID") & ":" & CDec(r("DiscountPrice")).ToString("0.##")).ToArray())
+        Assert.Equal(1, CInt(Assert.Single(fe.Rows("SELECT OrderDetailID FROM OrderSelectPromotionTemp WHERE PriceGroupID = 4005 AND TransactionID = " & trans.TransactionID).Rows.Cast(Of DataRow)())(0)))
+        Assert.True(fe.OrderModule.RefreshTransactionOrderAndDiscountDetail(trans))
+        Assert.Equal(68.5D, trans.TransactionSummary.fGrandTotalPrice)
     End Sub
 
     ''' <summary>Fast discount buttons 4001-4003: 10 %, member M4002 (expired card) and member M4001.</summary>
