@@ -26,7 +26,7 @@ Public Class OrderAddJobsTests
     End Function
 
     Private Function Orders(ByVal fe As FrontEnd) As DataTable
-        Return fe.Rows("SELECT * FROM OrderDetailFront WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = 1 ORDER BY OrderDetailID")
+        Return fe.Rows("SELECT * FROM OrderDetailFront WHERE TransactionID = " & fe.Trans.TransactionID & " AND ComputerID = " & fe.Trans.ComputerID & " ORDER BY OrderDetailID")
     End Function
 
     <Fact>
@@ -226,9 +226,8 @@ Public Class OrderAddJobsTests
     End Sub
     <Fact>
     Public Sub J3_SetProductAddsItsItemsAndGrowsThemTogether()
-        Dim fe As New FrontEnd(db)
-        ' A computer that prints to the kitchen, as its ComputerProperty row gives it to the session.
-        clsUtilData.POSComputerProperty("PrintToKitchen") = 1
+        ' Computer 2 prints to the kitchen.
+        Dim fe As New FrontEnd(db, computerID:=2)
         Exec(fe, "INSERT INTO Products(ProductID, ProductCode, ProductName, ProductDeptID, ProductTypeID, ProductSet, VATType, SaleMode1, PrinterID) VALUES " &
                  "(1020, 'J3SET', 'J3 Set lunch', 1, 1, 1, 1, 1, '1'), (1021, 'J3SOUP', 'Soup', 1, 1, 0, 1, 1, '1'), (1022, 'J3RICE2', 'Rice', 1, 1, 0, 1, 1, '1')")
         Exec(fe, "INSERT INTO ProductPrice(ProductID, SaleMode, ProductPrice, FromDate, ToDate, MainPrice) VALUES " &
@@ -250,7 +249,7 @@ Public Class OrderAddJobsTests
         ' The set's 99 by weight (ex-VAT 28.04 and 37.38): the soup's 42.43 + VAT 2.97 rounded to 45, its VAT
         ' 45 - 45 / 1.07; the rice the rest of 99 and of VAT 6.93; doubled with the second set.
         Assert.Equal({"84.1122/5.8878", "113.8878/7.9722"}, fe.Rows("SELECT CommissionPrice, CommissionPriceVAT FROM OrderProductSetLinkDetailFront WHERE TransactionID = " & fe.Trans.TransactionID &
-                     " AND ComputerID = 1 ORDER BY OrderDetailID").Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0)).ToString("0.####") & "/" & CDec(r(1)).ToString("0.####")).ToArray())
+                     " AND ComputerID = " & fe.Trans.ComputerID & " ORDER BY OrderDetailID").Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0)).ToString("0.####") & "/" & CDec(r(1)).ToString("0.####")).ToArray())
         Assert.Equal(198D, fe.Trans.TransactionSummary.fGrandTotalPrice)
         Assert.True(fe.OrderModule.RefreshTransactionOrderAndDiscountDetail(fe.Trans))
         Assert.Equal(198D, fe.Trans.TransactionSummary.fGrandTotalPrice)
