@@ -7,7 +7,6 @@ Namespace ExtendedDotNET.Controls
 
     ''' <summary>Border styles of the panel.</summary>
     Public Enum BorderStyle
-        None = 0
         FixedSingle = 1
         Flat = 2
         Bevel = 3
@@ -283,7 +282,7 @@ Namespace ExtendedDotNET.Controls.Panels
                     End Using
                 End Using
             End If
-            If _border AndAlso _borderWidth > 0 AndAlso _style <> ExtendedDotNET.Controls.BorderStyle.None Then
+            If _border AndAlso _borderWidth > 0 Then
                 Using pen As New Pen(_borderColor, _borderWidth)
                     pen.Alignment = PenAlignment.Inset
                     g.DrawRectangle(pen, New Rectangle(0, 0, Width - 1, Height - 1))

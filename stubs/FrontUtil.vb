@@ -410,9 +410,6 @@ Namespace FrontUtil
     Public Class DiscountTypeList
         Inherits List(Of POSTypeClass.DiscountType)
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal discountTypes As IEnumerable(Of POSTypeClass.DiscountType))
             MyBase.New(discountTypes)
         End Sub

@@ -10,7 +10,6 @@ Namespace MyXPButton
         ''' <summary>Outline of the button.</summary>
         Public Enum BtnShape
             Rectangle = 0
-            Ellipse = 1
         End Enum
 
         ''' <summary>Drawing style of the button.</summary>
@@ -120,7 +119,8 @@ Namespace MyXPButton
             End If
             Dim rect As New Rectangle(0, 0, Width - 1, Height - 1)
             If rect.Width < 1 OrElse rect.Height < 1 Then Exit Sub
-            Using path As GraphicsPath = ShapePath(rect)
+            Using path As New GraphicsPath()
+                path.AddRectangle(rect)
                 Using brush As New LinearGradientBrush(rect, _colorA, _colorB, LinearGradientMode.Vertical)
                     g.FillPath(brush, path)
                 End Using
@@ -142,16 +142,6 @@ Namespace MyXPButton
             Dim flags As TextFormatFlags = TextFormatFlags.WordBreak Or TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter
             TextRenderer.DrawText(g, Text, Font, Rectangle.Inflate(rect, -2, -2), If(Enabled, ForeColor, SystemColors.GrayText), flags)
         End Sub
-
-        Private Function ShapePath(ByVal rect As Rectangle) As GraphicsPath
-            Dim path As New GraphicsPath()
-            If _shape = emunType.BtnShape.Ellipse Then
-                path.AddEllipse(rect)
-            Else
-                path.AddRectangle(rect)
-            End If
-            Return path
-        End Function
 
         Private Function AlignedPosition(ByVal size As Size, ByVal align As ContentAlignment) As Point
             Dim x As Integer = (Width - size.Width) \ 2

@@ -844,11 +844,6 @@ Namespace POSDBSQLFront
             CouponPricePromotion = 2
         End Enum
 
-        ''' <summary>Calculation order given to a coupon discount.</summary>
-        Public Enum CouponCalcDiscountType
-            NoDiscount = 0
-        End Enum
-
         ''' <summary>TypeID of a discount row that is given to an order line by a coupon.</summary>
         Public Enum EnumDiscountObject
             OrderDetail = 4
@@ -863,7 +858,6 @@ Namespace POSDBSQLFront
         Public Class POSPTTFeature
             ''' <summary>Where a loyalty reference number was read from.</summary>
             Public Enum ReferenceFromTELROMEXType
-                None = 0
                 TELROMEXStation = 1
                 TELROMEXWallet = 2
             End Enum

@@ -45,29 +45,23 @@ Namespace POSMySQL
             Promotion_Type_Service_Charge = 2
         End Enum
 
-        ''' <summary>Short (1) or long (0) promotion selection.</summary>
+        ''' <summary>Short (1) promotion selection.</summary>
         Public Enum enumShortOrLong
-            [Long] = 0
             [Short] = 1
         End Enum
 
-        ''' <summary>No (0) or yes (1) flags.</summary>
+        ''' <summary>Yes (1) flags.</summary>
         Public Enum enumYesNo
-            No = 0
             Yes = 1
         End Enum
 
         ''' <summary>Promotion types of vouchers (PromotionTypeID).</summary>
         Public Enum enuPromotionType
-            Pay = 1
             Receive = 2
         End Enum
 
         ''' <summary>Reuse kinds of coupons and vouchers (IsReuse).</summary>
         Public Enum enuReuseCV_Type
-            NotReuse = 0
-            ReUsePerDay = 1
-            ReuseAllTime = 2
             ReceiveFromRedeemPoint = 3
             EVoucher = 4
             EVoucher_VoucherOrCoupon_ReceiveFromSystem = 5
@@ -75,7 +69,6 @@ Namespace POSMySQL
 
         ''' <summary>Price a typed-in coupon or voucher discounts from.</summary>
         Public Enum enuInputCV_CalculateDiscountBy
-            SalePrice = 0
             OriginalPrice = 1
         End Enum
 
@@ -86,7 +79,6 @@ Namespace POSMySQL
 
         ''' <summary>VAT display kinds (shop property DisplayReceiptVATableType).</summary>
         Public Enum VATDisplayIncludeType
-            VATDisplayIncludeVAT = 1
             VATDisplayIncludeExcludeVAT = 2
         End Enum
 

@@ -39,9 +39,7 @@ Namespace POSPrintJobOrder
         ''' <summary>Environment variable naming the folder the print jobs are written to.</summary>
         Public Const PRINT_FOLDER_SETTING As String = "POS_PRINTJOB_FOLDER"
 
-        Private ReadOnly dbUtil As POSMySQL.POSControl.CDBUtil
         Private ReadOnly objCnn As MySqlConnection
-        Private ReadOnly isFromWebService As Boolean
 
         ''' <summary>What is printed at the top of a job.</summary>
         Private Class JobHeader
@@ -62,9 +60,7 @@ Namespace POSPrintJobOrder
         End Class
 
         Public Sub New(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, ByVal isFromWebService As Boolean)
-            Me.dbUtil = dbUtil
             Me.objCnn = objCnn
-            Me.isFromWebService = isFromWebService
         End Sub
 
 #Region "Submit and print"

@@ -1,33 +1,26 @@
 ' Stand-in for the third-party grid control library XPTable, which is not to be had here: a small working
 ' replacement. Table is a Control that paints its column headers and rows, selects a row when it is
 ' clicked (or through TableModel.Selections), and raises CellClick, CellButtonClicked, SelectionChanged
-' and the Control events (Click, DoubleClick) with the cell, row and column that were hit.
+' and the Control events (Click, DoubleClick) with the cell that was hit.
 Imports System.Collections.ObjectModel
 Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
 
 Namespace XPTable.Models
 
-    ''' <summary>Which grid lines the table draws.</summary>
+    ''' <summary>Which grid lines the table draws (none when not set).</summary>
     Public Enum GridLines
-        None = 0
-        Columns = 1
-        Rows = 2
         Both = 3
     End Enum
 
-    ''' <summary>The pen style of the grid lines.</summary>
+    ''' <summary>The pen style of the grid lines (solid when not set).</summary>
     Public Enum GridLineStyle
-        Solid = 0
         Dash = 1
         Dot = 2
-        DashDot = 3
-        DashDotDot = 4
     End Enum
 
-    ''' <summary>Horizontal alignment of a column's header and cells.</summary>
+    ''' <summary>Horizontal alignment of a column's header and cells (left when not set).</summary>
     Public Enum ColumnAlignment
-        Left = 0
         Center = 1
         Right = 2
     End Enum
@@ -41,7 +34,7 @@ Namespace XPTable.Models
         Private _visible As Boolean = True
         Private _editable As Boolean = True
         Private _enabled As Boolean = True
-        Private _alignment As ColumnAlignment = ColumnAlignment.Left
+        Private _alignment As ColumnAlignment
         Friend Owner As ColumnModel
 
         ''' <summary>Header text.</summary>
@@ -203,18 +196,14 @@ Namespace XPTable.Models
         End Sub
     End Class
 
-    ''' <summary>One cell of a row: its text, data, check state and whether it can be used.</summary>
+    ''' <summary>One cell of a row: its text, check state and whether it can be used.</summary>
     Public Class Cell
         Private _text As String = ""
-        Private _data As Object
         Private _checked As Boolean
         Private _enabled As Boolean = True
         Private _editable As Boolean = True
         Private _tag As Object
         Friend Owner As Row
-
-        Public Sub New()
-        End Sub
 
         ''' <summary>A cell that shows the given text.</summary>
         Public Sub New(ByVal text As String)
@@ -228,17 +217,6 @@ Namespace XPTable.Models
             End Get
             Set(ByVal value As String)
                 _text = If(value, "")
-                Changed()
-            End Set
-        End Property
-
-        ''' <summary>A value kept with the cell.</summary>
-        Public Property Data() As Object
-            Get
-                Return _data
-            End Get
-            Set(ByVal value As Object)
-                _data = value
                 Changed()
             End Set
         End Property
@@ -290,14 +268,6 @@ Namespace XPTable.Models
         Public ReadOnly Property Row() As Row
             Get
                 Return Owner
-            End Get
-        End Property
-
-        ''' <summary>The position of the cell in its row (-1 when it is in none).</summary>
-        Public ReadOnly Property Index() As Integer
-            Get
-                If Owner Is Nothing Then Return -1
-                Return Owner.Cells.IndexOf(Me)
             End Get
         End Property
 
@@ -510,13 +480,13 @@ Namespace XPTable.Models
         Private _tableModel As TableModel
         Private _alternatingRowColor As Color = Color.Transparent
         Private _gridColor As Color = SystemColors.Control
-        Private _gridLines As GridLines = GridLines.None
-        Private _gridLineStyle As GridLineStyle = GridLineStyle.Solid
+        Private _gridLines As GridLines
+        Private _gridLineStyle As GridLineStyle
         Private _headerFont As Font
         Private _headerStyle As ColumnHeaderStyle = ColumnHeaderStyle.Clickable
         Private _noItemsText As String = "There are no items in this view"
         Private _fullRowSelect As Boolean
-        Private _editStartAction As XPTable.Editors.EditStartAction = XPTable.Editors.EditStartAction.DoubleClick
+        Private _editStartAction As XPTable.Editors.EditStartAction
         Private ReadOnly _vScroll As VScrollBar
         Private _pressedRow As Integer = -1
         Private _pressedColumn As Integer = -1
@@ -697,7 +667,7 @@ Namespace XPTable.Models
 
         Friend Sub SelectionMoved(ByVal rowChanged As Boolean)
             Invalidate()
-            If rowChanged Then RaiseEvent SelectionChanged(Me, New XPTable.Events.SelectionEventArgs(Me))
+            If rowChanged Then RaiseEvent SelectionChanged(Me, New XPTable.Events.SelectionEventArgs())
         End Sub
 
         Private ReadOnly Property HeaderHeightShown() As Integer
@@ -804,9 +774,9 @@ Namespace XPTable.Models
             If Not samePlace Then Exit Sub
             Dim c As Cell = CellAt(rowIndex, columnIndex)
             If c Is Nothing Then Exit Sub
-            RaiseEvent CellClick(Me, New XPTable.Events.CellMouseEventArgs(c, Me, rowIndex, columnIndex, e))
+            RaiseEvent CellClick(Me, New XPTable.Events.CellMouseEventArgs(c, e))
             If IsButtonUsable(columnIndex, c) Then
-                RaiseEvent CellButtonClicked(Me, New XPTable.Events.CellButtonEventArgs(c, columnIndex, rowIndex))
+                RaiseEvent CellButtonClicked(Me, New XPTable.Events.CellButtonEventArgs(c, columnIndex))
             End If
         End Sub
 
@@ -868,7 +838,7 @@ Namespace XPTable.Models
                         End Using
                         If c < row.Cells.Count Then DrawCell(g, row.Cells(c), col, rect, fore)
                         left += col.Width
-                        If _gridLines = GridLines.Columns OrElse _gridLines = GridLines.Both Then
+                        If _gridLines = GridLines.Both Then
                             g.DrawLine(gridPen, left - 1, y, left - 1, y + rowHeight - 1)
                         End If
                     Next
@@ -878,7 +848,7 @@ Namespace XPTable.Models
                         End Using
                     End If
                     y += rowHeight
-                    If _gridLines = GridLines.Rows OrElse _gridLines = GridLines.Both Then
+                    If _gridLines = GridLines.Both Then
                         g.DrawLine(gridPen, 0, y - 1, width, y - 1)
                     End If
                     r += 1
@@ -932,8 +902,6 @@ Namespace XPTable.Editors
 
     ''' <summary>How editing of a cell starts.</summary>
     Public Enum EditStartAction
-        DoubleClick = 0
-        SingleClick = 1
         CustomKey = 2
     End Enum
 
@@ -941,18 +909,16 @@ End Namespace
 
 Namespace XPTable.Events
 
-    ''' <summary>The button cell that was clicked, with its column and row.</summary>
+    ''' <summary>The button cell that was clicked, with its column.</summary>
     Public Class CellButtonEventArgs
         Inherits EventArgs
 
         Private ReadOnly _cell As XPTable.Models.Cell
         Private ReadOnly _column As Integer
-        Private ReadOnly _row As Integer
 
-        Public Sub New(ByVal cell As XPTable.Models.Cell, ByVal column As Integer, ByVal row As Integer)
+        Public Sub New(ByVal cell As XPTable.Models.Cell, ByVal column As Integer)
             _cell = cell
             _column = column
-            _row = row
         End Sub
 
         ''' <summary>The clicked cell.</summary>
@@ -966,59 +932,25 @@ Namespace XPTable.Events
         Public ReadOnly Property Column() As Integer
             Get
                 Return _column
-            End Get
-        End Property
-
-        ''' <summary>The row index of the clicked cell.</summary>
-        Public ReadOnly Property Row() As Integer
-            Get
-                Return _row
             End Get
         End Property
     End Class
 
-    ''' <summary>The cell that was clicked, with its column, row and the mouse data.</summary>
+    ''' <summary>The cell that was clicked, with the mouse data.</summary>
     Public Class CellMouseEventArgs
         Inherits MouseEventArgs
 
         Private ReadOnly _cell As XPTable.Models.Cell
-        Private ReadOnly _table As XPTable.Models.Table
-        Private ReadOnly _row As Integer
-        Private ReadOnly _column As Integer
 
-        Public Sub New(ByVal cell As XPTable.Models.Cell, ByVal table As XPTable.Models.Table, ByVal row As Integer, ByVal column As Integer, ByVal mea As MouseEventArgs)
+        Public Sub New(ByVal cell As XPTable.Models.Cell, ByVal mea As MouseEventArgs)
             MyBase.New(mea.Button, mea.Clicks, mea.X, mea.Y, mea.Delta)
             _cell = cell
-            _table = table
-            _row = row
-            _column = column
         End Sub
 
         ''' <summary>The clicked cell.</summary>
         Public ReadOnly Property Cell() As XPTable.Models.Cell
             Get
                 Return _cell
-            End Get
-        End Property
-
-        ''' <summary>The table that was clicked.</summary>
-        Public ReadOnly Property Table() As XPTable.Models.Table
-            Get
-                Return _table
-            End Get
-        End Property
-
-        ''' <summary>The row index of the clicked cell.</summary>
-        Public ReadOnly Property Row() As Integer
-            Get
-                Return _row
-            End Get
-        End Property
-
-        ''' <summary>The column index of the clicked cell.</summary>
-        Public ReadOnly Property Column() As Integer
-            Get
-                Return _column
             End Get
         End Property
     End Class
@@ -1026,19 +958,6 @@ Namespace XPTable.Events
     ''' <summary>Raised when the selection of a table changes.</summary>
     Public Class SelectionEventArgs
         Inherits EventArgs
-
-        Private ReadOnly _table As XPTable.Models.Table
-
-        Public Sub New(ByVal table As XPTable.Models.Table)
-            _table = table
-        End Sub
-
-        ''' <summary>The table whose selection changed.</summary>
-        Public ReadOnly Property Table() As XPTable.Models.Table
-            Get
-                Return _table
-            End Get
-        End Property
     End Class
 
 End Namespace

@@ -20,14 +20,11 @@ Namespace pRoMiSeProgramProperty
 
         ''' <summary>Values of the shop property DisplayReceiptVATableType.</summary>
         Public Enum EnumPOSShopProperty
-            VATTypeInclude = 1
             VATTypeBreakDown = 2
         End Enum
 
         ''' <summary>What the front program runs for (FrontUtil.clsUtilData.POSFrontProgramFor).</summary>
         Public Enum ProgramFor
-            Restaurant = 0
-            Retail = 1
             Template = 2
         End Enum
 

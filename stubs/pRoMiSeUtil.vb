@@ -54,7 +54,6 @@ Namespace pRoMiSeUtil
 
         ''' <summary>Checker systems of the shop (shop property HasCheckerSystem).</summary>
         Public Enum ShopHasCheckerSystem
-            NoChecker = 0
             HasKDS = 3
         End Enum
 
@@ -67,7 +66,6 @@ Namespace pRoMiSeUtil
 
         ''' <summary>VAT types of a product.</summary>
         Public Enum VATCalType
-            NoVAT = 0
             IncludeVAT = 1
             ExcludeVAT = 2
             CalculateByAddVAT = 3
@@ -147,7 +145,6 @@ Namespace pRoMiSeUtil
         Public Class POSExePara
             ''' <summary>Ways the front locks the sale mode when adding products.</summary>
             Public Enum LockAddSaleMode
-                NONE = 0
                 SALEMODE = 1
             End Enum
         End Class
