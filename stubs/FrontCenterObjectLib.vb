@@ -7,6 +7,7 @@
 '   products (Products of ProductSet 14, 15 or 16) of an order and a free-text comment; FormTouchKeyboard
 '   is an on-screen keyboard for text entry.
 ' The head office is not reachable here: members are searched in the local database only.
+Imports POSMySQL
 Imports POSMySQL.POSControl
 Imports POSTypeClass
 
@@ -14,19 +15,6 @@ Namespace FrontCenterObjectLib
 
     ''' <summary>Helpers shared by the dialogs of this library.</summary>
     Friend Class DialogUtil
-        Friend Shared Function ListWithParameters(ByVal objCnn As MySqlConnection, ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
-            Dim dt As New DataTable
-            Using cmd As New MySqlCommand(sql, objCnn)
-                For i As Integer = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, values(i))
-                Next
-                Using adapter As New MySqlDataAdapter(cmd)
-                    adapter.Fill(dt)
-                End Using
-            End Using
-            Return dt
-        End Function
-
         ''' <summary>Lays out a fixed dialog with OK and Cancel buttons at the bottom right.</summary>
         Friend Shared Sub SetupDialog(ByVal dlg As Form, ByVal title As String, ByVal clientSize As Size, ByVal cmdOK As Button, ByVal cmdCancel As Button)
             dlg.Text = title
@@ -107,9 +95,10 @@ Namespace FrontCenterObjectLib
         End Sub
 
         Private Sub cmdSearch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSearch.Click
-            _result = DialogUtil.ListWithParameters(_conn, DialogUtil.MEMBER_SELECT &
-                "And (m.MemberCode Like @p0 Or m.MemberFirstName Like @p0 Or m.MemberLastName Like @p0) Order By m.MemberCode",
-                "%" & txtSearch.Text.Trim() & "%")
+            Dim args As New SqlArgs
+            Dim word As String = args.Add("%" & txtSearch.Text.Trim() & "%")
+            _result = SqlRun.Query(_conn, Nothing, DialogUtil.MEMBER_SELECT &
+                "And (m.MemberCode Like " & word & " Or m.MemberFirstName Like " & word & " Or m.MemberLastName Like " & word & ") Order By m.MemberCode", args)
             lvwResult.Items.Clear()
             For Each r As DataRow In _result.Rows
                 lvwResult.Items.Add(New ListViewItem(New String() {CStr(r("MemberCode")), CStr(r("MemberFirstName")), CStr(r("MemberLastName")), CStr(r("MemberGroupName"))}))
@@ -155,10 +144,11 @@ Namespace FrontCenterObjectLib
         End Sub
 
         Private Sub cmdSearch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSearch.Click
-            _result = DialogUtil.ListWithParameters(_conn,
+            Dim args As New SqlArgs
+            Dim word As String = args.Add("%" & txtSearch.Text.Trim() & "%")
+            _result = SqlRun.Query(_conn, Nothing,
                 "Select StaffID, StaffCode, StaffFirstName, StaffLastName From Staffs Where Deleted = 0 " &
-                "And (StaffCode Like @p0 Or StaffFirstName Like @p0 Or StaffLastName Like @p0) Order By StaffCode",
-                "%" & txtSearch.Text.Trim() & "%")
+                "And (StaffCode Like " & word & " Or StaffFirstName Like " & word & " Or StaffLastName Like " & word & ") Order By StaffCode", args)
             lvwResult.Items.Clear()
             For Each r As DataRow In _result.Rows
                 lvwResult.Items.Add(New ListViewItem(New String() {CStr(r("StaffCode")), CStr(r("StaffFirstName")), CStr(r("StaffLastName"))}))
@@ -225,15 +215,17 @@ Namespace FrontCenterObjectLib
         End Sub
 
         Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdOK.Click
-            Dim member As DataTable = DialogUtil.ListWithParameters(_conn, DialogUtil.MEMBER_SELECT & "And m.MemberCode = @p0", txtMemberCode.Text.Trim())
+            Dim args As New SqlArgs
+            Dim member As DataTable = SqlRun.Query(_conn, Nothing, DialogUtil.MEMBER_SELECT & "And m.MemberCode = " & args.Add(txtMemberCode.Text.Trim()), args)
             If member.Rows.Count = 0 Then
                 lblError.Text = "No member has this code."
                 Exit Sub
             End If
-            Dim staff As DataTable = DialogUtil.ListWithParameters(_conn,
+            args = New SqlArgs
+            Dim staff As DataTable = SqlRun.Query(_conn, Nothing,
                 "Select s.StaffID From Staffs s Inner Join StaffPermission sp On sp.StaffRoleID = s.StaffRoleID " &
-                "Where s.StaffCode = @p0 And s.StaffPassword = @p1 And s.Deleted = 0 And sp.PermissionName = @p2",
-                txtStaffCode.Text.Trim(), txtPassword.Text, PERMISSION_NAME)
+                "Where s.StaffCode = " & args.Add(txtStaffCode.Text.Trim()) & " And s.StaffPassword = " & args.Add(txtPassword.Text) &
+                " And s.Deleted = 0 And sp.PermissionName = " & args.Add(PERMISSION_NAME), args)
             If staff.Rows.Count = 0 Then
                 lblError.Text = "The staff code or password is not correct, or the staff has no permission."
                 Exit Sub
@@ -269,11 +261,12 @@ Namespace FrontCenterObjectLib
                        ByVal transDetail As Data_TransactionDetail, ByVal commentList As List(Of Data_CommentForOrder), ByVal manualComment As String)
             _commentList = commentList
             _orderDetail = orderDetail
-            _comments = DialogUtil.ListWithParameters(objCnn,
+            Dim args As New SqlArgs
+            Dim saleDate As String = args.Add(transDetail.SaleDate.Date)
+            _comments = SqlRun.Query(objCnn, Nothing,
                 "Select p.ProductID, p.ProductName, p.ProductSet, IfNull(Max(pp.ProductPrice), 0) As ProductPrice From Products p " &
-                "Left Join ProductPrice pp On pp.ProductID = p.ProductID And pp.MainPrice = 1 And pp.FromDate <= @p0 And pp.ToDate >= @p0 " &
-                "Where p.ProductSet In (14, 15, 16) And p.Deleted = 0 Group By p.ProductID, p.ProductName, p.ProductSet Order By p.ProductName",
-                transDetail.SaleDate.Date)
+                "Left Join ProductPrice pp On pp.ProductID = p.ProductID And pp.MainPrice = 1 And pp.FromDate <= " & saleDate & " And pp.ToDate >= " & saleDate & " " &
+                "Where p.ProductSet In (14, 15, 16) And p.Deleted = 0 Group By p.ProductID, p.ProductName, p.ProductSet Order By p.ProductName", args)
             DialogUtil.SetupDialog(Me, "Comment", New Size(460, 420), cmdOK, cmdCancel)
             chkComments.SetBounds(12, 12, 436, 270)
             For Each r As DataRow In _comments.Rows

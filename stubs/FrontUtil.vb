@@ -5,6 +5,7 @@
 ' The links to outside systems (cash card, loyalty, BuzzeBee) are not reachable here and answer as unavailable.
 Imports System.IO
 Imports MySql.Data.MySqlClient
+Imports POSMySQL
 
 Namespace FrontUtil
 
@@ -270,12 +271,10 @@ Namespace FrontUtil
                                                               ByVal productID As Integer, ByVal defaultProductName As String) As String
             Dim langID As Integer = GetLangIDFor(langIDFor)
             If langID <= 0 Then Return defaultProductName
-            Using cmd As New MySqlCommand("SELECT ProductName" & langID & " FROM Products WHERE ProductID = @ProductID", objCnn)
-                cmd.Parameters.AddWithValue("@ProductID", productID)
-                Dim result As Object = cmd.ExecuteScalar()
-                If result Is Nothing OrElse IsDBNull(result) OrElse CStr(result) = "" Then Return defaultProductName
-                Return CStr(result)
-            End Using
+            Dim args As New SqlArgs
+            Dim result As Object = SqlRun.Scalar(objCnn, Nothing, "SELECT ProductName" & langID & " FROM Products WHERE ProductID = " & args.Add(productID), args)
+            If result Is Nothing OrElse CStr(result) = "" Then Return defaultProductName
+            Return CStr(result)
         End Function
 
         ''' <summary>
@@ -327,17 +326,15 @@ Namespace FrontUtil
         ''' <summary>Staff id, code and names read from the Staffs table (an empty staff when not found).</summary>
         Public Function RetrieveStaffDetail(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, ByVal staffID As Integer) As POSTypeClass.Data_StaffDetail
             Dim staff As New POSTypeClass.Data_StaffDetail
-            Using cmd As New MySqlCommand("SELECT StaffID, StaffCode, StaffFirstName, StaffLastName FROM Staffs WHERE StaffID = @StaffID", objCnn)
-                cmd.Parameters.AddWithValue("@StaffID", staffID)
-                Using reader As MySqlDataReader = cmd.ExecuteReader()
-                    If reader.Read() Then
-                        staff.iStaffID = CInt(reader("StaffID"))
-                        staff.szStaffCode = If(IsDBNull(reader("StaffCode")), "", CStr(reader("StaffCode")))
-                        staff.szStaffFirstName = If(IsDBNull(reader("StaffFirstName")), "", CStr(reader("StaffFirstName")))
-                        staff.szStaffLastName = If(IsDBNull(reader("StaffLastName")), "", CStr(reader("StaffLastName")))
-                    End If
-                End Using
-            End Using
+            Dim args As New SqlArgs
+            Dim dt As DataTable = SqlRun.Query(objCnn, Nothing, "SELECT StaffID, StaffCode, StaffFirstName, StaffLastName FROM Staffs WHERE StaffID = " & args.Add(staffID), args)
+            If dt.Rows.Count > 0 Then
+                Dim row As DataRow = dt.Rows(0)
+                staff.iStaffID = CInt(row("StaffID"))
+                staff.szStaffCode = If(IsDBNull(row("StaffCode")), "", CStr(row("StaffCode")))
+                staff.szStaffFirstName = If(IsDBNull(row("StaffFirstName")), "", CStr(row("StaffFirstName")))
+                staff.szStaffLastName = If(IsDBNull(row("StaffLastName")), "", CStr(row("StaffLastName")))
+            End If
             Return staff
         End Function
 

@@ -5,6 +5,7 @@
 '   StaffPermission (StaffRoleID, PermissionName): the permissions that a staff role holds,
 '   ReasonDetail (ReasonID, ReasonGroupID, ReasonText, Deleted): the reasons offered for a kind of authorization.
 ' The dialogs are real Forms; their buttons' Click does the work.
+Imports POSMySQL
 Imports POSMySQL.POSControl
 Imports POSTypeClass
 
@@ -43,9 +44,10 @@ Namespace POSAuthorizeAndMessageModule
         Public Shared Function StaffHasThisPermission(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection, ByVal staffID As Integer,
                                                       ByVal permission As Object, ByVal titleText As String, ByVal messageText As String,
                                                       ByVal showMessage As Boolean) As Boolean
-            Dim dt As DataTable = ListWithParameters(objCnn,
+            Dim args As New SqlArgs
+            Dim dt As DataTable = SqlRun.Query(objCnn, Nothing,
                 "Select Count(*) As NoPermission From Staffs s Inner Join StaffPermission sp On sp.StaffRoleID = s.StaffRoleID " &
-                "Where s.StaffID = @p0 And s.Deleted = 0 And sp.PermissionName = @p1", staffID, permission.ToString())
+                "Where s.StaffID = " & args.Add(staffID) & " And s.Deleted = 0 And sp.PermissionName = " & args.Add(permission.ToString()), args)
             If CInt(dt.Rows(0)("NoPermission")) > 0 Then Return True
             If showMessage Then MessageDialog(messageText, titleText, MessageBoxIcon.Exclamation)
             Return False
@@ -55,7 +57,8 @@ Namespace POSAuthorizeAndMessageModule
         Public Shared Sub SetAuthorizeStaffData(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection, ByVal staffID As Integer,
                                                 ByRef authorizeData As Data_POSAuthorize)
             If authorizeData Is Nothing Then authorizeData = NewAuthorizeData()
-            Dim dt As DataTable = ListWithParameters(objCnn, "Select * From Staffs Where StaffID = @p0", staffID)
+            Dim args As New SqlArgs
+            Dim dt As DataTable = SqlRun.Query(objCnn, Nothing, "Select * From Staffs Where StaffID = " & args.Add(staffID), args)
             If dt.Rows.Count = 0 Then
                 authorizeData.AuthorizeStaffID = -1
                 Exit Sub
@@ -156,19 +159,6 @@ Namespace POSAuthorizeAndMessageModule
             data.AuthorizeStaffLastName = CStr(staffRow("StaffLastName"))
             data.AuthorizeStaffRoleID = CInt(staffRow("StaffRoleID"))
         End Sub
-
-        Friend Shared Function ListWithParameters(ByVal objCnn As MySqlConnection, ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
-            Dim dt As New DataTable
-            Using cmd As New MySqlCommand(sql, objCnn)
-                For i As Integer = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, values(i))
-                Next
-                Using adapter As New MySqlDataAdapter(cmd)
-                    adapter.Fill(dt)
-                End Using
-            End Using
-            Return dt
-        End Function
     End Class
 
     ''' <summary>A message (OK) or question (Yes / No) dialog.</summary>
@@ -287,8 +277,9 @@ Namespace POSAuthorizeAndMessageModule
                 Controls.AddRange(New Control() {lblCode, txtStaffCode, lblPassword, txtPassword})
             End If
             If showReason Then
-                _reasons = POSFrontAuthorizeAndMessage.ListWithParameters(objCnn,
-                    "Select ReasonID, ReasonText From ReasonDetail Where ReasonGroupID = @p0 And Deleted = 0 Order By ReasonID", reasonGroupID)
+                Dim args As New SqlArgs
+                _reasons = SqlRun.Query(objCnn, Nothing,
+                    "Select ReasonID, ReasonText From ReasonDetail Where ReasonGroupID = " & args.Add(reasonGroupID) & " And Deleted = 0 Order By ReasonID", args)
                 chkReasons.Name = "chkReasons"
                 chkReasons.CheckOnClick = True
                 For Each r As DataRow In _reasons.Rows
@@ -324,11 +315,12 @@ Namespace POSAuthorizeAndMessageModule
             Dim data As Data_POSAuthorize = POSFrontAuthorizeAndMessage.NewAuthorizeData()
             If _askStaff Then
                 Dim staff As DataTable
+                Dim args As New SqlArgs
                 If txtStaffCode.Text.Trim() = "" AndAlso Not _requirePassword Then
-                    staff = POSFrontAuthorizeAndMessage.ListWithParameters(_conn, "Select * From Staffs Where StaffID = @p0 And Deleted = 0", _currentStaffID)
+                    staff = SqlRun.Query(_conn, Nothing, "Select * From Staffs Where StaffID = " & args.Add(_currentStaffID) & " And Deleted = 0", args)
                 Else
-                    staff = POSFrontAuthorizeAndMessage.ListWithParameters(_conn,
-                        "Select * From Staffs Where StaffCode = @p0 And StaffPassword = @p1 And Deleted = 0", txtStaffCode.Text.Trim(), txtPassword.Text)
+                    staff = SqlRun.Query(_conn, Nothing,
+                        "Select * From Staffs Where StaffCode = " & args.Add(txtStaffCode.Text.Trim()) & " And StaffPassword = " & args.Add(txtPassword.Text) & " And Deleted = 0", args)
                 End If
                 If staff.Rows.Count = 0 Then
                     lblError.Text = "The staff code or password is not correct."

@@ -12,6 +12,7 @@ Imports System.Globalization
 Imports System.IO
 Imports System.Text
 Imports MySql.Data.MySqlClient
+Imports POSMySQL
 
 Namespace POSPrintJobOrder
 
@@ -78,10 +79,10 @@ Namespace POSPrintJobOrder
             Try
                 Dim dtOrder As DataTable = ListOrders(transID, transComID, Nothing, " AND od.OrderStatusID IN (2, 7) ")
 
-                ExecuteSQL("Update OrderDetailFront Set SubmitOrderDateTime = IF(OrderStatusID = 2, NOW(), SubmitOrderDateTime), " & _
-                           "OrderStatusID = CASE OrderStatusID WHEN 2 THEN 1 ELSE 5 END " & _
-                           "Where TransactionID = @transID AND ComputerID = @comID AND OrderStatusID IN (2, 7)", _
-                           "@transID", transID, "@comID", transComID)
+                Dim args As New SqlArgs
+                SqlRun.Execute(objCnn, Nothing, "Update OrderDetailFront Set SubmitOrderDateTime = IF(OrderStatusID = 2, NOW(), SubmitOrderDateTime), " & _
+                               "OrderStatusID = CASE OrderStatusID WHEN 2 THEN 1 ELSE 5 END " & _
+                               "Where TransactionID = " & args.Add(transID) & " AND ComputerID = " & args.Add(transComID) & " AND OrderStatusID IN (2, 7)", args)
 
                 If Not isSaveOrderOnly Then
                     Dim header As JobHeader = NewHeader("ORDER", 0, transID, transComID, saleMode, tableID, "", 0, "", _
@@ -92,12 +93,10 @@ Namespace POSPrintJobOrder
                     Next
                     Dim printedOrderIDs As List(Of Integer) = PrintOrdersByPrinter(header, printRows, True, True)
                     If printedOrderIDs.Count > 0 Then
-                        Using cmd As MySqlCommand = NewCommand("", "@transID", transID, "@comID", transComID)
-                            cmd.CommandText = "Update OrderDetailFront Set PrintStatus = 2, PrinterID = IF(PrinterID IN ('', '0'), IFNULL((Select p.PrinterID " & _
-                                              "From Products p Where p.ProductID = OrderDetailFront.ProductID), ''), PrinterID) Where TransactionID = @transID AND ComputerID = @comID " & _
-                                              "AND OrderDetailID IN (" & AddListParameters(cmd, "@order", printedOrderIDs) & ")"
-                            cmd.ExecuteNonQuery()
-                        End Using
+                        args = New SqlArgs
+                        SqlRun.Execute(objCnn, Nothing, "Update OrderDetailFront Set PrintStatus = 2, PrinterID = IF(PrinterID IN ('', '0'), IFNULL((Select p.PrinterID " & _
+                                       "From Products p Where p.ProductID = OrderDetailFront.ProductID), ''), PrinterID) Where TransactionID = " & args.Add(transID) & _
+                                       " AND ComputerID = " & args.Add(transComID) & " AND OrderDetailID IN " & args.AddList(printedOrderIDs.ToArray()), args)
                     End If
                 End If
             Catch ex As Exception
@@ -194,11 +193,9 @@ Namespace POSPrintJobOrder
         Public Function GetNoOfPrintNoInPrintJobOrder(ByVal groupOfOrderFromComputerID As String) As Integer
             Dim computerIDs As List(Of Integer) = ParseIDList(groupOfOrderFromComputerID)
             If computerIDs.Count = 0 Then Return 0
-            Using cmd As MySqlCommand = NewCommand("")
-                cmd.CommandText = "Select Count(Distinct TransactionID, ComputerID, PrintNo) From PrintJobOrderDetailFront " & _
-                                  "Where IsPrintSummary = 0 AND OrderComputerID IN (" & AddListParameters(cmd, "@com", computerIDs) & ")"
-                Return CInt(cmd.ExecuteScalar())
-            End Using
+            Dim args As New SqlArgs
+            Return CInt(SqlRun.Scalar(objCnn, Nothing, "Select Count(Distinct TransactionID, ComputerID, PrintNo) From PrintJobOrderDetailFront " & _
+                                      "Where IsPrintSummary = 0 AND OrderComputerID IN " & args.AddList(computerIDs.ToArray()), args))
         End Function
 
 #End Region
@@ -223,13 +220,13 @@ Namespace POSPrintJobOrder
                 End If
                 Dim newRows As New List(Of DataRow)
                 For Each row As DataRow In dtOrder.Rows
-                    Dim inserted As Integer = ExecuteSQL("Insert INTO KDS_OrderProcessDetailFront(TransactionID, ComputerID, OrderDetailID, ProductID, Amount, " & _
-                                                         "OrderComment, TableID, ProcessStatus, SubmitOrderDateTime) " & _
-                                                         "Select @transID, @comID, @orderID, @productID, @amount, @comment, @tableID, 0, NOW() " & _
-                                                         "From DUAL Where NOT EXISTS (Select 1 From KDS_OrderProcessDetailFront Where TransactionID = @transID " & _
-                                                         "AND ComputerID = @comID AND OrderDetailID = @orderID)", _
-                                                         "@transID", transID, "@comID", transComID, "@orderID", row("OrderDetailID"), "@productID", row("ProductID"), _
-                                                         "@amount", row("Amount"), "@comment", If(IsDBNull(row("Comment")), "", row("Comment")), "@tableID", tableID)
+                    Dim args As New SqlArgs
+                    Dim t As String = args.Add(transID), c As String = args.Add(transComID), o As String = args.Add(row("OrderDetailID"))
+                    Dim inserted As Integer = SqlRun.Execute(objCnn, Nothing, "Insert INTO KDS_OrderProcessDetailFront(TransactionID, ComputerID, OrderDetailID, ProductID, Amount, " & _
+                                                             "OrderComment, TableID, ProcessStatus, SubmitOrderDateTime) Select " & t & ", " & c & ", " & o & ", " & _
+                                                             args.Add(row("ProductID")) & ", " & args.Add(row("Amount")) & ", " & args.Add(If(IsDBNull(row("Comment")), "", row("Comment"))) & _
+                                                             ", " & args.Add(tableID) & ", 0, NOW() From DUAL Where NOT EXISTS (Select 1 From KDS_OrderProcessDetailFront " & _
+                                                             "Where TransactionID = " & t & " AND ComputerID = " & c & " AND OrderDetailID = " & o & ")", args)
                     If inserted > 0 Then newRows.Add(row)
                 Next
                 If newRows.Count > 0 Then
@@ -271,8 +268,9 @@ Namespace POSPrintJobOrder
         ''' message to the screens is not sent: there are no screens here.
         ''' </summary>
         Public Sub InsertKDSRefreshDataForDisplayQueueAndSendMessage(ByVal transID As Integer, ByVal transComID As Integer, ByVal computerID As Integer)
-            ExecuteSQL("Insert INTO KDS_RefreshDisplayData(FromComputerID, TransactionID, ComputerID, RefreshData, InsertDateTime) " & _
-                       "Values(@fromComID, @transID, @comID, '', NOW())", "@fromComID", computerID, "@transID", transID, "@comID", transComID)
+            Dim args As New SqlArgs
+            SqlRun.Execute(objCnn, Nothing, "Insert INTO KDS_RefreshDisplayData(FromComputerID, TransactionID, ComputerID, RefreshData, InsertDateTime) " & _
+                           "Values(" & args.Add(computerID) & ", " & args.Add(transID) & ", " & args.Add(transComID) & ", '', NOW())", args)
         End Sub
 
         ''' <summary>
@@ -284,16 +282,18 @@ Namespace POSPrintJobOrder
             If Not Date.TryParseExact(Trim(updateDateTime).Trim("'"c), "yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture, DateTimeStyles.None, insertDate) Then
                 insertDate = Now
             End If
-            ExecuteSQL("Insert INTO KDS_RefreshDisplayData(FromComputerID, TransactionID, ComputerID, RefreshData, InsertDateTime) " & _
-                       "Values(@fromComID, 0, 0, @data, @insertDate)", "@fromComID", computerID, "@data", refreshData, "@insertDate", insertDate)
+            Dim args As New SqlArgs
+            SqlRun.Execute(objCnn, Nothing, "Insert INTO KDS_RefreshDisplayData(FromComputerID, TransactionID, ComputerID, RefreshData, InsertDateTime) " & _
+                           "Values(" & args.Add(computerID) & ", 0, 0, " & args.Add(refreshData) & ", " & args.Add(insertDate) & ")", args)
         End Sub
 
         ''' <summary>Sends the KDS lines to a printer until cleared: the new redirect is kept in KDS_RedirectToPrinter.</summary>
         Public Function KDS_SetKDSRedirectToPrinter(ByVal staffID As Integer, ByVal toPrinterID As Integer, ByRef resultText As String) As Boolean
             Try
                 ClearActiveRedirect(staffID)
-                ExecuteSQL("Insert INTO KDS_RedirectToPrinter(ToPrinterID, IsActive, SetStaffID, SetDateTime) Values(@printerID, 1, @staffID, NOW())", _
-                           "@printerID", toPrinterID, "@staffID", staffID)
+                Dim args As New SqlArgs
+                SqlRun.Execute(objCnn, Nothing, "Insert INTO KDS_RedirectToPrinter(ToPrinterID, IsActive, SetStaffID, SetDateTime) Values(" & _
+                               args.Add(toPrinterID) & ", 1, " & args.Add(staffID) & ", NOW())", args)
             Catch ex As Exception
                 resultText = ex.Message
                 Return False
@@ -319,8 +319,8 @@ Namespace POSPrintJobOrder
         ''' Data_RedirectPrinterTo has no fields yet, so redirectToPrinter is only created, not filled.
         ''' </summary>
         Public Function KDS_IsKDSRedirectToPrinter(ByRef redirectToPrinter As POSTypeClass.Data_RedirectPrinterTo) As Boolean
-            Dim dt As DataTable = ListSQL("Select ToPrinterID, SetStaffID, SetDateTime From KDS_RedirectToPrinter Where IsActive = 1 " & _
-                                          "Order By RedirectID DESC Limit 1")
+            Dim dt As DataTable = SqlRun.Query(objCnn, Nothing, "Select ToPrinterID, SetStaffID, SetDateTime From KDS_RedirectToPrinter Where IsActive = 1 " & _
+                                               "Order By RedirectID DESC Limit 1", Nothing)
             If dt.Rows.Count = 0 Then Return False
             If redirectToPrinter Is Nothing Then redirectToPrinter = New POSTypeClass.Data_RedirectPrinterTo
             Return True
@@ -328,17 +328,18 @@ Namespace POSPrintJobOrder
 
         ''' <summary>The printer of the latest redirect, whether still set or cleared; 0 when there was none.</summary>
         Public Function KDS_GetLastKDSRedirectToPrinterID() As Integer
-            Dim dt As DataTable = ListSQL("Select ToPrinterID From KDS_RedirectToPrinter Order By RedirectID DESC Limit 1")
+            Dim dt As DataTable = SqlRun.Query(objCnn, Nothing, "Select ToPrinterID From KDS_RedirectToPrinter Order By RedirectID DESC Limit 1", Nothing)
             If dt.Rows.Count = 0 Then Return 0
             Return CInt(dt.Rows(0)("ToPrinterID"))
         End Function
 
         Private Sub ClearActiveRedirect(ByVal staffID As Integer)
-            ExecuteSQL("Update KDS_RedirectToPrinter Set IsActive = 0, ClearStaffID = @staffID, ClearDateTime = NOW() Where IsActive = 1", "@staffID", staffID)
+            Dim args As New SqlArgs
+            SqlRun.Execute(objCnn, Nothing, "Update KDS_RedirectToPrinter Set IsActive = 0, ClearStaffID = " & args.Add(staffID) & ", ClearDateTime = NOW() Where IsActive = 1", args)
         End Sub
 
         Private Function GetActiveRedirectPrinterID() As Integer
-            Dim dt As DataTable = ListSQL("Select ToPrinterID From KDS_RedirectToPrinter Where IsActive = 1 Order By RedirectID DESC Limit 1")
+            Dim dt As DataTable = SqlRun.Query(objCnn, Nothing, "Select ToPrinterID From KDS_RedirectToPrinter Where IsActive = 1 Order By RedirectID DESC Limit 1", Nothing)
             If dt.Rows.Count = 0 Then Return 0
             Return CInt(dt.Rows(0)("ToPrinterID"))
         End Function
@@ -398,11 +399,11 @@ Namespace POSPrintJobOrder
                 Dim printNo As Integer = PrintJob(header, printerRows.Key, CStr(printerRows.Key), printerRows.Value, False, isRecordPrintNo)
                 If isSubmitJob Then
                     For Each row As DataRow In printerRows.Value
-                        ExecuteSQL("Insert INTO PrintJobOrderDetailFront(TransactionID, ComputerID, OrderDetailID, PrintNo, PrinterID, OrderComputerID, " & _
-                                   "IsPrintSummary, JobOrderStatus, InsertDateTime, PrintDateTime) " & _
-                                   "Values(@transID, @comID, @orderID, @printNo, @printerID, @orderComID, 0, 2, NOW(), NOW())", _
-                                   "@transID", header.TransactionID, "@comID", header.ComputerID, "@orderID", row("OrderDetailID"), "@printNo", printNo, _
-                                   "@printerID", printerRows.Key, "@orderComID", row("OrderComputerID"))
+                        Dim args As New SqlArgs
+                        SqlRun.Execute(objCnn, Nothing, "Insert INTO PrintJobOrderDetailFront(TransactionID, ComputerID, OrderDetailID, PrintNo, PrinterID, OrderComputerID, " & _
+                                       "IsPrintSummary, JobOrderStatus, InsertDateTime, PrintDateTime) Values(" & args.Add(header.TransactionID) & ", " & _
+                                       args.Add(header.ComputerID) & ", " & args.Add(row("OrderDetailID")) & ", " & args.Add(printNo) & ", " & _
+                                       args.Add(printerRows.Key) & ", " & args.Add(row("OrderComputerID")) & ", 0, 2, NOW(), NOW())", args)
                     Next
                 End If
             Next
@@ -417,9 +418,9 @@ Namespace POSPrintJobOrder
                                   ByVal withPrice As Boolean, ByVal isRecordPrintNo As Boolean) As Integer
             Dim printNo As Integer = 0
             If isRecordPrintNo Then
-                printNo = CInt(ListSQL("Select IFNULL(Max(PrintNo), 0) + 1 As NewPrintNo From OrderPrintNoRecordFront " & _
-                                       "Where TransactionID = @transID AND ComputerID = @comID", _
-                                       "@transID", header.TransactionID, "@comID", header.ComputerID).Rows(0)("NewPrintNo"))
+                Dim args As New SqlArgs
+                printNo = CInt(SqlRun.Scalar(objCnn, Nothing, "Select IFNULL(Max(PrintNo), 0) + 1 From OrderPrintNoRecordFront " & _
+                                             "Where TransactionID = " & args.Add(header.TransactionID) & " AND ComputerID = " & args.Add(header.ComputerID), args))
             End If
             Dim printTime As Date = Now
             Dim inv As CultureInfo = CultureInfo.InvariantCulture
@@ -465,10 +466,11 @@ Namespace POSPrintJobOrder
             File.WriteAllText(Path.Combine(folder, fileName), text.ToString(), New UTF8Encoding(False))
 
             If isRecordPrintNo Then
-                ExecuteSQL("Insert INTO OrderPrintNoRecordFront(TransactionID, ComputerID, PrintNo, PrinterID, FrontFunctionID, FromComputerID, StaffID, " & _
-                           "PrintDateTime, JobFileName) Values(@transID, @comID, @printNo, @printerID, @functionID, @fromComID, @staffID, NOW(), @fileName)", _
-                           "@transID", header.TransactionID, "@comID", header.ComputerID, "@printNo", printNo, "@printerID", printerID, _
-                           "@functionID", header.FrontFunctionID, "@fromComID", header.FromComputerID, "@staffID", header.StaffID, "@fileName", fileName)
+                Dim args As New SqlArgs
+                SqlRun.Execute(objCnn, Nothing, "Insert INTO OrderPrintNoRecordFront(TransactionID, ComputerID, PrintNo, PrinterID, FrontFunctionID, FromComputerID, StaffID, " & _
+                               "PrintDateTime, JobFileName) Values(" & args.Add(header.TransactionID) & ", " & args.Add(header.ComputerID) & ", " & args.Add(printNo) & ", " & _
+                               args.Add(printerID) & ", " & args.Add(header.FrontFunctionID) & ", " & args.Add(header.FromComputerID) & ", " & args.Add(header.StaffID) & _
+                               ", NOW(), " & args.Add(fileName) & ")", args)
             End If
             Return printNo
         End Function
@@ -483,60 +485,17 @@ Namespace POSPrintJobOrder
         ''' so it prints on its product's printers.
         ''' </summary>
         Private Function ListOrders(ByVal transID As Integer, ByVal transComID As Integer, ByVal orderIDs As List(Of Integer), ByVal condition As String) As DataTable
-            Using cmd As MySqlCommand = NewCommand("", "@transID", transID, "@comID", transComID)
-                Dim sql As String = "Select od.OrderDetailID, od.ProductID, od.Amount, od.Price, od.Comment, " & _
-                                    "IF(od.PrinterID IN ('', '0'), IFNULL(p.PrinterID, ''), od.PrinterID) As PrinterID, od.OrderStatusID, od.PrintStatus, " & _
-                                    "od.OrderComputerID, IF(od.ProductID = 0, od.OtherFoodName, p.ProductName) As ProductName " & _
-                                    "From OrderDetailFront od LEFT OUTER JOIN Products p ON p.ProductID = od.ProductID " & _
-                                    "Where od.TransactionID = @transID AND od.ComputerID = @comID " & condition
-                If orderIDs IsNot Nothing Then
-                    If orderIDs.Count = 0 Then orderIDs = New List(Of Integer)(New Integer() {-1})
-                    sql &= " AND od.OrderDetailID IN (" & AddListParameters(cmd, "@order", orderIDs) & ") "
-                End If
-                cmd.CommandText = sql & " Order By od.OrderDetailID"
-                Dim dt As New DataTable
-                Using adapter As New MySqlDataAdapter(cmd)
-                    adapter.Fill(dt)
-                End Using
-                dt.Columns("Amount").ReadOnly = False
-                dt.Columns("Comment").ReadOnly = False
-                Return dt
-            End Using
-        End Function
-
-        ''' <summary>A command on the connection with the parameters given as name, value pairs.</summary>
-        Private Function NewCommand(ByVal sql As String, ByVal ParamArray nameValue() As Object) As MySqlCommand
-            Dim cmd As New MySqlCommand(sql, objCnn)
-            For i As Integer = 0 To nameValue.Length - 2 Step 2
-                cmd.Parameters.AddWithValue(CStr(nameValue(i)), nameValue(i + 1))
-            Next
-            Return cmd
-        End Function
-
-        Private Function ExecuteSQL(ByVal sql As String, ByVal ParamArray nameValue() As Object) As Integer
-            Using cmd As MySqlCommand = NewCommand(sql, nameValue)
-                Return cmd.ExecuteNonQuery()
-            End Using
-        End Function
-
-        Private Function ListSQL(ByVal sql As String, ByVal ParamArray nameValue() As Object) As DataTable
-            Dim dt As New DataTable
-            Using cmd As MySqlCommand = NewCommand(sql, nameValue)
-                Using adapter As New MySqlDataAdapter(cmd)
-                    adapter.Fill(dt)
-                End Using
-            End Using
+            Dim args As New SqlArgs
+            Dim sql As String = "Select od.OrderDetailID, od.ProductID, od.Amount, od.Price, od.Comment, " & _
+                                "IF(od.PrinterID IN ('', '0'), IFNULL(p.PrinterID, ''), od.PrinterID) As PrinterID, od.OrderStatusID, od.PrintStatus, " & _
+                                "od.OrderComputerID, IF(od.ProductID = 0, od.OtherFoodName, p.ProductName) As ProductName " & _
+                                "From OrderDetailFront od LEFT OUTER JOIN Products p ON p.ProductID = od.ProductID " & _
+                                "Where od.TransactionID = " & args.Add(transID) & " AND od.ComputerID = " & args.Add(transComID) & " " & condition
+            If orderIDs IsNot Nothing Then sql &= " AND od.OrderDetailID IN " & args.AddList(orderIDs.ToArray()) & " "
+            Dim dt As DataTable = SqlRun.Query(objCnn, Nothing, sql & " Order By od.OrderDetailID", args)
+            dt.Columns("Amount").ReadOnly = False
+            dt.Columns("Comment").ReadOnly = False
             Return dt
-        End Function
-
-        ''' <summary>Adds one parameter per value and returns their names joined for an IN list.</summary>
-        Private Shared Function AddListParameters(ByVal cmd As MySqlCommand, ByVal prefix As String, ByVal values As List(Of Integer)) As String
-            Dim names As New List(Of String)
-            For i As Integer = 0 To values.Count - 1
-                names.Add(prefix & i)
-                cmd.Parameters.AddWithValue(prefix & i, values(i))
-            Next
-            Return String.Join(", ", names)
         End Function
 
         ''' <summary>The whole numbers of a comma list such as "12, 15".</summary>

@@ -5,6 +5,7 @@
 ' is found and nothing is sent. The prepaid top-up of an ordered product is kept in the local database
 ' (OrderPrepaidTopupInfoFront), where the project reads and deletes it.
 Imports MySql.Data.MySqlClient
+Imports POSMySQL
 
 Namespace POSRedeemPoint
 
@@ -51,17 +52,10 @@ Namespace POSRedeemPoint
                                                                   ByVal memberID As Integer, ByVal topupAmount As Decimal, ByVal topupPrice As Decimal, _
                                                                   ByVal dtPrepaidSetting As DataTable, ByRef resultText As String) As Boolean
             Try
-                Using cmd As New MySqlCommand("Insert INTO OrderPrepaidTopupInfoFront(TransactionID, ComputerID, OrderDetailID, ForSystemType, " & _
-                                              "MemberID, TopupAmount, TopupPrice, InsertDateTime) " & _
-                                              "Values(@transID, @comID, @orderID, 0, @memberID, @amount, @price, NOW())", objCnn)
-                    cmd.Parameters.AddWithValue("@transID", transID)
-                    cmd.Parameters.AddWithValue("@comID", transComID)
-                    cmd.Parameters.AddWithValue("@orderID", orderID)
-                    cmd.Parameters.AddWithValue("@memberID", memberID)
-                    cmd.Parameters.AddWithValue("@amount", topupAmount)
-                    cmd.Parameters.AddWithValue("@price", topupPrice)
-                    cmd.ExecuteNonQuery()
-                End Using
+                Dim args As New SqlArgs
+                SqlRun.Execute(objCnn, Nothing, "Insert INTO OrderPrepaidTopupInfoFront(TransactionID, ComputerID, OrderDetailID, ForSystemType, " & _
+                               "MemberID, TopupAmount, TopupPrice, InsertDateTime) Values(" & args.Add(transID) & ", " & args.Add(transComID) & ", " & _
+                               args.Add(orderID) & ", 0, " & args.Add(memberID) & ", " & args.Add(topupAmount) & ", " & args.Add(topupPrice) & ", NOW())", args)
             Catch ex As Exception
                 resultText = ex.Message
                 Return False

@@ -3,6 +3,7 @@
 ' shop, sale date and staff member with the staff member's QueueNo, the PreviousQueueNo held before the
 ' order that moved it, and that order (TransactionID, ComputerID, OrderDetailID).
 Imports MySql.Data.MySqlClient
+Imports POSMySQL
 
 Namespace pRoMiSeStaffQueue
 
@@ -15,16 +16,10 @@ Namespace pRoMiSeStaffQueue
         Public Shared Sub SetCurrentStaffWorkingQueueToPrevious(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, ByVal objTrans As MySqlTransaction, _
                                                                 ByVal transID As Integer, ByVal transComID As Integer, ByVal orderID As Integer, _
                                                                 ByVal shopID As Integer, ByVal saleDate As Date)
-            Using cmd As New MySqlCommand("Update StaffWorkingQueue Set QueueNo = PreviousQueueNo, TransactionID = 0, ComputerID = 0, OrderDetailID = 0, " & _
-                                          "UpdateDateTime = NOW() Where ShopID = @shopID AND SaleDate = @saleDate AND TransactionID = @transID " & _
-                                          "AND ComputerID = @comID AND OrderDetailID = @orderID", objCnn, objTrans)
-                cmd.Parameters.AddWithValue("@shopID", shopID)
-                cmd.Parameters.AddWithValue("@saleDate", saleDate.Date)
-                cmd.Parameters.AddWithValue("@transID", transID)
-                cmd.Parameters.AddWithValue("@comID", transComID)
-                cmd.Parameters.AddWithValue("@orderID", orderID)
-                cmd.ExecuteNonQuery()
-            End Using
+            Dim args As New SqlArgs
+            SqlRun.Execute(objCnn, objTrans, "Update StaffWorkingQueue Set QueueNo = PreviousQueueNo, TransactionID = 0, ComputerID = 0, OrderDetailID = 0, " & _
+                           "UpdateDateTime = NOW() Where ShopID = " & args.Add(shopID) & " AND SaleDate = " & args.Add(saleDate.Date) & " AND TransactionID = " & _
+                           args.Add(transID) & " AND ComputerID = " & args.Add(transComID) & " AND OrderDetailID = " & args.Add(orderID), args)
         End Sub
 
     End Class

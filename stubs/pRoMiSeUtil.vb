@@ -275,10 +275,8 @@ Namespace pRoMiSeUtil
 
         ''' <summary>True when the connection's database has a table of this name.</summary>
         Public Function IsTableExist(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, ByVal tableName As String) As Boolean
-            Using cmd As New MySqlCommand("SELECT COUNT(*) FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = @TableName", objCnn)
-                cmd.Parameters.AddWithValue("@TableName", tableName)
-                Return CInt(cmd.ExecuteScalar()) > 0
-            End Using
+            Dim args As New POSMySQL.SqlArgs
+            Return CInt(POSMySQL.SqlRun.Scalar(objCnn, Nothing, "SELECT COUNT(*) FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = " & args.Add(tableName), args)) > 0
         End Function
 
         ''' <summary>
