@@ -202,7 +202,6 @@ Namespace XPTable.Models
         Private _checked As Boolean
         Private _enabled As Boolean = True
         Private _editable As Boolean = True
-        Private _tag As Object
         Friend Owner As Row
 
         ''' <summary>A cell that shows the given text.</summary>
@@ -254,16 +253,6 @@ Namespace XPTable.Models
             End Set
         End Property
 
-        ''' <summary>Any object that the caller keeps with the cell.</summary>
-        Public Property Tag() As Object
-            Get
-                Return _tag
-            End Get
-            Set(ByVal value As Object)
-                _tag = value
-            End Set
-        End Property
-
         ''' <summary>The row that holds the cell.</summary>
         Public ReadOnly Property Row() As Row
             Get
@@ -311,7 +300,6 @@ Namespace XPTable.Models
     Public Class Row
         Private ReadOnly _cells As CellCollection
         Private _foreColor As Color = Color.Empty
-        Private _tag As Object
         Friend Owner As TableModel
 
         Public Sub New()
@@ -333,16 +321,6 @@ Namespace XPTable.Models
             Set(ByVal value As Color)
                 _foreColor = value
                 Changed()
-            End Set
-        End Property
-
-        ''' <summary>Any object that the caller keeps with the row.</summary>
-        Public Property Tag() As Object
-            Get
-                Return _tag
-            End Get
-            Set(ByVal value As Object)
-                _tag = value
             End Set
         End Property
 
