@@ -54,7 +54,6 @@ Namespace pRoMiSeUtil
 
         ''' <summary>Checker systems of the shop (shop property HasCheckerSystem).</summary>
         Public Enum ShopHasCheckerSystem
-            NoChecker = 0
             HasKDS = 3
         End Enum
 
@@ -67,7 +66,6 @@ Namespace pRoMiSeUtil
 
         ''' <summary>VAT types of a product.</summary>
         Public Enum VATCalType
-            NoVAT = 0
             IncludeVAT = 1
             ExcludeVAT = 2
             CalculateByAddVAT = 3
@@ -147,7 +145,6 @@ Namespace pRoMiSeUtil
         Public Class POSExePara
             ''' <summary>Ways the front locks the sale mode when adding products.</summary>
             Public Enum LockAddSaleMode
-                NONE = 0
                 SALEMODE = 1
             End Enum
         End Class
@@ -278,10 +275,8 @@ Namespace pRoMiSeUtil
 
         ''' <summary>True when the connection's database has a table of this name.</summary>
         Public Function IsTableExist(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, ByVal tableName As String) As Boolean
-            Using cmd As New MySqlCommand("SELECT COUNT(*) FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = @TableName", objCnn)
-                cmd.Parameters.AddWithValue("@TableName", tableName)
-                Return CInt(cmd.ExecuteScalar()) > 0
-            End Using
+            Dim args As New POSMySQL.SqlArgs
+            Return CInt(POSMySQL.SqlRun.Scalar(objCnn, Nothing, "SELECT COUNT(*) FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = " & args.Add(tableName), args)) > 0
         End Function
 
         ''' <summary>
