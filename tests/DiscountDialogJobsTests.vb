@@ -1,6 +1,5 @@
 Imports POSTypeClass
 Imports POSAuthorizeAndMessageModule
-Imports System.Reflection
 Imports System.Drawing
 
 ''' <summary>
@@ -47,21 +46,6 @@ Public Class DiscountDialogJobsTests
         button.PerformClick()
         Return message
     End Function
-
-    ''' <summary>Clicks a cell of a table as the mouse does (press and release inside it).</summary>
-    Private Shared Sub ClickCell(ByVal table As XPTable.Models.Table, ByVal row As Integer, ByVal column As Integer)
-        Dim x As Integer = 0
-        For c As Integer = 0 To column - 1
-            If table.ColumnModel.Columns(c).Visible Then x += table.ColumnModel.Columns(c).Width
-        Next
-        x += table.ColumnModel.Columns(column).Width \ 2
-        Dim rowHeight As Integer = If(table.TableModel.RowHeight < 1, 15, table.TableModel.RowHeight)
-        Dim y As Integer = If(table.HeaderStyle = ColumnHeaderStyle.None, 0, table.ColumnModel.HeaderHeight) + row * rowHeight + rowHeight \ 2
-        Dim args As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
-        For Each name As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(Control).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(table, New Object() {args})
-        Next
-    End Sub
 
     Private Shared Function OtherDiscountRows(ByVal fe As FrontEnd) As DataTable
         Return fe.Rows("SELECT OrderDetailID, DiscountPrice FROM OrderPromotionDiscountDetailFront WHERE TypeID = 6 AND TransactionID = " & fe.Trans.TransactionID & " ORDER BY OrderDetailID")
@@ -160,7 +144,7 @@ Public Class DiscountDialogJobsTests
                         shown.Add(e.txtSalePrice.Text)
                         e.cmdCancel.PerformClick()
                     End Sub)
-                ClickCell(f.xptDisplayOrderDetail, 0, 6)
+                Dialogs.ClickCell(f.xptDisplayOrderDetail, 0, 6)
                 shown.Add(f.lblSalePrice.Text)
                 f.cmdCancel.PerformClick()
             End Sub)
@@ -181,7 +165,7 @@ Public Class DiscountDialogJobsTests
                         e.cmdClearDiscount.PerformClick()
                         e.cmdCancel.PerformClick()
                     End Sub)
-                ClickCell(f.xptDisplayOrderDetail, 0, 6)
+                Dialogs.ClickCell(f.xptDisplayOrderDetail, 0, 6)
                 shown.Add(f.lblSalePrice.Text)
                 f.cmdCancel.PerformClick()
             End Sub)
@@ -340,7 +324,7 @@ Public Class DiscountDialogJobsTests
 
         Dialogs.Answer(Of frmCouponVoucherDiscount)(
             Sub(f)
-                ClickCell(f.xptEditCouponVoucher, 0, 2)
+                Dialogs.ClickCell(f.xptEditCouponVoucher, 0, 2)
                 shown.Add(f.xptEditCouponVoucher.TableModel.Rows.Count & " " & f.lblSalePrice.Text)
                 f.cmdCancel.PerformClick()
             End Sub)
@@ -372,7 +356,7 @@ Public Class DiscountDialogJobsTests
                 f.txtCouponVoucherNumber.Text = "1"
                 Dialogs.Answer(Of frmManualSelectOrderForPromotion)(
                     Sub(m)
-                        ClickCell(m.xptManualSelectOrder, 1, 2)
+                        Dialogs.ClickCell(m.xptManualSelectOrder, 1, 2)
                         m.xcmdSubmit.PerformClick()
                     End Sub)
                 f.cmdInsertCouponVoucher.PerformClick()
@@ -416,7 +400,7 @@ Public Class DiscountDialogJobsTests
 
         Dialogs.Answer(Of frmCouponVoucherDiscount)(
             Sub(f)
-                ClickCell(f.xptEditCouponVoucher, 0, 2)
+                Dialogs.ClickCell(f.xptEditCouponVoucher, 0, 2)
                 shown = f.xptEditCouponVoucher.TableModel.Rows.Count & " " & f.lblSalePrice.Text
                 f.cmdCancel.PerformClick()
             End Sub)
@@ -458,7 +442,7 @@ Public Class DiscountDialogJobsTests
                         For Each r As XPTable.Models.Row In m.xptManualSelectOrder.TableModel.Rows
                             shown.Add(r.Cells(2).Text)
                         Next
-                        ClickCell(m.xptManualSelectOrder, 1, 2)
+                        Dialogs.ClickCell(m.xptManualSelectOrder, 1, 2)
                         m.xcmdSubmit.PerformClick()
                     End Sub)
                 f.cmdInsertCouponVoucher.PerformClick()
@@ -466,11 +450,11 @@ Public Class DiscountDialogJobsTests
                 ' MS4's order picked again: the coffee in place of the tea.
                 Dialogs.Answer(Of frmManualSelectOrderForPromotion)(
                     Sub(m)
-                        ClickCell(m.xptManualSelectOrder, 0, 2)
-                        ClickCell(m.xptManualSelectOrder, 1, 2)
+                        Dialogs.ClickCell(m.xptManualSelectOrder, 0, 2)
+                        Dialogs.ClickCell(m.xptManualSelectOrder, 1, 2)
                         m.xcmdSubmit.PerformClick()
                     End Sub)
-                ClickCell(f.xptEditCouponVoucher, 0, 3)
+                Dialogs.ClickCell(f.xptEditCouponVoucher, 0, 3)
                 shown.Add(f.lblSalePrice.Text)
                 ' A coupon that is not picked by hand works on every order: TE4 on the tea.
                 f.txtCouponVoucherHeaderCode.Text = "TE4"
@@ -646,7 +630,7 @@ Public Class DiscountDialogJobsTests
                 Dialogs.Answer(Of frmMemberPromotionPackageDiscount)(
                     Sub(p)
                         shown.Add(p.cboPromotionPackage.Text & "/" & p.txtMemberCode.Text & "/" & p.xptDisplayPackageDetail.TableModel.Rows(0).Cells(1).Text)
-                        ClickCell(p.xptDisplayPackageDetail, 0, 4)
+                        Dialogs.ClickCell(p.xptDisplayPackageDetail, 0, 4)
                         shown.Add(p.xptDisplayPackageDetail.TableModel.Rows(0).Cells(3).Text)
                         p.cmdCancel.PerformClick()
                     End Sub)
@@ -667,7 +651,7 @@ Public Class DiscountDialogJobsTests
             Sub(f)
                 Dialogs.Answer(Of frmMemberPromotionPackageDiscount)(
                     Sub(p)
-                        ClickCell(p.xptDisplayPackageDetail, 0, 4)
+                        Dialogs.ClickCell(p.xptDisplayPackageDetail, 0, 4)
                         p.cmdCancel.PerformClick()
                     End Sub)
                 f.cmdPromotionPackageDiscount.PerformClick()

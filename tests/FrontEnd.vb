@@ -64,6 +64,21 @@ Public NotInheritable Class Dialogs
         StartGuard()
     End Sub
 
+    ''' <summary>Clicks a cell of a table as the mouse does (press and release inside it).</summary>
+    Public Shared Sub ClickCell(ByVal table As XPTable.Models.Table, ByVal row As Integer, ByVal column As Integer)
+        Dim x As Integer = 0
+        For c As Integer = 0 To column - 1
+            If table.ColumnModel.Columns(c).Visible Then x += table.ColumnModel.Columns(c).Width
+        Next
+        x += table.ColumnModel.Columns(column).Width \ 2
+        Dim rowHeight As Integer = If(table.TableModel.RowHeight < 1, 15, table.TableModel.RowHeight)
+        Dim y As Integer = If(table.HeaderStyle = ColumnHeaderStyle.None, 0, table.ColumnModel.HeaderHeight) + row * rowHeight + rowHeight \ 2
+        Dim args As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
+        For Each name As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(table, New Object() {args})
+        Next
+    End Sub
+
     Private Shared Sub Stop_(ByVal timer As Timer)
         timer.Stop()
         timer.Dispose()

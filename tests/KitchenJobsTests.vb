@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports FrontUtil
 Imports POSAuthorizeAndMessageModule
 Imports POSTypeClass
@@ -47,21 +46,6 @@ Public Class KitchenJobsTests
     Private Shared Function CountOf(ByVal text As String, ByVal part As String) As Integer
         Return (text.Length - text.Replace(part, "").Length) \ part.Length
     End Function
-
-    ''' <summary>Clicks a cell of a table as the mouse does (press and release inside it).</summary>
-    Private Shared Sub ClickCell(ByVal table As XPTable.Models.Table, ByVal row As Integer, ByVal column As Integer)
-        Dim x As Integer = 0
-        For c As Integer = 0 To column - 1
-            If table.ColumnModel.Columns(c).Visible Then x += table.ColumnModel.Columns(c).Width
-        Next
-        x += table.ColumnModel.Columns(column).Width \ 2
-        Dim rowHeight As Integer = If(table.TableModel.RowHeight < 1, 15, table.TableModel.RowHeight)
-        Dim y As Integer = If(table.HeaderStyle = ColumnHeaderStyle.None, 0, table.ColumnModel.HeaderHeight) + row * rowHeight + rowHeight \ 2
-        Dim args As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
-        For Each name As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(Control).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(table, New Object() {args})
-        Next
-    End Sub
 
     Private Sub AddTables()
         db.DBUtil.sqlExecute("INSERT IGNORE INTO TableNo(TableID, ShopID, TableName) VALUES (3001, 1, 'A1'), (3002, 1, 'B2')", db.Conn)
@@ -296,7 +280,7 @@ Public Class KitchenJobsTests
                 For Each r As XPTable.Models.Row In f.xptPrintedOrderDetail.TableModel.Rows
                     shown.Add(r.Cells(1).Text)
                 Next
-                ClickCell(f.xptPrintedOrderDetail, 1, 3)
+                Dialogs.ClickCell(f.xptPrintedOrderDetail, 1, 3)
                 shown.Add(f.xptReprintOrderDetail.TableModel.Rows.Count & " " & f.xptReprintOrderDetail.TableModel.Rows(0).Cells(2).Text)
                 f.xcmdOk.PerformClick()
             End Sub)

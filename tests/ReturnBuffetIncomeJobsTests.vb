@@ -212,8 +212,8 @@ Public Class ReturnBuffetIncomeJobsTests
         ' Deleted again: nothing is left of the manual income.
         Dialogs.Answer(Of frmAddManualOtherIncome)(
             Sub(f)
-                ClickCell(f.xptDisplayOtherIncomeDetail, 0, 4)
-                ClickCell(f.xptDisplayOtherIncomeDetail, 0, 4)
+                Dialogs.ClickCell(f.xptDisplayOtherIncomeDetail, 0, 4)
+                Dialogs.ClickCell(f.xptDisplayOtherIncomeDetail, 0, 4)
                 shown.Add(Cells(f.xptDisplayOtherIncomeDetail) & "|" & f.txtOtherIncomeTotalPrice.Text)
                 f.cmdClose.PerformClick()
             End Sub)
@@ -221,21 +221,6 @@ Public Class ReturnBuffetIncomeJobsTests
         Assert.Equal("|0.00", shown.Last())
         Assert.Equal(0, fe.Rows("SELECT * FROM OrderTransactionOtherIncomeDetailFront WHERE TransactionID = " & fe.Trans.TransactionID).Rows.Count)
         Assert.Equal(85.5D, fe.Trans.TransactionSummary.fGrandTotalPrice)
-    End Sub
-
-    ''' <summary>Clicks a cell of a table as the mouse does (press and release inside it).</summary>
-    Private Shared Sub ClickCell(ByVal table As XPTable.Models.Table, ByVal row As Integer, ByVal column As Integer)
-        Dim x As Integer = 0
-        For c As Integer = 0 To column - 1
-            If table.ColumnModel.Columns(c).Visible Then x += table.ColumnModel.Columns(c).Width
-        Next
-        x += table.ColumnModel.Columns(column).Width \ 2
-        Dim rowHeight As Integer = If(table.TableModel.RowHeight < 1, 15, table.TableModel.RowHeight)
-        Dim y As Integer = If(table.HeaderStyle = ColumnHeaderStyle.None, 0, table.ColumnModel.HeaderHeight) + row * rowHeight + rowHeight \ 2
-        Dim args As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
-        For Each name As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(Control).GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(table, New Object() {args})
-        Next
     End Sub
 
     <Fact>
