@@ -476,6 +476,7 @@ Namespace POSTypeClass
         Public iGroupNo As Integer
         Public szGroupNoShortName As String = ""
         Public szGroupNoName As String = ""
+        Public iProcessStatus As Integer
         ''' <summary>Time the order was submitted.</summary>
         Public dPrintOrder_InsertDate As Date
         ''' <summary>Return type of the line (OrderDetailFront.SubRoomID).</summary>
@@ -523,6 +524,7 @@ Namespace POSTypeClass
             data.iGroupNo = groupNo
             data.szGroupNoShortName = groupNoShortName
             data.szGroupNoName = groupNoName
+            data.iProcessStatus = processStatus
             data.totalPriceRoundingType = roundingType
             data.iReturnOrderType = returnOrderType
             data.dPrintOrder_InsertDate = submitDateTime
@@ -585,10 +587,13 @@ Namespace POSTypeClass
     ''' <summary>A comment (comment product) put on an order or on the transaction.</summary>
     Public Class Data_CommentForOrder
         Public iCommentID As Integer
+        Public szCommentName As String = ""
         Public fCommentAmount As Decimal
         Public fCommentPrice As Decimal
+        Public iCommentType As Integer
         Public iCommentOrderStatus As Integer
         Public iCommentPrintStatus As Integer
+        Public iRequireAddAmountForProduct As Integer
 
         ''' <summary>Makes a comment entry from its values.</summary>
         Public Shared Function NewCommentForOrderProduct(ByVal commentID As Integer, ByVal commentName As String, ByVal commentAmount As Decimal, _
@@ -596,10 +601,13 @@ Namespace POSTypeClass
                                                          ByVal printStatus As Integer, ByVal requireAddAmountForProduct As Integer) As Data_CommentForOrder
             Dim data As New Data_CommentForOrder
             data.iCommentID = commentID
+            data.szCommentName = commentName
             data.fCommentAmount = commentAmount
             data.fCommentPrice = commentPrice
+            data.iCommentType = commentType
             data.iCommentOrderStatus = orderStatus
             data.iCommentPrintStatus = printStatus
+            data.iRequireAddAmountForProduct = requireAddAmountForProduct
             Return data
         End Function
     End Class
@@ -607,13 +615,33 @@ Namespace POSTypeClass
     ''' <summary>An order line with the state of its kitchen process.</summary>
     Public Class Data_OrderAndProcessDetail
         Public TransactionID As Integer
+        Public ComputerID As Integer
         Public OrderID As Integer
+        Public StaffID As Integer
+        Public ProductID As Integer
+        Public ProductCode As String = ""
         Public ProductName As String = ""
+        Public ProductScreenName As String = ""
+        Public ProductName1 As String = ""
+        Public ProductName2 As String = ""
+        Public ProductName3 As String = ""
         Public Amount As Decimal
+        Public TotalPrice As Decimal
+        Public PricePerUnit As Decimal
+        Public RetailPrice As Decimal
         Public OrderStatusID As Integer
+        Public VATType As Integer
+        Public ProductSetType As Integer
+        Public HasServiceCharge As Integer
         Public ProcessStatus As Integer
+        Public SubmitDateTime As Date
         Public FinishDateTime As Date
+        Public InsertDateTime As Date
         Public PrintDateTime As Date
+        Public SubmitDateTimeString As String = ""
+        Public FinishDateTimeString As String = ""
+        Public InsertDateTimeString As String = ""
+        Public PrintDateTimeString As String = ""
 
         ''' <summary>Makes an entry from its values.</summary>
         Public Shared Function NewOrderAndProcessDetailData(ByVal transID As Integer, ByVal computerID As Integer, ByVal orderID As Integer, ByVal staffID As Integer, _
@@ -628,13 +656,33 @@ Namespace POSTypeClass
                                                             ByVal printDateTimeString As String) As Data_OrderAndProcessDetail
             Dim data As New Data_OrderAndProcessDetail
             data.TransactionID = transID
+            data.ComputerID = computerID
             data.OrderID = orderID
+            data.StaffID = staffID
+            data.ProductID = productID
+            data.ProductCode = productCode
             data.ProductName = productName
+            data.ProductScreenName = productScreenName
+            data.ProductName1 = productName1
+            data.ProductName2 = productName2
+            data.ProductName3 = productName3
             data.Amount = amount
+            data.TotalPrice = totalPrice
+            data.PricePerUnit = pricePerUnit
+            data.RetailPrice = retailPrice
             data.OrderStatusID = orderStatusID
+            data.VATType = vatType
+            data.ProductSetType = productSetType
+            data.HasServiceCharge = hasServiceCharge
             data.ProcessStatus = processStatus
+            data.SubmitDateTime = submitDateTime
             data.FinishDateTime = finishDateTime
+            data.InsertDateTime = insertDateTime
             data.PrintDateTime = printDateTime
+            data.SubmitDateTimeString = submitDateTimeString
+            data.FinishDateTimeString = finishDateTimeString
+            data.InsertDateTimeString = insertDateTimeString
+            data.PrintDateTimeString = printDateTimeString
             Return data
         End Function
     End Class
@@ -643,6 +691,12 @@ Namespace POSTypeClass
     Public Class Data_SearchProductDetail
         Public ProductID As Integer
         Public ProductCode As String = ""
+        Public ProductBarCode As String = ""
+        Public ProductName As String = ""
+        Public ProductSet As Integer
+        Public IsOutOfStock As Integer
+        Public EnableDateTime As Date
+        Public ExpireDateTime As Date
         Public ProductPrice As Decimal
 
         ''' <summary>Makes a search result from its values.</summary>
@@ -652,6 +706,12 @@ Namespace POSTypeClass
             Dim data As New Data_SearchProductDetail
             data.ProductID = productID
             data.ProductCode = productCode
+            data.ProductBarCode = productBarCode
+            data.ProductName = productName
+            data.ProductSet = productSet
+            data.IsOutOfStock = isOutOfStock
+            data.EnableDateTime = enableDateTime
+            data.ExpireDateTime = expireDateTime
             data.ProductPrice = productPrice
             Return data
         End Function
@@ -717,6 +777,7 @@ Namespace POSTypeClass
         Public AllowOtherPromo As Integer
         Public AllowOtherPromoSameLV As Integer
         Public CouponDiscountFromMinPriceToMax As Integer
+        Public NoPrintReceiptCopy As Integer
         Public CouponPromoExemptVAT As Integer
         Public IsManualSelectPromotion As Integer
         Public CouponPromotionProperty As String = ""
@@ -745,6 +806,8 @@ Namespace POSTypeClass
         Public OverPrice As Decimal
         Public AllowOtherPromo As Integer
         Public AllowOtherPromoSameLV As Integer
+        Public VoucherDiscountFromMinPriceToMax As Integer
+        Public NoPrintReceiptCopy As Integer
         Public VoucherPromoExemptVAT As Integer
         Public IsManualSelectPromotion As Integer
         Public VoucherPromotionProperty As String = ""
@@ -979,6 +1042,7 @@ Namespace POSTypeClass
             data.AllowOtherPromo = allowOtherPromo
             data.AllowOtherPromoSameLV = allowOtherPromoSameLV
             data.CouponDiscountFromMinPriceToMax = discountFromMinPriceToMax
+            data.NoPrintReceiptCopy = noPrintReceiptCopy
             data.CouponPromoExemptVAT = promoExemptVAT
             data.IsManualSelectPromotion = isManualSelectPromotion
             data.CouponPromotionProperty = promotionProperty
@@ -1016,6 +1080,8 @@ Namespace POSTypeClass
             data.OverPrice = overPrice
             data.AllowOtherPromo = allowOtherPromo
             data.AllowOtherPromoSameLV = allowOtherPromoSameLV
+            data.VoucherDiscountFromMinPriceToMax = discountFromMinPriceToMax
+            data.NoPrintReceiptCopy = noPrintReceiptCopy
             data.VoucherPromoExemptVAT = promoExemptVAT
             data.IsManualSelectPromotion = isManualSelectPromotion
             data.VoucherPromotionProperty = promotionProperty
@@ -1062,6 +1128,7 @@ Namespace POSTypeClass
         Public MaxAmount As Integer
         Public TotalApplied As Integer
         Public AppliedReferenceNoList As String() = {}
+        Public InputID As Integer
 
         ''' <summary>Makes a button entry from its values.</summary>
         Public Shared Function NewDiscountButton(ByVal buttonName As String, ByVal priceGroupID As Integer, ByVal priceGroupMode As Integer, _
@@ -1075,6 +1142,7 @@ Namespace POSTypeClass
             data.MaxAmount = maxAmount
             data.TotalApplied = totalApplied
             data.AppliedReferenceNoList = appliedReferenceNoList
+            data.InputID = inputID
             Return data
         End Function
     End Class
@@ -1101,12 +1169,14 @@ Namespace POSTypeClass
     Public Class Data_DisplayColumnAndValue
         Public ColumnName As String = ""
         Public ColumnValue As Decimal
+        Public IsHighlight As Boolean
 
         ''' <summary>Makes a display line from its values.</summary>
         Public Shared Function NewDisplayColumnAndValue(ByVal columnName As String, ByVal columnValue As Decimal, ByVal isHighlight As Boolean) As Data_DisplayColumnAndValue
             Dim data As New Data_DisplayColumnAndValue
             data.ColumnName = columnName
             data.ColumnValue = columnValue
+            data.IsHighlight = isHighlight
             Return data
         End Function
     End Class
@@ -1167,6 +1237,8 @@ Namespace POSTypeClass
     Public Class Data_OtherIncome
         Public IncomeID As Integer
         Public IncomeTypeID As Integer
+        Public IncomeCode As String = ""
+        Public IncomeName As String = ""
         Public IncomeDisplayName As String = ""
         Public IncomeAmount As Decimal
         Public IncomePrice As Decimal
@@ -1176,7 +1248,10 @@ Namespace POSTypeClass
         Public IncomePercent As Decimal
         ''' <summary>False for a default (automatic) charge.</summary>
         Public IsManualIncome As Boolean
+        Public IncomeSplitNo As Integer
         Public IncomeStatus As Integer
+        Public VoidStaffID As Integer
+        Public VoidDateTime As Date
 
         ''' <summary>Makes an other-income line from its values.</summary>
         Public Shared Function NewOtherIncome(ByVal incomeID As Integer, ByVal incomeTypeID As Integer, ByVal incomeCode As String, _
@@ -1188,6 +1263,8 @@ Namespace POSTypeClass
             Dim data As New Data_OtherIncome
             data.IncomeID = incomeID
             data.IncomeTypeID = incomeTypeID
+            data.IncomeCode = incomeCode
+            data.IncomeName = incomeName
             data.IncomeDisplayName = incomeDisplayName
             data.IncomeAmount = incomeAmount
             data.IncomePrice = incomePrice
@@ -1196,7 +1273,10 @@ Namespace POSTypeClass
             data.IncomeNote = incomeNote
             data.IncomePercent = incomePercent
             data.IsManualIncome = isManualIncome
+            data.IncomeSplitNo = incomeSplitNo
             data.IncomeStatus = incomeStatus
+            data.VoidStaffID = voidStaffID
+            data.VoidDateTime = voidDateTime
             Return data
         End Function
 

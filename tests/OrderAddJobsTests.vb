@@ -77,6 +77,7 @@ Public Class OrderAddJobsTests
         Assert.Equal("", resultText)
         Assert.Equal({"T002"}, found.Select(Function(p) p.ProductCode).ToArray())
         Assert.Equal(35.5D, found(0).ProductPrice)
+        Assert.Equal("Tea", found(0).ProductName)
         ' Without the right to see prices the price is 0.
         Assert.True(fe.OrderModule.SearchProductBarCode("T002", 1, False, found, resultText))
         Assert.Equal(0D, found(0).ProductPrice)
