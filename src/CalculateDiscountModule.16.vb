@@ -162,7 +162,8 @@ Partial Module CalculateDiscountModule
     ''' IDs of the mobile discount buttons, one entry per coupon, with its reference number) and
     ''' recalculates the discounts and the summary, without any dialog. With
     ''' isClearPromotionAfterApplied they are removed again afterwards and only the summary keeps
-    ''' them. False with the reason in resultText.
+    ''' them. False with the reason in resultText; a request refused for an unknown promotion or for
+    ''' want of numbers leaves the sale as it was.
     ''' </summary>
     Friend Function AppliedDiscountForTransactionSummaryForWebService(ByVal clsVariable As ClassGlobalVariable, ByVal promoID As Integer(), ByVal referenceNo As String(), _
                                                                       ByVal isClearPromotionAfterApplied As Boolean, ByRef transDetail As Data_TransactionDetail, _
@@ -181,9 +182,11 @@ Partial Module CalculateDiscountModule
                 heldNumber.Add(voucher.VoucherTypeID & "/" & voucher.VoucherID)
             Next
 
-            ClearCouponDiscountData(clsVariable, transDetail)
-            ClearVoucherDiscountData(clsVariable, transDetail)
-
+            ' Every entry is checked before the sale's coupons and vouchers are cleared, so that a
+            ' refused request leaves them as they were; the numbers are counted for each type.
+            Dim buttonOfEntry As New List(Of DiscountButton_Data)
+            Dim promotionOfEntry As New List(Of DataTable)
+            Dim noOfNumberOfType As New Dictionary(Of Integer, Integer)
             For Each applied As AppliedCouponVoucherWebService_Data In appliedList
                 Dim button As DiscountButton_Data = Nothing
                 For Each discountButton As DiscountButton_Data In buttonList
@@ -199,14 +202,24 @@ Partial Module CalculateDiscountModule
                     Return False
                 End If
 
-                Dim numberList As List(Of Integer) = GetCouponVoucherNumberForWebService(clsVariable, button.CouponTypeID, applied.NoCouponVoucher, heldNumber)
-                If numberList.Count < applied.NoCouponVoucher Then
+                noOfNumberOfType(button.CouponTypeID) = If(noOfNumberOfType.ContainsKey(button.CouponTypeID), noOfNumberOfType(button.CouponTypeID), 0) + applied.NoCouponVoucher
+                If GetCouponVoucherNumberForWebService(clsVariable, button.CouponTypeID, noOfNumberOfType(button.CouponTypeID), heldNumber).Count < noOfNumberOfType(button.CouponTypeID) Then
                     resultText = FrontUtil.POSLanguageFunction.GetLanguageText(10, 24, "คูปองใบนี้ไม่สามารถใช้ได้แล้ว") & " (" & button.CouponHeader & ")"
                     Return False
                 End If
-                For i As Integer = 0 To applied.NoCouponVoucher - 1
-                    If AddCouponVoucherForWebService(clsVariable, transDetail, button, dtPromotion.Rows(0), numberList(i), heldNumber.Contains(button.CouponTypeID & "/" & numberList(i)), _
-                                                     applied.ReferenceNo(i), Not isClearPromotionAfterApplied, resultText) = False Then
+                buttonOfEntry.Add(button)
+                promotionOfEntry.Add(dtPromotion)
+            Next
+
+            ClearCouponDiscountData(clsVariable, transDetail)
+            ClearVoucherDiscountData(clsVariable, transDetail)
+
+            For entry As Integer = 0 To appliedList.Count - 1
+                Dim button As DiscountButton_Data = buttonOfEntry(entry)
+                Dim numberList As List(Of Integer) = GetCouponVoucherNumberForWebService(clsVariable, button.CouponTypeID, appliedList(entry).NoCouponVoucher, heldNumber)
+                For i As Integer = 0 To appliedList(entry).NoCouponVoucher - 1
+                    If AddCouponVoucherForWebService(clsVariable, transDetail, button, promotionOfEntry(entry).Rows(0), numberList(i), heldNumber.Contains(button.CouponTypeID & "/" & numberList(i)), _
+                                                     appliedList(entry).ReferenceNo(i), Not isClearPromotionAfterApplied, resultText) = False Then
                         Return False
                     End If
                 Next

@@ -338,7 +338,7 @@ Public Class PromotionJobsTests
             Assert.Equal(5, button.PriceGroupMode)
             Assert.Equal(1, button.TotalApplied)
             ' Applied again, the sale keeps its own number 7; a second sale gets 8, a third none.
-            Assert.True(fe.OrderModule.AppliedDiscountForTransactionSummaryForWebService(fe.Trans, {5042}, {""}, False, resultText), resultText)
+            Assert.True(fe.OrderModule.AppliedDiscountForTransactionSummaryForWebService(fe.Trans, {5041, 5042}, {"R1", ""}, False, resultText), resultText)
             Assert.Equal("V5042/7", Assert.Single(fe.Trans.TransactionDiscountDetail.VoucherDetailList).VoucherNo)
             Dim second As New FrontEnd(db)
             second.Add("P5001")
@@ -349,9 +349,16 @@ Public Class PromotionJobsTests
             Assert.False(third.OrderModule.AppliedDiscountForTransactionSummaryForWebService(third.Trans, {5042}, {""}, False, resultText))
             Assert.Contains("(V5042)", resultText)
 
-            ' An unknown promotion is refused and named.
+            ' An unknown promotion is refused and named, and so are more vouchers than are left; the sale
+            ' keeps its coupon and voucher and their discounts.
             Assert.False(fe.OrderModule.AppliedDiscountForTransactionSummaryForWebService(fe.Trans, {5999}, {""}, False, resultText))
             Assert.Contains("(5999)", resultText)
+            Assert.False(fe.OrderModule.AppliedDiscountForTransactionSummaryForWebService(fe.Trans, {5041, 5042, 5042}, {"R1", "", ""}, False, resultText))
+            Assert.Contains("(V5042)", resultText)
+            Assert.Equal(2, Rows("SELECT * FROM PayByVoucherFront" & trans).Rows.Count)
+            Assert.True(fe.OrderModule.RefreshTransactionOrderAndDiscountDetail(fe.Trans))
+            Assert.Equal(14D, fe.Trans.TransactionSummary.fDiscount_Coupon)
+            Assert.Equal(30D, fe.Trans.TransactionSummary.fDiscount_Voucher)
         Finally
             RemovePromotions()
             RemoveCoupons()
