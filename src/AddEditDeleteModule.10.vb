@@ -227,6 +227,7 @@ Partial Module AddEditDeleteModule
             Case Else
                 tableName = ""
                 tranName = ""
+                i = 0
         End Select
 
         Return clsVariable.clsPrintJobOrder.RePrintJobOrderFromFront(transDetail.TransactionID, transDetail.ComputerID, listOfOrder, transDetail.SaleMode, transDetail.TableID, tableName, i, tranName, printComplimentMessage, voidStaffID, voidStaffCode, voidStaffFirstName, voidStaffLastName, transDetail.SaleDate, clsUtilData.POSComputerID, 17, "", voidReason, transDetail.IsSplitTransaction, True, resultText)
@@ -250,6 +251,7 @@ Partial Module AddEditDeleteModule
             If returnOrderForm.RefreshData = True Then
                 RefreshTransactionModule.RefreshOrderList(clsVariable, False, True, transDetail)
             End If
+            returnOrderForm.Dispose()
         Catch ex As Exception
             resultText = ex.ToString
             Return False
@@ -283,13 +285,22 @@ Partial Module AddEditDeleteModule
             If Not dtProduct.Rows(i).Item("ProductSetType") = -1 Then
                 productList &= dtProduct.Rows(i).Item("ProductID") & ", "
 
-                ReDim Preserve checkOutOfStockProductID(checkOutOfStockProductID.Length)
-                checkOutOfStockProductID(checkOutOfStockProductID.Length - 1) = dtProduct.Rows(i).Item("ProductID")
                 If IsDBNull(dtProduct.Rows(i).Item("TotalAmount")) Then
                     dtProduct.Rows(i).Item("TotalAmount") = 0
                 End If
-                ReDim Preserve checkOutOfStockAmount(checkOutOfStockAmount.Length)
-                checkOutOfStockAmount(checkOutOfStockAmount.Length - 1) = dtProduct.Rows(i).Item("TotalAmount")
+                haveEachProduct = False
+                For k = 0 To checkOutOfStockProductID.Length - 1
+                    If dtProduct.Rows(i).Item("ProductID") = checkOutOfStockProductID(k) Then
+                        checkOutOfStockAmount(k) += dtProduct.Rows(i).Item("TotalAmount")
+                        haveEachProduct = True
+                    End If
+                Next
+                If haveEachProduct = False Then
+                    ReDim Preserve checkOutOfStockProductID(checkOutOfStockProductID.Length)
+                    checkOutOfStockProductID(checkOutOfStockProductID.Length - 1) = dtProduct.Rows(i).Item("ProductID")
+                    ReDim Preserve checkOutOfStockAmount(checkOutOfStockAmount.Length)
+                    checkOutOfStockAmount(checkOutOfStockAmount.Length - 1) = dtProduct.Rows(i).Item("TotalAmount")
+                End If
 
                 ' A set product also draws down stock for each of its components. A component's
                 ' quantity is the set quantity times its amount in the set. For example, 2 sets
