@@ -102,10 +102,12 @@ Partial Module AddEditDeleteModule
 
         Dim dtProductDetail As DataTable = POSProductSQL.GetProductDetail(clsVariable.POSDBUtil, clsVariable.POSConn, selProductID)
         PrepareDataForEachProductNameColumnInOrderDataTable(saleMode, dtProductDetail)
+        Dim productNames() As Object = {selProductName, selProductName, selProductName, selProductName}
+        If dtProductDetail.Rows.Count > 0 Then productNames = New Object() {dtProductDetail.Rows(0).Item("ProductScreenName"), dtProductDetail.Rows(0).Item("ProductName1"), dtProductDetail.Rows(0).Item("ProductName2"), dtProductDetail.Rows(0).Item("ProductName3")}
 
         ' The line total is productAmount × selAmount, rounded by tmpRoundType to
         ' POSNoDigitForRoundingDecimal digits. For example, 3 × 35.50 = 106.50 before rounding.
-        Data_OrderDetail.AddOrderDetailDataIntoList(transDetail.OrderList, newOrderID, 0, selProductID, selProductCode, selProductName, dtProductDetail.Rows(0).Item("ProductScreenName"), dtProductDetail.Rows(0).Item("ProductName1"), dtProductDetail.Rows(0).Item("ProductName2"), dtProductDetail.Rows(0).Item("ProductName3"), selAmount, _
+        Data_OrderDetail.AddOrderDetailDataIntoList(transDetail.OrderList, newOrderID, 0, selProductID, selProductCode, selProductName, productNames(0), productNames(1), productNames(2), productNames(3), selAmount, _
                                                        RoundingPrice((productAmount * selAmount), tmpRoundType, RoundTo.RoundToBath, POSNoDigitForRoundingDecimal), productAmount, tmpPrice.RetailPrice, "", orderPrinted, selVATType, tmpPrice.PromotionAmountType, 0, False, 0, 0, tmpPrice.DiscountAllow, tmpPrice.PromotionPriceID, tmpPrice.PromotionNPriceID, 0, 0, 0, 0, saleMode, 0, "", 0, "", "", orderStatus, orderTime, 0, tmpRoundType, Not POSDisplayOrderAtEndOfList)
 
         If POSSaveToLogFile Then WriteDataToLogFile("Add Invoice Detail For CAC : Calculate Transaction Summary.")
