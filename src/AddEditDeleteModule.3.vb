@@ -254,6 +254,7 @@ Partial Module AddEditDeleteModule
                 frmInsertPrice.ShowDialog()
 
                 flexibleProductPrice.RetailPrice = frmInsertPrice.ProductPrice
+                frmInsertPrice.Dispose()
 
                 If flexibleProductPrice.RetailPrice = -1 Then
                     Return False
@@ -631,6 +632,9 @@ Partial Module AddEditDeleteModule
                             'Calculate print status when add new order
                             printStatus = pRoMiSeUtil.pRoMiSeUtil.GetPrintStatus(flexibleItem.PrinterID, CInt(clsUtilData.POSComputerProperty("PrintToKitchen")))
                             newOrderDetailID = POSDBSQLFront.POSManageTransaction.GetNewOrderID(clsVariable.POSDBUtil, clsVariable.POSConn, updateTrans, transDetail.TransactionID, transDetail.ComputerID)
+                            If newOrderDetailID <= maxInOrderDetailDBID Then
+                                newOrderDetailID = maxInOrderDetailDBID + 1
+                            End If
                             Select Case flexibleItem.ProductSet
                                 Case 0 'Normal product in flexible or Buffet
                                     POSOrderMySQL.AddNewOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, updateTrans, newOrderDetailID, transDetail.TransactionID, transDetail.ComputerID,
@@ -751,7 +755,7 @@ Partial Module AddEditDeleteModule
                     ' from the order detail. For example, child 2 with main 3 gives 6.
                     Select Case addFlexProductType
                         Case FlexibleAddProductType.NormalFlexible
-                            If flexProduct.FlexibleRequireAmount <> -1 Then
+                            If flexProduct.FlexibleRequireAmount <> -1 And clsUtilData.POSAmountWhenAddOrderType <> clsUtilData.AddAmountOrderType.AddOrder Then
                                 amountForAddThisOrder = flexProduct.Amount * addFlexibleAmount
                             Else
                                 amountForAddThisOrder = flexProduct.Amount
