@@ -380,12 +380,12 @@ Partial Module AddEditDeleteModule
                     Dim sqlTrans As MySql.Data.MySqlClient.MySqlTransaction = clsVariable.POSConn.BeginTransaction(System.Data.IsolationLevel.Serializable)
 
                     Try
-                        POSOrderMySQL.UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, sqlTrans, editOrderID, _
+                        POSOrderMySQL.UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, sqlTrans, selectOrderData.iOrderID, _
                                                             transDetail.TransactionID, transDetail.ComputerID, newAmount, tempComment, editPrice)
                         ' Rows with product ID 0 also have their retail price set to the edited
                         ' price.
                         If selectOrderData.iProductID = 0 Then
-                            POSOrderMySQL.UpdateRetailPriceInOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, sqlTrans, editOrderID, transDetail.TransactionID, transDetail.ComputerID, editPrice)
+                            POSOrderMySQL.UpdateRetailPriceInOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, sqlTrans, selectOrderData.iOrderID, transDetail.TransactionID, transDetail.ComputerID, editPrice)
                         End If
 
                         Select Case selectOrderData.iProductSetType
