@@ -29,7 +29,7 @@ Partial Module AddEditDeleteModule
                                                                                   editFlexibleOrder.iProductID)
         Dim flexibleType As FlexibleAddProductType = GetFlexibleAddProductType(clsVariable, editFlexibleOrder.iProductID)
         ' Only the first product row is read, so the product ID must exist in the product table.
-        Dim frmFlexible As New frmAddFlexibleProduct(clsVariable, CInt(flexibleDetailDS.Rows(0).Item("ProductID")), CInt(flexibleDetailDS.Rows(0).Item("ProductSet")), CStr(flexibleDetailDS.Rows(0).Item("ProductName")), editFlexibleOrder.iSaleMode, CInt(editFlexibleOrder.fAmount), flexibleType, transDetail, editFlexibleOrder.iOrderID, editFlexibleOrder.szOrderComment)
+        Using frmFlexible As New frmAddFlexibleProduct(clsVariable, CInt(flexibleDetailDS.Rows(0).Item("ProductID")), CInt(flexibleDetailDS.Rows(0).Item("ProductSet")), CStr(flexibleDetailDS.Rows(0).Item("ProductName")), editFlexibleOrder.iSaleMode, CInt(editFlexibleOrder.fAmount), flexibleType, transDetail, editFlexibleOrder.iOrderID, editFlexibleOrder.szOrderComment)
         frmFlexible.ShowDialog()
         ' Cancelling is still a success. It returns True with refreshData False, and nothing is
         ' written.
@@ -62,6 +62,7 @@ Partial Module AddEditDeleteModule
         Else
             refreshData = False
         End If
+        End Using
         ' resultText is cleared only on the success paths. A failed save returns the text set by
         ' AddOrUpdateFlexibleProduct.
         resultText = ""
@@ -317,7 +318,10 @@ Partial Module AddEditDeleteModule
                 checkSaleModeAndProduct = True
             Catch ex As Exception
                 retryCounter += 1
-                changeSaleModeTransaction.Rollback()
+                Try
+                    changeSaleModeTransaction.Rollback()
+                Catch
+                End Try
                 Dim errorStr As String = "Error At Change Order SaleMode For TransactionID = " & transDetail.TransactionID & _
                                          ", ComputerID = " & transDetail.ComputerID & _
                                          ", OrderID = " & changeOrderToSaleMode.iOrderID & " #Retry " & retryCounter & vbLf & _
