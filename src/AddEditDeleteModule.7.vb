@@ -265,6 +265,8 @@ Partial Module AddEditDeleteModule
                 dbTrans.Rollback()
                 OrderIDList = "Error At Add Extent Fee For TransactionID = " & transDetail.TransactionID & ", ComputerID = " & transDetail.ComputerID & ", Order From ComputerID = " & clsUtilData.POSComputerID & vbLf & ex.ToString
                 POSUtilSQL.InsertErrorDetail(clsVariable.POSDBUtil, clsVariable.POSConn, OrderIDList)
+                ' Reloads the order list so it matches the rolled-back database.
+                RefreshTransactionModule.RefreshOrderList(clsVariable, True, False, transDetail)
                 resultText = POSLanguageFunction.GetLanguageText(5, 25, "ไม่สามารถเพิ่มสินค้าได้ กรุณาลองใหม่อีกครั้ง") & vbLf & ex.Message
                 Return False
             End Try
