@@ -45,14 +45,6 @@ Partial Module AddEditDeleteModule
                                                                             clsVariable.POSConn, fromTransID, fromTransComID, False)
 
 
-        ' Clears the target bill's other income rows so that the copies inserted at the end do
-        ' not sit beside rows it already had.
-        OtherIncomeSQL.DeleteOtherIncomeDetail(clsVariable.POSDBUtil,
-                                              clsVariable.POSConn,
-                                              transDetail.TransactionID,
-                                              transDetail.ComputerID,
-                                              "")
-
         Dim hasOrderGroupID As Boolean
         hasOrderGroupID = HasFieldInDataTable(FrontUtil.dtOrderDetailField, "OrderGroupID")
 
@@ -81,6 +73,14 @@ Partial Module AddEditDeleteModule
         ' vouchers and other income.
         tran = conn.BeginTransaction(IsolationLevel.Serializable)
         Try
+            ' Clears the target bill's other income rows so that the copies inserted at the end do
+            ' not sit beside rows it already had.
+            OtherIncomeSQL.DeleteOtherIncomeDetail(clsVariable.POSDBUtil,
+                                                  clsVariable.POSConn, tran,
+                                                  transDetail.TransactionID,
+                                                  transDetail.ComputerID,
+                                                  "")
+
             For i = 0 To THDTable.Rows.Count - 1
                 ' CStr on a DBNull value throws, so null text columns are set to empty strings
                 ' before the row is turned into insert text.
