@@ -103,9 +103,10 @@ Partial Module CalculateDiscountModule
         FilterOnlyMatchPromotionDataTable(dtPromotionDetail, transactionDateTime, filterPromoType, skipFilterPromotionByTime)
         If dtPromotionDetail.Rows.Count = 0 Then Return -1
         If dtPromotionDetail.Rows.Count = 1 Then Return 0
-        Dim frmSelect As New frmSelectPromotion(dtPromotionDetail)
-        frmSelect.ShowDialog()
-        Return frmSelect.SelectPromotionIndex
+        Using frmSelect As New frmSelectPromotion(dtPromotionDetail)
+            frmSelect.ShowDialog()
+            Return frmSelect.SelectPromotionIndex
+        End Using
     End Function
     Private Function FilterOnlyMatchPromotionDataTable(ByVal dtPromotionDetail As DataTable, transactionDateTime As Date, filterAmountType As FilterPromoAmountType, skipFilterPromotionByTime As Boolean) As DataTable
         Dim i As Short
