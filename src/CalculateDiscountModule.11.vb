@@ -268,14 +268,13 @@ Partial Module CalculateDiscountModule
 
         ' Every check has passed before this loop. Marking vouchers used only here means a
         ' rejected voucher is never marked. Package vouchers are not marked in the database here.
-        voucherText = ""
+        If Not isNextVoucher Then voucherText = ""
         For i = 0 To voucherTable.Rows.Count - 1
             If Not isFromEVoucher Then
                 If Not isFromPromotionPackage Then
                     POSDiscountMySQL.InsertUpdateUseStatusVoucherCoupon(clsVariable.POSDBUtil, clsVariable.POSConn, CStr(voucherTable.Rows(i)("VoucherTypeID")), CInt(voucherTable.Rows(i)("VoucherID")), FrontUtil.clsUtilData.POSComputerID)
                 End If
-                ' On the next-voucher path voucherText stays empty, because it was reset just
-                ' above.
+                ' On the next-voucher path voucherText keeps the header text set at the start.
                 If Not isNextVoucher Then
                     ' Without barcode input the text is header/ID, for example "A/12". Barcode
                     ' input with no front digits, no delimiter and a single row shows the header
