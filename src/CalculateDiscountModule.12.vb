@@ -13,6 +13,7 @@ Partial Module CalculateDiscountModule
     Friend Function RetrieveCouponPromotionDetailByCouponHeader(ByVal clsVariable As ClassGlobalVariable, ByVal transDetail As Data_TransactionDetail, ByVal couponHeader As String, ByVal couponCode As String, ByVal transOrderID As String, ByVal isFromRedeemDiscount As Boolean) As Boolean
         Dim isGetCouponVoucherFromCouponVoucherHeader As Boolean = False
         Dim transNumber As String
+        Dim couponID As Integer
 
         If couponHeader <> "" And couponCode = "" Then
             transNumber = couponHeader
@@ -30,13 +31,12 @@ Partial Module CalculateDiscountModule
         If couponHeader = "" Then
             POSFrontAuthorizeAndMessage.MessageDialog(POSLanguageFunction.GetLanguageText(10, 17,"กรุณใส่ประเภทของคูปองก่อน"), POSLanguageFunction.GetLanguageText(10, 6,"ไม่สามารถดำเนินการต่อได้"), MessageBoxIcon.Exclamation)
             Return False
-        ElseIf IsNumeric(couponCode) = False Then
+        ElseIf Integer.TryParse(couponCode, couponID) = False Then
             POSFrontAuthorizeAndMessage.MessageDialog(POSLanguageFunction.GetLanguageText(10, 18,"หมายเลขของคูปอง ต้องป้อนเป็นตัวเลขเท่านั้น"), POSLanguageFunction.GetLanguageText(10, 6,"ไม่สามารถดำเนินการต่อได้"), MessageBoxIcon.Exclamation)
             Return False
         End If
-        ' IsNumeric also accepts values such as "12.5" or ones beyond Integer range; CInt rounds
-        ' the first and throws OverflowException for the second.
-        Dim couponID As Integer = CInt(couponCode)
+        ' Integer.TryParse turns away values such as "12.5" or ones beyond Integer range, so
+        ' couponID holds the code exactly as entered.
         If isGetCouponVoucherFromCouponVoucherHeader = False Then
             If clsUtilData.InputCouponVoucherReadFromBarCode = False Then
                 transNumber = couponHeader & "/" & couponCode
