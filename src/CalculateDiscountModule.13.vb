@@ -75,10 +75,12 @@ Partial Module CalculateDiscountModule
                     insertProductPrice.ShowDialog()
                     ' An empty ReferenceNo means the dialog was closed without input.
                     If insertProductPrice.ReferenceNo = "" Then
+                        insertProductPrice.Dispose()
                         Return False
                     Else
                         Dim verifyNo As String
                         verifyNo = insertProductPrice.ReferenceNo
+                        insertProductPrice.Dispose()
                         POSEVoucherModule.POSEVoucherModule.RetrieveEVoucherDataFromThirdPartyCode(clsVariable.POSDBUtil, clsVariable.POSConn, 0, dtCouponDetail.Rows(indexInDataTable)("VoucherHeader"), verifyNo, eVoucherData)
                         ' isFromEVoucher and couponNo are ByVal, so switching this coupon onto the
                         ' e-voucher path only affects this call. From here the coupon still goes
@@ -383,9 +385,11 @@ Partial Module CalculateDiscountModule
                 Dim insertNo As New frmInsertProductPrice(clsVariable, frmInsertProductPrice.DisplayInsertFor.ForReferenceNo, "", iniDigit)
                 insertNo.ShowDialog()
                 If insertNo.ReferenceNo = "" Then
+                    insertNo.Dispose()
                     Return False
                 End If
                 referenceNo = insertNo.ReferenceNo
+                insertNo.Dispose()
             Case 90
                 'BuzzeBee (ให้ตรวจสอบว่ามี Reference ที่มันมาจาก RedeemPoint หรือไม่)
                 '[TemporaryRedeemPointWaitCalculateDiscount]
