@@ -436,7 +436,9 @@ Partial Module CalculateDiscountModule
 
         If strCouponSelectPromotion <> "" Then
             ' Clears the temp rows for manual-select promotions before the coupon list is emptied.
-            POSDiscountMySQL.DeleteDataInOrderSelectPromotionTempFromPriceGroupID(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, CInt(Mid(strCouponSelectPromotion, 1, Len(strCouponSelectPromotion) - 2)))
+            For Each strPriceGroupID As String In Split(Mid(strCouponSelectPromotion, 1, Len(strCouponSelectPromotion) - 2), ", ")
+                POSDiscountMySQL.DeleteDataInOrderSelectPromotionTempFromPriceGroupID(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, CInt(strPriceGroupID))
+            Next
         End If
 
         transDetail.TransactionDiscountDetail.CouponDetailList.Clear()
