@@ -49,8 +49,11 @@ Partial Module CalculateDiscountModule
             ProcessWhenRemoveVoucherDataFromList(clsVariable, transDetail, itemVoucher)
         Next
         If szListPriceGroupID <> "" Then
-            ' Mid drops the trailing ", " separator, so "12, " becomes "12" before CInt.
-            POSDiscountMySQL.DeleteDataInOrderSelectPromotionTempFromPriceGroupID(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, CInt(Mid(szListPriceGroupID, 1, Len(szListPriceGroupID) - 2)))
+            ' Mid drops the trailing ", " separator, so "12, 15, " becomes "12, 15" before it is split
+            ' and each ID goes through CInt.
+            For Each szPriceGroupID As String In Split(Mid(szListPriceGroupID, 1, Len(szListPriceGroupID) - 2), ", ")
+                POSDiscountMySQL.DeleteDataInOrderSelectPromotionTempFromPriceGroupID(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, CInt(szPriceGroupID))
+            Next
         End If
         transDetail.TransactionDiscountDetail.ClearVoucherDiscountData()
     End Sub
