@@ -88,6 +88,8 @@ Partial Module CalculateDiscountModule
                     If VoucherDiscount = 0 Then
                         Continue For
                     End If
+                    ReDim Preserve DiscountType_FromPriority(DiscountType_FromPriority.Count)
+                    DiscountType_FromPriority(DiscountType_FromPriority.Count - 1) = DiscountType.Voucher
                 Case DiscountType.Member
                     If MemberDiscount = 0 Then
                         Continue For
