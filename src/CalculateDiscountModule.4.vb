@@ -68,12 +68,12 @@ Partial Module CalculateDiscountModule
         ' total is nonzero becomes the target and ends the scan.
         For i = clsUtilData.CalculateDiscountPriority.Length - 1 To 0 Step -1
             Select Case clsUtilData.CalculateDiscountPriority(i)
-                ' A nonzero voucher total only leaves this Select, so the scan goes on to the next
-                ' entry. selectedDiscountType is never set to Voucher here.
+                ' A nonzero voucher total makes Voucher the target and ends the scan.
                 Case DiscountType.Voucher
                     If tempVoucherDiscountAmount = 0 Then
                     Else
-                        Exit Select
+                        selectedDiscountType = DiscountType.Voucher
+                        Exit For
                     End If
                 Case DiscountType.Member
                     If tempMemberDiscountAmount = 0 Then
