@@ -37,6 +37,7 @@ Partial Module CalculateDiscountModule
         For i = 0 To transDetail.TransactionDiscountDetail.VoucherDetailList.Count - 1
             Dim voucherDetail As VoucherDetail_Data = transDetail.TransactionDiscountDetail.VoucherDetailList.Item(i)
             'Manual select promotion Fix Transaction OrderID to ApplyForOrderID
+            transOrderID = orgTransOrderID
             If voucherDetail.IsManualSelectPromotion = 1 Then
                 ' transOrderID is replaced for a manually selected promotion. The lookup always
                 ' uses orgTransOrderID, so the original scope is still available to later
@@ -61,7 +62,8 @@ Partial Module CalculateDiscountModule
             End If
 
             ' A voucher that fails the minimum spend gets no item discount. It still reaches the
-            ' pay-by-voucher insert and the totals with its UseAmount as it stands.
+            ' pay-by-voucher insert and the totals with a UseAmount of zero.
+            voucherDetail.UseAmount = 0
             If conditionPassed = True Then
                 Dim remainOriginAmount As Decimal
                 Dim voucherDiscount As Decimal
