@@ -131,6 +131,9 @@ Partial Module CalculateDiscountModule
                             ' For example, a CalculatePrice of 300, a DiscountAmount of 80 and a
                             ' quantity of 3 gives a discount of 300 - 240 = 60.
                             cntMember = (calPrice - (promoDataTable.Rows(cnt).Item("DiscountAmount") * productAmount))
+                            If cntMember < 0 Then
+                                cntMember = 0
+                            End If
                         Else
                             ' Otherwise DiscountAmount is a discount per unit. For example, 20 off
                             ' with a quantity of 3 gives 60.
@@ -355,6 +358,9 @@ Partial Module CalculateDiscountModule
                         'Product Amount
                         If promoDataTable.Rows(cnt).Item("AmountOrPercent") = 2 Then
                             cntMember = (calPrice - (promoDataTable.Rows(cnt).Item("DiscountAmount") * productAmount))
+                            If cntMember < 0 Then
+                                cntMember = 0
+                            End If
                         Else
                             cntMember = (promoDataTable.Rows(cnt).Item("DiscountAmount") * productAmount)
                         End If
