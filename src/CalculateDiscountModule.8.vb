@@ -160,16 +160,16 @@ Partial Module CalculateDiscountModule
 
                     If blnWeightCalculateWithDecimalDigit = True Then
 
-                        ' The share is the order discount times this line's price over the
-                        ' headroom, rounded to four decimals. Example: discount 100, headroom 400,
-                        ' line price 300 gives 75.
-                        decTotalSalePrice = CDec(Format(transDetail.TransactionDiscountDetail.OtherAmountDiscount * dt.Rows(i)("CalculatePrice") / decOtherAmountDiscountWithoutMinimumPrice, "#.0000"))
+                        ' The share is the order discount times this line's price above its
+                        ' minimum over the headroom, rounded to four decimals. Example: discount
+                        ' 100, headroom 400, line price 300 with no minimum gives 75.
+                        decTotalSalePrice = CDec(Format(transDetail.TransactionDiscountDetail.OtherAmountDiscount * (CDec(dt.Rows(i)("CalculatePrice")) - Math.Max(CDec(dt.Rows(i)("MinimumPrice")), 0D)) / decOtherAmountDiscountWithoutMinimumPrice, "#.0000"))
 
                     Else
 
                         ' Same share rounded to whole units, chosen when
                         ' blnWeightCalculateWithDecimalDigit is False.
-                        decTotalSalePrice = CDec(Format(transDetail.TransactionDiscountDetail.OtherAmountDiscount * dt.Rows(i)("CalculatePrice") / decOtherAmountDiscountWithoutMinimumPrice, "0"))
+                        decTotalSalePrice = CDec(Format(transDetail.TransactionDiscountDetail.OtherAmountDiscount * (CDec(dt.Rows(i)("CalculatePrice")) - Math.Max(CDec(dt.Rows(i)("MinimumPrice")), 0D)) / decOtherAmountDiscountWithoutMinimumPrice, "0"))
 
                     End If
 
