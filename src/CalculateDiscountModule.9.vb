@@ -199,6 +199,7 @@ Partial Module CalculateDiscountModule
 
         ' Both IDs must be positive to look up applied coupons. Otherwise an empty table is used
         ' and every button reports nothing applied.
+        Try
         If transID > 0 And transComID > 0 Then
             appliedCouponDt = POSDiscountMySQL.GetCouponVoucherDiscountFromTransaction(clsVariable.POSDBUtil,
                                                                                        clsVariable.POSConn,
@@ -212,7 +213,6 @@ Partial Module CalculateDiscountModule
             appliedCouponDt = New DataTable
         End If
 
-        Try
             discountButtonList = New List(Of Data_DiscountButtonForMobilePOS)
             ' Sale mode 1 is fixed here. isForWebService True makes PriceGroupIDForWebService
             ' available for the match below.
