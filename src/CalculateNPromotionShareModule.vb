@@ -295,8 +295,11 @@ Module CalculateNPromotionShareModule
             newTrans.Rollback()
 
             POSBitSlot.BitSlotControl.DeleteRoomStaffUseTemp(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID)
+            frmAddBonusProduct.Dispose()
             Return False
         End Try
+
+        frmAddBonusProduct.Dispose()
 
         'Submit the new orders to KDS
         If isUseKDS And bonusProductIDList <> "" Then
@@ -450,10 +453,9 @@ Module CalculateNPromotionShareModule
 
         End If
 
-        ' This exits when the amount type is not N price or N promotion by payment (isForV5
-        ' False), or when the bill has no bonus orders. In both cases nothing is deleted, not even
-        ' the next-receipt coupons.
-        If allBonusProductID = "" Then Exit Sub
+        ' In version 5 this exits when the bill has no bonus orders. Outside version 5 it goes on,
+        ' so the next-receipt coupons are still deleted.
+        If allBonusProductID = "" And clsVariable.isUseNPromotionVersion5 Then Exit Sub
 
         Dim deleteKDSMode As Integer
         Dim deleTransaction As MySql.Data.MySqlClient.MySqlTransaction
