@@ -691,9 +691,10 @@ Module CalculateNPromotionVersion5
         ' Taken before the loop below marks any lines. Only bonus lines not yet marked processed
         ' are counted, so lines already deleted in this run drop out.
         Dim NoOfBonusProductInOrder As Decimal = NoOfBonusProductInOrderDetail(promoID)
-        ' Below the threshold no bonus is due. Existing bonus lines are removed after telling the
-        ' user, and nothing is added.
-        If currentProductAmount < promoProductAmount Then
+        ' For a group promotion below the threshold no bonus is due. Existing bonus lines are
+        ' removed after telling the user, and nothing is added. Same-product promotions are
+        ' checked per product below.
+        If amountType = CalculateProductInNPromotionType.AnyProductInGroup And currentProductAmount < promoProductAmount Then
             If NoOfBonusProductInOrder <> 0 Then
                 'ถ้าสินค้าใน detail ไม่ได้ถึง จำนวน ลดจำนวนสินค้าลง
                 MessageDialog(GetLanguageText(10, 37, "เนื่องจากมีการเปลี่ยนแปลงจำนวนสินค้าออกจากรายการทำให้จำนวนสินค้าโปรโมชั่นในออเดอร์มากกว่าจำนวนที่สามารถเพิ่มได้จริง") + vbLf + GetLanguageText(10, 38, "ดังนั้นโปรแกรมจะให้ใส่สินค้าโปรโมชั่นใหม่อีกครั้ง "), GetLanguageText(10, 39, "เปลี่ยนแปลงจำนวนสินค้าโปรโมชั่น"), MessageBoxIcon.Information)
@@ -805,8 +806,8 @@ Module CalculateNPromotionVersion5
                 'ถ้าสินค้าใน detail ไม่ได้ถึง จำนวน ลดจำนวนสินค้าลง
                 MessageDialog(GetLanguageText(10, 37, "เนื่องจากมีการเปลี่ยนแปลงจำนวนสินค้าออกจากออเดอร์ ทำให้จำนวนสินค้าโปรโมชั่นในออเดอร์มากกว่าจำนวนที่สามารถเพิ่มได้จริง") + vbLf + GetLanguageText(10, 38, "ดังนั้นโปรแกรมจะให้ใส่สินค้าโปรโมชั่นใหม่อีกครั้ง "), GetLanguageText(10, 39, "เปลี่ยนแปลงจำนวนสินค้าโปรโมชั่น"), MessageBoxIcon.Information)
                 ' Falls through to the add below with bonusAmount unchanged, so the full due count
-                ' is written after the delete. This happens even when the delete rolled back.
-                DeleteBonusProductInOrderDetail(clsVariable, promoID, transID, comID, transSaleDate)
+                ' is written after the delete. A failed delete returns False, so nothing is added then.
+                If Not DeleteBonusProductInOrderDetail(clsVariable, promoID, transID, comID, transSaleDate) Then Exit Sub
             End If
 
             'Write bonus product to Order
@@ -824,7 +825,7 @@ Module CalculateNPromotionVersion5
     ''' themselves. The lines are marked processed in memory before the transaction starts, so they
     ''' stay out of later counts even when the delete rolls back.
     ''' </summary>
-    Private Sub DeleteBonusProductInOrderDetail(ByVal clsVariable As ClassGlobalVariable, ByVal promoID As Integer, ByVal transID As Integer, ByVal comID As Integer, ByVal transSaleDate As Date)
+    Private Function DeleteBonusProductInOrderDetail(ByVal clsVariable As ClassGlobalVariable, ByVal promoID As Integer, ByVal transID As Integer, ByVal comID As Integer, ByVal transSaleDate As Date) As Boolean
         Dim promoData As CalculatePromotionVersion5_Data
         Dim i As Integer
         Dim orderToDelete As String
@@ -905,12 +906,13 @@ Module CalculateNPromotionVersion5
                 POSDBSQLFront.POSOrderMySQL.DeleteOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, sqlTrans, orderToDelete, transID, comID)
             End If
             sqlTrans.Commit()
+            Return True
         Catch ex As Exception
-            ' Any exception rolls back the whole delete and is not rethrown, so the caller carries
-            ' on with no signal that it failed.
+            ' Any exception rolls back the whole delete and the function returns False.
             sqlTrans.Rollback()
+            Return False
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Writes the promotion's allow-other-discount flag to each qualifying sale line (OrderStatus
