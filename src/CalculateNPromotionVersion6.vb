@@ -568,11 +568,11 @@ Module CalculateNPromotionVersion6
             End If
             Select Case nPromoBaseOn
                 Case CalculatePromotionVersion6_Data.BASEON_AMOUNT
-                    If tmp.AlreadyProcessAmount < tmp.Amount Then
+                    If productFoundProcess AndAlso tmp.AlreadyProcessAmount < tmp.Amount Then
                         i = i - 1
                     End If
                 Case CalculatePromotionVersion6_Data.BASEON_PRICE
-                    If tmp.AlreadyProcessAmount < tmp.CalculatePrice Then
+                    If productFoundProcess AndAlso tmp.AlreadyProcessAmount < tmp.CalculatePrice Then
                         i = i - 1
                     End If
             End Select
@@ -804,7 +804,15 @@ Module CalculateNPromotionVersion6
                     ' still to give, the part the minimum price cut off goes back to the pool for
                     ' later rows. Example: price 50, discount 45, minimum 10. The price becomes
                     ' 10, the discount 40, and 5 returns to the pool.
-                    If discountAmount <> 0 Then totalDiscountAllPriceProduct = totalDiscountAllPriceProduct + (strDiscountPrice - tmp.CalculatePrice + strCalCulatePrice)
+                    ' For one price for all, the cut-off part goes back to the remainder that the
+                    ' last discounted row takes.
+                    If discountAmount <> 0 Then
+                        If discountAmountPriceType = CalculatePromotionVersion6_Data.PRICETYPE_ONEPRICE_FORALL Then
+                            strTemplateSumPromotionPrice = strTemplateSumPromotionPrice + (strDiscountPrice - tmp.CalculatePrice + strCalCulatePrice)
+                        Else
+                            totalDiscountAllPriceProduct = totalDiscountAllPriceProduct + (strDiscountPrice - tmp.CalculatePrice + strCalCulatePrice)
+                        End If
+                    End If
                     strDiscountPrice = tmp.CalculatePrice - strCalCulatePrice
                     strDiscountPrice = RoundingPrice(strDiscountPrice, clsUtilData.POSEachDiscountRoundType, POSTypeClass.RoundTo.POS_Roundto_Baht, clsUtilData.POSNoDigitForRoundingDecimal)
                 End If
@@ -1489,7 +1497,7 @@ Module CalculateNPromotionVersion6
                     Dim sMessage As String
                     sMessage = FrontUtil.POSLanguageFunction.GetLanguageText(10, 37, "เนื่องจากมีการเปลี่ยนแปลงจำนวนสินค้าออกจากออเดอร์ ทำให้จำนวนสินค้าโปรโมชั่นในออเดอร์มากกว่าจำนวนที่สามารถเพิ่มได้จริง") & vbLf & FrontUtil.POSLanguageFunction.GetLanguageText(10, 38, "ดังนั้นโปรแกรมจะให้ใส่สินค้าโปรโมชั่นใหม่อีกครั้ง ")
                     POSFrontAuthorizeAndMessage.MessageDialog(sMessage, FrontUtil.POSLanguageFunction.GetLanguageText(10, 39, "เปลี่ยนแปลงจำนวนสินค้าโปรโมชั่น"), MessageBoxIcon.Information)
-                    DeleteBonusProductInOrderDetail(clsVariable, tmp.PromotionID, transDetail)
+                    If Not DeleteBonusProductInOrderDetail(clsVariable, tmp.PromotionID, transDetail) Then totalBonusAmount = 0
                 End If
 
                 If totalBonusAmount <> 0 Then
@@ -1589,7 +1597,7 @@ Module CalculateNPromotionVersion6
         DeleteBonusOrderAndClearNextReceiptCouponVoucherInDatabase(clsVariable, clearNextReceiptCouponVoucherPriceGroupID, bonusOrderList, transDetail)
     End Sub
 
-    Private Sub DeleteBonusProductInOrderDetail(ByVal clsVariable As ClassGlobalVariable, ByVal promoID As Integer, ByRef transDetail As POSTypeClass.Data_TransactionDetail)
+    Private Function DeleteBonusProductInOrderDetail(ByVal clsVariable As ClassGlobalVariable, ByVal promoID As Integer, ByRef transDetail As POSTypeClass.Data_TransactionDetail) As Boolean
         Dim bonusOrderList As New List(Of POSTypeClass.Data_OrderDetail)
         Dim tmpOrderDetail As POSTypeClass.Data_OrderDetail
         For Each tmp As CalculatePromotionVersion6_Data In OrderForNPromotionList
@@ -1610,15 +1618,15 @@ Module CalculateNPromotionVersion6
         Next
 
         ' An empty group list keeps the promotion's vouchers.
-        DeleteBonusOrderAndClearNextReceiptCouponVoucherInDatabase(clsVariable, "", bonusOrderList, transDetail)
-    End Sub
+        Return DeleteBonusOrderAndClearNextReceiptCouponVoucherInDatabase(clsVariable, "", bonusOrderList, transDetail)
+    End Function
 
     ''' <summary>
     ''' Deletes the given bonus lines, and their next-receipt vouchers when group IDs are given, in
-    ''' one serializable transaction. A failure rolls everything back and shows the error. Nothing
-    ''' is rethrown, so the caller carries on.
+    ''' one serializable transaction. A failure rolls everything back, shows the error and returns
+    ''' False.
     ''' </summary>
-    Private Sub DeleteBonusOrderAndClearNextReceiptCouponVoucherInDatabase(ByVal clsVariable As ClassGlobalVariable, ByVal clearNextReceiptCouponVoucherPriceGroupID As String, ByVal deleteBonusOrder As List(Of POSTypeClass.Data_OrderDetail), ByRef transDetail As POSTypeClass.Data_TransactionDetail)
+    Private Function DeleteBonusOrderAndClearNextReceiptCouponVoucherInDatabase(ByVal clsVariable As ClassGlobalVariable, ByVal clearNextReceiptCouponVoucherPriceGroupID As String, ByVal deleteBonusOrder As List(Of POSTypeClass.Data_OrderDetail), ByRef transDetail As POSTypeClass.Data_TransactionDetail) As Boolean
         Dim tmp As POSTypeClass.Data_OrderDetail
         Dim deleteOrderID As String = ""
         ' A bound of -1 gives an empty array. Each ReDim Preserve below adds one slot.
@@ -1702,11 +1710,13 @@ Module CalculateNPromotionVersion6
                 POSDiscountMySQL.DeleteNextReceiptCouponVoucherDetail(clsVariable.POSDBUtil, clsVariable.POSConn, trans, transDetail.TransactionID, transDetail.ComputerID, clearNextReceiptCouponVoucherPriceGroupID)
             End If
             trans.Commit()
+            Return True
         Catch ex As Exception
             trans.Rollback()
             POSFrontAuthorizeAndMessage.MessageDialog(ex.ToString, "Error When Delete Bonus Product In Transaction", MessageBoxIcon.Error)
+            Return False
         End Try
-    End Sub
+    End Function
 
 #End Region
 
