@@ -43,7 +43,7 @@ Module MemberPromotionPackageModule
             memberBirthDay = CDate(dtMemberDetail.Rows(0)("MemberBirthDay"))
             ' The birthday is moved into the sale's year so the month and day-window checks
             ' compare dates within one year.
-            memberBirthDay = New Date(saleDate.Year, memberBirthDay.Month, memberBirthDay.Day)
+            memberBirthDay = New Date(saleDate.Year, memberBirthDay.Month, Math.Min(memberBirthDay.Day, Date.DaysInMonth(saleDate.Year, memberBirthDay.Month)))
         End If
 
         Dim dtPromoPackageComponentSetting As New DataTable
