@@ -60,7 +60,7 @@ Partial Friend Class POSDiscountMySQL
         End If
         If calOtherDiscount = False Then
             calOther = " "
-            strDiscont &= " - OtherPercent - EachProductOtherDiscount "
+            strDiscont &= " - OtherPercentDiscount - EachProductOtherDiscount "
         Else
             calOther = " OtherPercentDiscount = 0, EachProductOtherDiscount = 0,"
         End If
@@ -85,7 +85,7 @@ Partial Friend Class POSDiscountMySQL
         ' strDiscont lists only the discounts that are not being recalculated, so those stay
         ' subtracted from the price while the recalculated ones are zeroed. For example, with only
         ' calMemberDiscount True the price becomes FoodTotalPrice - PricePromotionDiscount -
-        ' StaffDiscount - CouponDiscount - VoucherDiscount - OtherPercent -
+        ' StaffDiscount - CouponDiscount - VoucherDiscount - OtherPercentDiscount -
         ' EachProductOtherDiscount, and MemberDiscount is set to 0.
         strSQL = Trim("CalculatePrice = FoodTotalPrice - PricePromotionDiscount " & strDiscont & calallow & ", " & calMemDiscount & calStaffDis & calCouponDis & calVoucherDis & calOther)
         ' The assembled SET list always ends in a comma. With no flag set it ends in ", " and Trim
