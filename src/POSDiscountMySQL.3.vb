@@ -68,7 +68,7 @@ Partial Class POSDiscountMySQL
         ' StringForInsertInOrderPromotionDetailFront, separated by commas. An empty string leaves
         ' the statement without values.
         Dim strInsert As String = "Insert Into OrderPromotionDiscountDetailFront(TransactionID, ComputerID, OrderDetailID,  VoucherID, LinkID, TypeID, DiscountNo, CalculateOrder, PriceGroupID, OtherPercentDiscount, DiscountPrice, PriceAfterDiscount) Values" + groupOfOrderPromo
-        dbUtil.sqlExecute(strInsert, objcnn)
+        Return dbUtil.sqlExecute(strInsert, objcnn)
     End Function
 
     Public Shared Function StringForInsertInOrderPromotionDetailFront(ByVal transID As Integer, ByVal transComID As Integer, ByVal orderDetailID As Integer, ByVal voucherID As Integer, ByVal discountLinkID As Integer, ByVal typeID As Integer, ByVal discountNo As Integer, _
@@ -91,7 +91,7 @@ Partial Class POSDiscountMySQL
                     " AND  TypeID = " & typeID & _
                     " AND PriceGroupID = " & priceGroupID & _
                     " AND DiscountNo = " & discountNo
-        dbUtil.sqlExecute(strUpdate, objcnn)
+        Return dbUtil.sqlExecute(strUpdate, objcnn)
 
     End Function
 
@@ -179,8 +179,8 @@ Partial Class POSDiscountMySQL
             ' The rounding difference is added to the discount and taken from the price after
             ' discount. Example: with a difference of 0.01, DiscountPrice 10.24 becomes 10.25 and
             ' PriceAfterDiscount 89.76 becomes 89.75. A negative difference moves both the other
-            ' way. The WHERE matches on VoucherID and LinkID, not on TypeID or DiscountNo, so
-            ' every row of this order sharing that pair gets the difference.
+            ' way. The WHERE matches on VoucherID, LinkID, TypeID and DiscountNo, so only the
+            ' chosen row of this order gets the difference.
             StrSelect = "Update OrderPromotionDiscountDetailFront" & _
                           " Set DiscountPrice = DiscountPrice + " & diffAmountFromRounding & ", " & _
                               " PriceAfterDiscount = PriceAfterDiscount - " & diffAmountFromRounding & _
@@ -190,7 +190,9 @@ Partial Class POSDiscountMySQL
                                    "  OrderDetailID = " & orderID & _
                                    " AND VoucherID = " & DtData.Rows(0)("VoucherID") & _
                                    " AND " & _
-                                   "  LinkID = " & DtData.Rows(0)("LinkID")
+                                   "  LinkID = " & DtData.Rows(0)("LinkID") & _
+                                   " AND TypeID = " & typeID & _
+                                   " AND DiscountNo = " & DtData.Rows(0)("DiscountNo")
             dbUtil.sqlExecute(StrSelect, objcnn)
         End If
 
