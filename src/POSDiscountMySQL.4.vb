@@ -201,13 +201,15 @@ Partial Friend Class POSDiscountMySQL
         End Select
         ' With an empty statement nothing is executed, but the staging rows are still deleted
         ' below.
+        Dim result As Integer = 0
         If sqlStr <> "" Then
-            dbUtil.sqlExecute(sqlStr, objcnn)
+            result = dbUtil.sqlExecute(sqlStr, objcnn)
         End If
         ' orderID 0 widens the delete to every order line of the transaction for this
         ' FromComputerID. If fromComID is 0 the FromComputerID filter is dropped too, so staged
         ' rows from all computers are removed.
         DeleteOrderUpdateDiscountPriceCalculateTemp(dbUtil, objcnn, transID, transComID, 0, fromComID)
+        Return result
     End Function
     'end insert temp data
 
@@ -304,7 +306,7 @@ Partial Friend Class POSDiscountMySQL
         sqlStr = "Insert Into OrderSelectPromotionTemp(TransactionID, ComputerID, OrderDetailID,  VoucherID, LinkID, TypeID, DiscountNo, PriceGroupID, OtherPercentDiscount, OtherAmountDiscount) " & _
                 "Values( " & transID & "," & transComID & ", " & orderDetailID & ", " & voucherID & ", " & linkID & ", " & typeID & ", " & _
                 discountNo & ", " & priceGroupID & ", " & otherPercentDiscount & ", " & otherAmountDiscount & ") "
-        dbUtil.sqlExecute(sqlStr, objcnn)
+        Return dbUtil.sqlExecute(sqlStr, objcnn)
     End Function
 
     ''' <summary>
@@ -319,7 +321,7 @@ Partial Friend Class POSDiscountMySQL
                 " AND ComputerID = " & transComID & _
                 " AND  TypeID = " & typeID & _
                 " AND DiscountNo = " & discountNo
-        dbUtil.sqlExecute(sqlStr, objcnn)
+        Return dbUtil.sqlExecute(sqlStr, objcnn)
     End Function
 
     Public Shared Function DeleteDataInOrderSelectPromotionTemp(ByVal dbUtil As CDBUtil, ByVal objcnn As MySqlConnection, ByVal transID As Integer, ByVal transComID As Integer, ByVal delDiscountTypeID As String) As Integer
@@ -339,7 +341,7 @@ Partial Friend Class POSDiscountMySQL
         If orderID <> "" Then
             sqlStr = sqlStr & " AND OrderDetailID IN (" & orderID & ") "
         End If
-        dbUtil.sqlExecute(sqlStr, objcnn)
+        Return dbUtil.sqlExecute(sqlStr, objcnn)
     End Function
 
     Public Shared Function DeleteDataInOrderSelectPromotionTempFromPriceGroupID(ByVal dbUtil As CDBUtil, ByVal objcnn As MySqlConnection, ByVal transID As Integer, ByVal transComID As Integer, ByVal groupOfPriceGroupID As Integer) As Integer
@@ -348,7 +350,7 @@ Partial Friend Class POSDiscountMySQL
         sqlStr = "Delete From OrderSelectPromotionTemp Where TransactionID = " & transID & _
                 " AND ComputerID = " & transComID & _
                 " AND PriceGroupID IN (" & groupOfPriceGroupID & ") "
-        dbUtil.sqlExecute(sqlStr, objcnn)
+        Return dbUtil.sqlExecute(sqlStr, objcnn)
     End Function
 
     Public Shared Function GetOrderApplyForThisPriceGroupInSelectPromotion(ByVal dbUtil As CDBUtil, ByVal objcnn As MySqlConnection, ByVal transID As Integer, ByVal transComID As Integer, _
