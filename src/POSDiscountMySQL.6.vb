@@ -19,7 +19,7 @@ Partial Friend Class POSDiscountMySQL
               "MinimumPrice, SaleMode, VATType, DiscountAllow, OrderStatusID, PromotionNPriceID, Comment, " & _
               "ProductSetType, HasServiceCharge, PrintStatus, OrderStaffID, OrderComputerID, SubmitOrderDateTime) Values(" & _
               transID & ", " & transComID & ", " & newOrderID & " , " & _
-              productID & ", " & amount & ", " & retailPrice & "," & price & ", 0, " & saleMode & ", " & productVATType & ", 0, " & _
+              productID & ", " & amount.ToString(CultureInfo.InvariantCulture) & ", " & retailPrice.ToString(CultureInfo.InvariantCulture) & "," & price.ToString(CultureInfo.InvariantCulture) & ", 0, " & saleMode & ", " & productVATType & ", 0, " & _
               bonusStatus & ", " & promoNID & ", ''" & ", " & productSet & ", " & hasServiceCharge & ", " & printStatus & _
               ", " & orderStaffID & ", " & orderComID & ", " & orderTime & ")"
 
