@@ -346,7 +346,7 @@ Partial Friend Class POSDiscountMySQL
                         & " Where odp.TransactionID = " & transID _
                         & " AND odp.ComputerID = " & transComID _
                         & " AND  (odp.FoodID = 0 OR pd.ProductID IS NOT NULL) AND " _
-                        & strFieldTemp & " = 1 "
+                        & "odp." & strFieldTemp & " = 1 "
                 End If
             Else
                 'Discount san pham
@@ -370,7 +370,7 @@ Partial Friend Class POSDiscountMySQL
                         & " Where odp.TransactionID = " & transID _
                         & " AND odp.ComputerID = " & transComID _
                         & " AND  (odp.FoodID = 0 OR pd.ProductID IS NOT NULL) AND " _
-                        & strFieldTemp & " = 1 "
+                        & "odp." & strFieldTemp & " = 1 "
                 End If
             End If
         End If
@@ -438,7 +438,7 @@ Partial Friend Class POSDiscountMySQL
                 & " AND VoucherTypeID = " & voucherTypeID _
                 & " AND  ComputerID = " & comID
         End If
-        dbUtil.sqlExecute(strSQL, objCnn)
+        Return dbUtil.sqlExecute(strSQL, objCnn)
 
     End Function
 
