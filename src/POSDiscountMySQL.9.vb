@@ -23,10 +23,11 @@ Friend Partial Class POSDiscountMySQL
                 ", FoodRetailPrice = FoodRetailPrice + " & addRetailPrice & " " & _
                 "Where OrderID = " & orderID & " AND TransactionID = " & transID & _
                 " AND ComputerID = " & transComID
-        dbUtil.sqlExecute(sql, objCnn, objTrans)
+        Dim result As Integer = dbUtil.sqlExecute(sql, objCnn, objTrans)
         ' Runs after the increment so that rounding sees the new totals. Its arguments come in the
         ' order transID, transComID, orderID, which differs from this method's parameter order.
         UpdateRoundingPriceInOrderDetailPriceCalculateTemp(dbUtil, objCnn, transID, transComID, orderID)
+        Return result
     End Function
 
     Public Shared Function GetMemberPromotion(ByVal dbUtil As CDBUtil, ByVal objCnn As MySql.Data.MySqlClient.MySqlConnection, ByVal memberGroupID As Integer, ByVal saleDate As Date) As DataTable
