@@ -16,6 +16,7 @@ Partial Friend Class POSDiscountMySQL
     '************************************************************************************************************
     Public Shared Function InitialCalculatePrice(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection, ByVal transID As Integer, _
                                                  ByVal transComID As Integer, ByVal shopID As Integer, ByVal strOrderID As String) As Decimal
+        Dim groupOfOrderID As String = strOrderID
         If strOrderID <> "" Then
             strOrderID = " AND od.OrderDetailID IN (" & strOrderID & ") "
         End If
@@ -71,7 +72,7 @@ Partial Friend Class POSDiscountMySQL
         dbUtil.sqlExecute(strSQL, objCnn)
 
         'Update Rounding Price in OrderDetailPriceCalculateTemp
-        UpdateRoundingPriceInOrderDetailPriceCalculateTemp(dbUtil, objCnn, transID, transComID, strOrderID)
+        UpdateRoundingPriceInOrderDetailPriceCalculateTemp(dbUtil, objCnn, transID, transComID, groupOfOrderID)
 
         'Update Each Product Other Discount value in OrderDetailPriceCalculateTemp 
         Dim tblOrderDetailPriceOtherDiscountTemp As DataTable = GetEachProductOtherDiscount(dbUtil, objCnn, transID, transComID)
@@ -108,13 +109,13 @@ Partial Friend Class POSDiscountMySQL
         Dim tblData As [DataTable]
         Dim roundingType As RoundType
         Dim idx As Integer
-        ' Every row of the transaction with a nonzero rounding type is read, whatever order IDs
-        ' were passed.
+        ' Every row of the transaction with a nonzero rounding type is read, limited to the order
+        ' IDs passed when there are any.
         strSQL = "Select * From OrderDetailPriceCalculateTemp " & _
             " Where TransactionID = " & transID & " AND ComputerID = " & transComID & _
             " AND ProductTotalPriceRoundingType <> 0 "
         If strOrderID <> "" Then
-            strOrderID = " AND OrderID IN (" & strOrderID & ") "
+            strSQL &= " AND OrderID IN (" & strOrderID & ") "
         End If
         tblData = dbUtil.List(strSQL, objCnn)
         For idx = 0 To tblData.Rows.Count - 1
@@ -359,7 +360,7 @@ Partial Friend Class POSDiscountMySQL
         End If
 
         ' Sorts the combined result, not only the last part.
-        unionSQL &= " Order by OrderingNo, pp.TypeID "
+        unionSQL &= " Order by OrderingNo, TypeID "
         Return dbUtil.List(unionSQL, objCnn)
     End Function
 
