@@ -844,7 +844,7 @@ Public Class POSManageOrderModule
             Next
 
             If transDetail.NoPrintBillDetail <> 0 And transDetail.OrderList.Count <> 0 _
-                And transDetail.OrderList.Count < deleteCount Then
+                And transDetail.OrderList.Count > deleteCount Then
                 resultText = POSLanguageFunction.GetLanguageText(5, 12, "ไม่อนุญาตให้ยกเลิกบิลทั้งบิลได้เนื่องจากมีรายการที่สั่งพิมพ์แล้ว")
                 Return False
             End If
