@@ -340,7 +340,7 @@ Partial Friend Class POSOrderMySQL
                   ") AND  " & _
                   "od.Price = 0 AND od.ProductSetType IN (" & CDbl(SIMConst.ProductSetTypeEnum.eNone) & ", " & CDbl(SIMConst.ProductSetTypeEnum.eBuffet) & ") AND  odd.OrderDetailID IS NULL "
 
-        dbUtil.sqlExecute(strSQL, objCnn, objTrans)
+        Return dbUtil.sqlExecute(strSQL, objCnn, objTrans)
 
     End Function
 
