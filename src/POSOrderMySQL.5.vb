@@ -147,8 +147,10 @@ Partial Friend Class POSOrderMySQL
             sqlStr = sqlStr + " AND ((ProductID IN (" + groupOfProductID + ")) OR (OtherFoodName IN (" + strOtherProduct + "))) "
         ElseIf groupOfProductID <> "" Then
             sqlStr = sqlStr + " AND ProductID IN (" + groupOfProductID + ") "
-        Else
+        ElseIf strOtherProduct <> "" Then
             sqlStr = sqlStr + " AND OtherFoodName IN (" + strOtherProduct + ") "
+        Else
+            Return False
         End If
 
         dt = dbUtil.List(sqlStr, objCnn)
