@@ -255,11 +255,12 @@ Partial Friend Class POSOrderMySQL
         ' Price and RetailPrice both become the deposit already paid. updateDate is placed
         ' as-is, so it must already be a MySQL date literal.
         sqlCom = "Update OrderDetailFront Set OrderStatusID = " & orderStatusID & ", Price = " & alreadyDepositPrice & ", RetailPrice = " & alreadyDepositPrice & ", VoidStaffID = 0, SubmitOrderDateTime = " & updateDate & " Where TransactionID = " & transID & " AND ComputerID = " & comID & " AND OrderDetailID = " & orderID
-        dbUtil.sqlExecute(sqlCom, objCnn)
+        Dim rowsAffected As Integer = dbUtil.sqlExecute(sqlCom, objCnn)
         ' Removing the price-calculation row keeps this item out of CalculatePrice totals such
         ' as GetSalePriceForCalculateExclueVAT.
         sqlCom = "Delete From OrderDetailPriceCalculateTemp Where TransactionID = " & transID & " AND ComputerID = " & comID & " AND OrderID = " & orderID
         dbUtil.sqlExecute(sqlCom, objCnn)
+        Return rowsAffected
     End Function
 #End Region
 
