@@ -234,6 +234,7 @@ Partial Friend Class POSOrderMySQL
                     Else
                         newAmount = -dtbOrderCommentLink.Rows(count2).Item("Amount")
                     End If
+                    Exit For
                 End If
             Next
             ' The link row and its detail row get the same amount, so both tables show the
