@@ -103,7 +103,7 @@ Public Class ProductOrder_Data
         Result.SessionAmount = pOriginal.SessionAmount
 
         Result.HistID = pOriginal.HistID
-        Result.HasMergeWithOtherPackage = (pOriginal.HasServiceCharge <> 0)
+        Result.HasMergeWithOtherPackage = pOriginal.HasMergeWithOtherPackage
 
         CopyProductOrder = Result
     End Function
