@@ -530,7 +530,11 @@ Module RefreshTransactionModule
                     processStatus = 2
             End Select
 
-            submitDateTime = CDate(dtPromoProduct.Rows(i).Item("SubmitOrderDateTime"))
+            If IsDBNull(dtPromoProduct.Rows(i).Item("SubmitOrderDateTime")) = True Then
+                submitDateTime = Date.MinValue
+            Else
+                submitDateTime = CDate(dtPromoProduct.Rows(i).Item("SubmitOrderDateTime"))
+            End If
 
             If POSJobOrderToDBFeature <> 0 Then
                 rSelect = dtJobOrder.Select("OrderDetailID = " & dtPromoProduct.Rows(i).Item("OrderID"))
