@@ -122,8 +122,12 @@ Module SCDDiscountModule
             For i = 0 To dtSCDMember.Rows.Count - 1
                 ' Example: ratio 0.5, SCDDiscount 20, SalePrice 100 gives 20*0.5/0.5 = 20, then
                 ' (100-20)*0.5 = 40 exempt. With ratio 1 the whole sale price is exempt.
-                tmpScdDiscountPercent = (dtSCDMember.Rows(i)("SCDDiscount") * (1 - scdDiscount)) / scdDiscount
-                tmpScdDiscountPercent = (dtSCDMember.Rows(i)("SalePrice") - tmpScdDiscountPercent) * scdDiscount
+                If scdDiscount <> 0 Then
+                    tmpScdDiscountPercent = (dtSCDMember.Rows(i)("SCDDiscount") * (1 - scdDiscount)) / scdDiscount
+                    tmpScdDiscountPercent = (dtSCDMember.Rows(i)("SalePrice") - tmpScdDiscountPercent) * scdDiscount
+                Else
+                    tmpScdDiscountPercent = 0
+                End If
 
                 Select Case dtSCDMember.Rows(i)("VATType")
                     ' Exempt amount already contains VAT, so the VAT is split out of it.
