@@ -85,6 +85,7 @@ Friend Partial Class frmAddFlexibleProduct
                     tmpProductBtn.Image = Nothing
                 Else
                     tmpProductBtn.Image = ResizeImage(bm, tmpProductBtn.Width, tmpProductBtn.Height)
+                    bm.Dispose()
                     tmpProductBtn.Text = ""
                 End If
 
