@@ -128,6 +128,7 @@ Partial Friend Class frmAddFlexibleProduct
                     Dim frmInsertPrice As New frmInsertProductPrice(clsVariable, frmInsertProductPrice.DisplayInsertFor.ForProductPrice, "", 0)
                     Call frmInsertPrice.ShowDialog()
                     clsPriceProduct.RetailPrice = frmInsertPrice.ProductPrice
+                    frmInsertPrice.Dispose()
 
                     If clsPriceProduct.RetailPrice = -1 Then
                         clsPriceProduct.RetailPrice = 0
@@ -434,11 +435,16 @@ Partial Friend Class frmAddFlexibleProduct
     Private Sub UpdateProductAmountInListviewAndList(ByVal updateIndex As Integer, ByVal addAmount As Decimal)
         Dim flexOrderData As FlexibleOrder_Data
 
-        ' The same index addresses the list view row and the order list entry, and column 2 holds
+        Dim rowIndex As Integer
+        For rowIndex = 0 To lvwAddProduct.Items.Count - 1
+            If CInt(lvwAddProduct.Items(rowIndex).SubItems(5).Text) = updateIndex Then Exit For
+        Next
+
+        ' The list view row is the first row whose column 5 holds the order list index, and column 2 holds
         ' the amount. The list amount is read back from the text so that the two stay equal.
-        lvwAddProduct.Items(updateIndex).SubItems(2).Text = CDbl(addAmount) + CDbl(lvwAddProduct.Items(updateIndex).SubItems(2).Text)
+        lvwAddProduct.Items(rowIndex).SubItems(2).Text = CDbl(addAmount) + CDbl(lvwAddProduct.Items(rowIndex).SubItems(2).Text)
         flexOrderData = orderForFlexibleProductList(updateIndex)
-        flexOrderData.Amount = CDec(lvwAddProduct.Items(updateIndex).SubItems(2).Text)
+        flexOrderData.Amount = CDec(lvwAddProduct.Items(rowIndex).SubItems(2).Text)
 
     End Sub
     ''' <summary>
@@ -464,8 +470,8 @@ Partial Friend Class frmAddFlexibleProduct
         Dim orderIndexInListview As Integer
 
 
-        totalCommentAndInsertIndex = -1
-        firstInsertFlexableIndex = -1
+        totalCommentAndInsertIndex = 0
+        firstInsertFlexableIndex = 0
 
         'find order product for insert flexible product to order list
         For index = 0 To orderForFlexibleProductList.Count - 1
@@ -523,10 +529,13 @@ Partial Friend Class frmAddFlexibleProduct
             orderForFlexibleProductList.Insert(firstInsertFlexableIndex, insertFlexData)
         End If
         lvwAddProduct.SelectedItems.Clear()
-        lvwAddProduct.Items(firstInsertFlexableIndex).Selected = True
+        For index = 0 To lvwAddProduct.Items.Count - 1
+            If CInt(lvwAddProduct.Items(index).SubItems(5).Text) = firstInsertFlexableIndex Then Exit For
+        Next
+        lvwAddProduct.Items(index).Selected = True
         lvwAddProduct.HideSelection = False
 
-        ' This returns the list index of the new line, which is also the list view row left
+        ' This returns the list index of the new line, whose list view row is left
         ' selected.
         Return firstInsertFlexableIndex
 
