@@ -213,6 +213,7 @@ Partial Friend Class frmAddFlexibleProduct
                                         inputBox.ShowDialog()
 
                                         priceAndPromotion.RetailPrice = inputBox.ProductPrice
+                                        inputBox.Dispose()
                                         If priceAndPromotion.RetailPrice = -1 Then priceAndPromotion.RetailPrice = 0
                                     End If
 
@@ -415,7 +416,7 @@ Partial Friend Class frmAddFlexibleProduct
                                                             dt.Rows(i).Item("AmountInFlexiblePerUnit"), dt.Rows(i).Item("SetGroupNo"), dt.Rows(i).Item("ProductID"), _
                                                             dt.Rows(i).Item("Price"), dt.Rows(i).Item("RetailPrice"), _
                                                             dt.Rows(i).Item("MinimumPrice"), dt.Rows(i).Item("DiscountAllow"), _
-                                                            dt.Rows(i).Item("PromotionNPriceID"), dt.Rows(i).Item("PromotionPriceID"), _
+                                                            dt.Rows(i).Item("PromotionPriceID"), dt.Rows(i).Item("PromotionNPriceID"), _
                                                             dt.Rows(i).Item("HasServiceCharge"), dt.Rows(i).Item("VATType"), _
                                                             dt.Rows(i).Item("PrinterID"), dt.Rows(i).Item("ProductSetType"), _
                                                             dt.Rows(i).Item("OrderDetailID"), dt.Rows(i).Item("PGroupID"), _
