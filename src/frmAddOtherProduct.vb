@@ -567,8 +567,8 @@ Friend Class frmAddOtherProduct
         ' numeric text.
         _otherProductAmount = CDbl(txtOtherProductAmount.Text)
         _otherProductPrice = CDbl(txtOtherProductPrice.Text)
-        ' No printers listed means no kitchen printer, reported as -1.
-        If cboOtherProductPrinter.Items.Count = 0 Then
+        ' No printer selected, including when none is listed, is reported as -1.
+        If cboOtherProductPrinter.SelectedIndex < 0 Then
             _otherProductPrinterID = -1
         Else
             _otherProductPrinterID = printerID(cboOtherProductPrinter.SelectedIndex)
