@@ -171,7 +171,7 @@ Friend Class frmBonusProduct
         _transactionSaleDate = transSaleDate
 
         _promotionNPriceID = NPromoID
-        _bonusDiscountType = DiscountType.BonusProduct
+        _bonusDiscountType = dType
 
         _isForVersion5 = isForVersion5
 
@@ -401,6 +401,7 @@ Friend Class frmBonusProduct
                 frmEnterProductPrice.ShowDialog()
 
                 bonusProductSalePrice = frmEnterProductPrice.ProductPrice
+                frmEnterProductPrice.Dispose()
             Else
                 bonusProductSalePrice = dtSalePrice.Rows(0).Item("ProductPrice")
                 ' A price of -1 from the lookup means no fixed price. Packages (ProductSet 4) are
@@ -414,6 +415,7 @@ Friend Class frmBonusProduct
                             frmEnterProductPrice.ShowDialog()
 
                             bonusProductSalePrice = frmEnterProductPrice.ProductPrice
+                            frmEnterProductPrice.Dispose()
                     End Select
                 End If
             End If
@@ -529,8 +531,19 @@ Friend Class frmBonusProduct
             Dim frmEnterProductPrice As New frmInsertProductPrice(clsVariable, frmInsertProductPrice.DisplayInsertFor.ForProductPrice, "", 0)
             frmEnterProductPrice.ShowDialog()
             bonusProductSalePrice = frmEnterProductPrice.ProductPrice
+            frmEnterProductPrice.Dispose()
         Else
             bonusProductSalePrice = dtSalePrice.Rows(0).Item("ProductPrice")
+            If bonusProductSalePrice = -1 Then
+                Dim frmEnterProductPrice As New frmInsertProductPrice(clsVariable, frmInsertProductPrice.DisplayInsertFor.ForProductPrice, "", 0)
+                frmEnterProductPrice.ShowDialog()
+                bonusProductSalePrice = frmEnterProductPrice.ProductPrice
+                frmEnterProductPrice.Dispose()
+            End If
+        End If
+
+        If bonusProductSalePrice = -1 Then
+            bonusProductSalePrice = 0
         End If
 
         '---------------------------------------
@@ -551,6 +564,8 @@ Friend Class frmBonusProduct
                 If bonusProductRetailPrice < 0 Then
                     bonusProductRetailPrice = 0
                 End If
+            Else
+                bonusProductRetailPrice = bonusProductSalePrice
             End If
 
             bonusProductRetailPrice = RoundingPrice(bonusProductRetailPrice, clsUtilData.POSProductPriceRoundType, RoundTo.DoNotRound, clsUtilData.POSNoDigitForRoundingDecimal)
@@ -889,7 +904,7 @@ Friend Class frmBonusProduct
 
             Dim confirmMsg As String
             ' Taken only when nothing was picked and _bonusDiscountType is InsertBonusProduct,
-            ' while the constructor sets BonusProduct. Either answer closes the form; Yes also
+            ' as passed to the constructor. Either answer closes the form; Yes also
             ' clears this promotion from the order details.
             If amountLeft = _MaximumAmount And _bonusDiscountType = DiscountType.InsertBonusProduct Then
                 confirmMsg = POSLanguageFunction.GetLanguageText(11, 19, "คุณไม่ได้เลือกสินค้าโปรโมชั่นเลย คุณต้องการให้โปรแกรมข้ามการคิดโปรโมชั่นนี้หรือไม่") & vbLf & _
