@@ -70,8 +70,7 @@ Friend Class frmEachProductOtherDiscount
 
 #Region "Form Event"
     Private Sub frmEachProductOtherDiscount_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Reset on each load; set to True once this line's discount has been saved through the
-        ' single-line path.
+        ' Reset on each load; set to True once this line's discount has been saved.
         _changeInDiscount = False
         ' Must run before LoadCurrentOtherDiscount, which paints the selected mode button with
         ' these colors. Before this call they still hold default Color values.
@@ -605,6 +604,7 @@ Friend Class frmEachProductOtherDiscount
         End If
         txtEachOtherDiscount.Text = Format(otherDiscountPrice, FrontUtil.clsUtilData.StringFormat_Price)
         txtSalePrice.Text = Format(allDiscountPrice, FrontUtil.clsUtilData.StringFormat_Price)
+        _changeInDiscount = True
     End Sub
 
 #End Region
