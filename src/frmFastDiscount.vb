@@ -670,12 +670,18 @@ Friend Class frmFastDiscount
                 clsImage = Nothing
             Else
                 Try
-                    clsImage = New System.Drawing.Bitmap(tmpImagePath)
+                    Using tmpBitmap As New System.Drawing.Bitmap(tmpImagePath)
+                        clsImage = New System.Drawing.Bitmap(tmpBitmap)
+                    End Using
                 Catch ex As Exception
                     clsImage = Nothing
                 End Try
             End If
+            Dim oldImage As System.Drawing.Image = tempXPButton.Image
             tempXPButton.Image = clsImage
+            If oldImage IsNot Nothing Then
+                oldImage.Dispose()
+            End If
 
             ' GetNextControl walks pnlFastDiscountButton in tab order. cmdFastDiscount1 to
             ' cmdFastDiscount22 have TabIndex 0 to 21, so the n-th slot of a page is always the
@@ -700,6 +706,11 @@ Friend Class frmFastDiscount
                 SetColorInXPButton(tempXPButton, True)
                 tempXPButton.Enabled = False
                 tempXPButton.Tag = -1
+                Dim blankImage As System.Drawing.Image = tempXPButton.Image
+                tempXPButton.Image = Nothing
+                If blankImage IsNot Nothing Then
+                    blankImage.Dispose()
+                End If
                 tempXPButton = pnlFastDiscountButton.GetNextControl(tempXPButton, True)
 
             Next
@@ -871,6 +882,7 @@ Friend Class frmFastDiscount
                     Dim i As Integer
                     Dim clearTempCouponType As Integer = -1
                     Dim tempPromotionAmounType As Integer = -1
+                    Dim bolRemoveFailed As Boolean = False
 
                     For i = 0 To _transDetail.TransactionDiscountDetail.CouponDetailList.Count - 1
                         ' The For upper bound is fixed when the loop starts. After RemoveAt
@@ -889,9 +901,15 @@ Friend Class frmFastDiscount
                                 Dim tmpError As String = ""
                                 If POSEVoucherModule.POSEVoucherModule.UseEVoucher_ReSetStatusAndUseInfoWhenDeleteVoucher(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail, CouponData.CouponNo, tmpError) = False Then
                                     POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(tmpError, POSLanguageFunction.GetLanguageText(10, 6, "ไม่สามารถดำเนินการต่อได้"), MessageBoxIcon.Exclamation)
-                                    ' Exit Sub here also skips the recalculation below. Coupons
-                                    ' removed earlier in this loop stay removed.
-                                    Exit Sub
+                                    ' With no coupon removed yet, Exit Sub leaves everything as it
+                                    ' was. Otherwise the loop stops and the recalculation below runs
+                                    ' for the coupons already removed; the button stays selected
+                                    ' for the coupons left.
+                                    If tempPromotionAmounType = -1 Then
+                                        Exit Sub
+                                    End If
+                                    bolRemoveFailed = True
+                                    Exit For
                                 End If
                             End If
 
@@ -926,9 +944,11 @@ Friend Class frmFastDiscount
 
                     End If
 
-                    tempButton.SelectButton = False
+                    If bolRemoveFailed = False Then
+                        tempButton.SelectButton = False
 
-                    SetColorInXPButton(sender, True)
+                        SetColorInXPButton(sender, True)
+                    End If
                     fromDiscountType = DiscountType.DiscountType_Coupon
 
                     bolChange = True
@@ -962,6 +982,8 @@ Friend Class frmFastDiscount
 
                     Dim VoucherData As POSTypeClass.VoucherDetail_Data
                     Dim i As Integer
+                    Dim bolRemoved As Boolean = False
+                    Dim bolRemoveFailed As Boolean = False
 
                     For i = 0 To _transDetail.TransactionDiscountDetail.VoucherDetailList.Count - 1
                         ' Same guard as in the coupon branch. The loop bound was taken before any
@@ -978,7 +1000,12 @@ Friend Class frmFastDiscount
                                 Dim tmpError As String = ""
                                 If POSEVoucherModule.POSEVoucherModule.UseEVoucher_ReSetStatusAndUseInfoWhenDeleteVoucher(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail, VoucherData.VoucherNo, tmpError) = False Then
                                     POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(tmpError, POSLanguageFunction.GetLanguageText(10, 6, "ไม่สามารถดำเนินการต่อได้"), MessageBoxIcon.Exclamation)
-                                    Exit Sub
+                                    ' As for coupons: the vouchers already removed are recalculated.
+                                    If bolRemoved = False Then
+                                        Exit Sub
+                                    End If
+                                    bolRemoveFailed = True
+                                    Exit For
                                 End If
                             End If
 
@@ -993,13 +1020,16 @@ Friend Class frmFastDiscount
                             CalculateDiscountModule.ProcessWhenRemoveVoucherDataFromList(clsVariable, _transDetail, VoucherData)
 
                             _transDetail.TransactionDiscountDetail.VoucherDetailList.RemoveAt(i)
+                            bolRemoved = True
                             'Loop minus index order
                             i = i - 1
                         End If
                     Next
 
-                    tempButton.SelectButton = False
-                    SetColorInXPButton(sender, True)
+                    If bolRemoveFailed = False Then
+                        tempButton.SelectButton = False
+                        SetColorInXPButton(sender, True)
+                    End If
                     fromDiscountType = DiscountType.DiscountType_Voucher
                     bolChange = True
                 Else
@@ -1062,6 +1092,7 @@ Friend Class frmFastDiscount
             Else
                 chkSkipMemberDiscount.Checked = True
             End If
+            bolSkipCheckMemberChange = False
 
             If _transDetail.TransactionDiscountDetail.MemberDiscountID = 0 Then
                 chkSkipMemberDiscount.Enabled = False
@@ -1107,7 +1138,7 @@ Friend Class frmFastDiscount
                 Exit Function
         End Select
 
-        Dim frmGetInputPrice As New frmInsertProductPrice(clsVariable, frmInsertProductPrice.DisplayInsertFor.ForNumberOfCouponVoucher, "", cntStartNo)
+        Using frmGetInputPrice As New frmInsertProductPrice(clsVariable, frmInsertProductPrice.DisplayInsertFor.ForNumberOfCouponVoucher, "", cntStartNo)
 
         frmGetInputPrice.ShowDialog()
 
@@ -1119,6 +1150,7 @@ Friend Class frmFastDiscount
         Else
             cntStartNo = frmGetInputPrice.ProductPrice
         End If
+        End Using
 
         ' Numbers are taken range by range until the entered count is used up. Example: ranges 1-3
         ' and 10-12 with a count of 4 give {1, 2, 3, 10}. A count above the range total takes
@@ -1214,9 +1246,9 @@ Friend Class frmFastDiscount
             End Select
         Next
 
-        ' The refresh window starts at the index held in cmdPreviousDiscount.Tag and spans 22
+        ' The refresh window starts at the index held in cmdFastDiscount1.Tag and spans 22
         ' entries. The slots are walked in the same tab order LoadFastDiscount uses.
-        tagValue = CInt(cmdPreviousDiscount.Tag)
+        tagValue = Math.Max(0, CInt(cmdFastDiscount1.Tag))
         endIndex = tagValue + NUMBERBUTTON_OF_FASTDISCOUNT - 1
 
         Dim tempXPButton As MyXPButton.MyXPButton = cmdFastDiscount1
@@ -1324,8 +1356,8 @@ Friend Class frmFastDiscount
         Next
 
         ' Same window as in SetEnableDisableInFastDiscountButtonDataTable: it starts at
-        ' cmdPreviousDiscount.Tag, covers 22 entries, and slots are taken in tab order.
-        tagValue = CInt(cmdPreviousDiscount.Tag)
+        ' cmdFastDiscount1.Tag, covers 22 entries, and slots are taken in tab order.
+        tagValue = Math.Max(0, CInt(cmdFastDiscount1.Tag))
         endIndex = tagValue + NUMBERBUTTON_OF_FASTDISCOUNT - 1
 
 
@@ -1473,7 +1505,7 @@ Friend Class frmFastDiscount
         End If
 
         ' One-shot flag. It swallows exactly one CheckedChanged raised by a programmatic change
-        ' and is cleared only when that next event runs.
+        ' and is cleared when that next event runs or after the programmatic change.
         If bolSkipCheckMemberChange = True Then
             bolSkipCheckMemberChange = False
             Exit Sub
