@@ -155,9 +155,11 @@ Friend Class frmInsertProductPrice
             Case Asc("0") To Asc("9")
             Case 8
             Case Asc(".")    ' "." 
-                ' Only ForReferenceNo is exempt here, so the e-voucher and coupon modes still
-                ' accept one point from the keyboard.
-                If Not _displayFor = DisplayInsertFor.ForReferenceNo Then
+                ' Only ForReferenceNo is exempt here, so the e-voucher mode still accepts one
+                ' point from the keyboard. Coupon mode takes whole counts only.
+                If _displayFor = DisplayInsertFor.ForNumberOfCouponVoucher Then
+                    e.Handled = True
+                ElseIf Not _displayFor = DisplayInsertFor.ForReferenceNo Then
                     If InStr(txtPrice.Text, ".") > 0 Then
                         e.Handled = True
                     End If
