@@ -138,6 +138,7 @@ Friend Class frmKDSJumpToFirstOrder
             xcmdOk.Enabled = False
             Exit Sub
         End If
+        xcmdOk.Enabled = True
 
 
         For Each kdsDisplay In kdsDisplayList
