@@ -1078,6 +1078,7 @@ Friend Class frmOtherDiscount
       oEachOtherDiscountForm = New frmEachProductOtherDiscount(clsVariable, _transDetail, indexItem, oDiscountOrderList)
       processText = "Display Each Other Discount Form"
       oEachOtherDiscountForm.ShowDialog()
+      oEachOtherDiscountForm.Dispose()
 
       tOtherDiscountOrderData = oDiscountOrderList.Item(indexItem)
       isDisplayAtProductSetParent = False
