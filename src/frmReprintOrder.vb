@@ -52,7 +52,7 @@ Friend Class frmReprintOrder
         _reprintReason = reprintReason
 
 
-        Dim bModify As Boolean = True
+        Dim bModify As Boolean = False
         'Check toShow if have setting
         If ProgramPropertyFunction.GetProgramPropertyValue(clsUtilData.POSProgramPropertyList, 44, 0) = 1 Then
             bModify = True

@@ -332,6 +332,8 @@ Public Class KitchenJobsTests
         fe.Add("C001")
         fe.Add("T002")
         Submit(fe)
+        ' Program property 44 shows the summary reprint button.
+        clsUtilData.POSProgramPropertyList.Select("ProgramPropertyID = 44")(0)("PropertyValue") = 1
         Dim rounds As Integer = -1
         Dim items As New List(Of String)
         Dialogs.Answer(Of frmReprintOrderSummary)(
