@@ -138,7 +138,7 @@ Friend Class frmReturnOrder
         cmdReturnProductIncreaseAmount.Text = "+"
         cmdReturnProductDecreaseAmount.Text = "-"
         cmdKeyPadBack.Text = "<<"
-        cmdKeyPadClear.Text = "."
+        cmdKeyPadClear.Text = "C"
         cmdKeyPadZero.Text = "0"
         cmdKeyPadOne.Text = "1"
         cmdKeyPadTwo.Text = "2"
@@ -507,6 +507,7 @@ Friend Class frmReturnOrder
 
                     currentProduct.OrderAmount = totalAmount
                     UpdateProductAmountInReturnButton(k, currentProduct.ProductName, totalAmount)
+                    If k = returnProductIndex Then ClearAllReturnButtonAndTextBox()
 
                     With deleteOrderDetail
                         Select Case .ReturnOperation
@@ -823,7 +824,7 @@ Friend Class frmReturnOrder
             Case ControlChars.Back
                 Exit Sub
             Case "."c
-                If InStr(txtOrderAmount.Text, ".") > 0 Then
+                If InStr(txtReturnAmount.Text, ".") > 0 Then
                     e.Handled = True
                 End If
             Case Else
