@@ -332,6 +332,9 @@ Friend Class frmSCDDiscountDetail
                         _transDetail.ComputerID, tempSCDDetail.SCDID)
         scdDetailList.RemoveAt(row)
         xptDisplaySCDDetail.TableModel.Rows.RemoveAt(row)
+        For i As Integer = row To xptDisplaySCDDetail.TableModel.Rows.Count - 1
+            xptDisplaySCDDetail.TableModel.Rows(i).Cells(0).Text = CStr(i + 1) & "."
+        Next
 
         ClearAllControlTextBox()
         cmdAddUpdateSCDDetail.Enabled = True
