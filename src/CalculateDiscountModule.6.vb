@@ -184,6 +184,7 @@ Partial Module CalculateDiscountModule
                                     ' = 240.
                                     discountPriceAmount = dtPromotionDiscount.Rows(orderCount).Item("CalculatePrice") - (dtPromotionDiscount.Rows(orderCount).Item("DiscountAmount") * orderProductAmount)
                                     discountPriceAmount = RoundingPrice(discountPriceAmount, FrontUtil.clsUtilData.POSEachDiscountRoundType, ROUNDTO_1, FrontUtil.clsUtilData.POSNoDigitForRoundingDecimal)
+                                    If discountPriceAmount < 0 Then discountPriceAmount = 0
                                 Else
                                     discountPriceAmount = RoundingPrice(dtPromotionDiscount.Rows(orderCount).Item("DiscountAmount") * orderProductAmount, FrontUtil.clsUtilData.POSEachDiscountRoundType, ROUNDTO_1, FrontUtil.clsUtilData.POSNoDigitForRoundingDecimal)
                                 End If
