@@ -418,6 +418,7 @@ Partial Module AddEditDeleteModule
                     Dim insertForm As New frmInsertProductPrice(clsVariable, frmInsertProductPrice.DisplayInsertFor.ForProductPrice, "", 0)
                     insertForm.ShowDialog()
                     data.RetailPrice = insertForm.ProductPrice
+                    insertForm.Dispose()
                     ' -1 from the price dialog means it was cancelled: the function returns False
                     ' with an empty resultText, so no error text is shown.
                     If data.RetailPrice = -1 Then
