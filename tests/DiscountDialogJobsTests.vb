@@ -600,11 +600,14 @@ Public Class DiscountDialogJobsTests
         For Each sql As String In {
             "INSERT INTO MemberPromotionPackageSetting(PromotionPackageID, PromotionPackageName, ForMemberBirthday, Activated, Deleted) VALUES (4001, 'Welcome', 0, 1, 0)",
             "INSERT INTO MemberPromotionPackageMemberGroupSetting(PromotionPackageID, MemberGroupID) VALUES (4001, 4001)",
-            "INSERT INTO MemberPromotionPackageComponentSetting(PromotionPackageID, VoucherTypeID, NoOfVoucher) VALUES (4001, 4001, 1)"}
+            "INSERT INTO MemberPromotionPackageComponentSetting(PromotionPackageID, VoucherTypeID, NoOfVoucher) VALUES (4001, 4001, 1)",
+            "UPDATE Members SET MemberBirthDay = '1996-02-29' WHERE MemberID = 4001"}
             db.DBUtil.sqlExecute(sql, db.Conn)
         Next
         FrontUtil.clsUtilData.POSMemberPromotionPackageFeature = 1
         Dim fe As New FrontEnd(db)
+        ' A member born on 29 February, in a year with no such day.
+        FrontUtil.clsUtilData.POSCurrentDate = New Date(2027, 1, 15)
         fe.Add("C001")
         fe.Add("T002")
         Dim resultText As String = ""

@@ -394,6 +394,10 @@ Public Class OrderAddJobsTests
         Assert.Equal({"1050:1:1234.5", "1050:2:100.25"}, Lines(Orders(fe)))
         Assert.Equal({1234.5D, 200.5D}, fe.Trans.OrderList.Select(Function(o) o.fTotalPrice).ToArray())
         Assert.Equal(1435D, fe.Trans.TransactionSummary.fGrandTotalPrice)
+        ' An invoice with no product (ID 0) is shown under the name it is given.
+        Assert.True(fe.OrderModule.CAC_AddInvoiceOrder(0, "", "Old bill", "Old bill", 1, 1, 15D, fe.Trans, resultText), resultText)
+        Assert.Equal("Old bill", fe.Trans.OrderList(2).szProductName)
+        Assert.Equal(1450D, fe.Trans.TransactionSummary.fGrandTotalPrice)
     End Sub
 
     <Fact>

@@ -120,6 +120,11 @@ Public Class OrderEditJobsTests
         Assert.NotEqual("", resultText)
         Assert.Equal(2, OrderRows(fe).Rows.Count)
         FrontUtil.clsUtilData.POSComputerProperty("PrintToKitchen") = 0
+        ' A printed bill detail blocks it too while orders are still open.
+        fe.Trans.NoPrintBillDetail = 1
+        Assert.False(fe.OrderModule.DeleteAllFastFoodAndRetailOrder(False, fe.Trans, resultText))
+        Assert.Equal(2, OrderRows(fe).Rows.Count)
+        fe.Trans.NoPrintBillDetail = 0
 
         Assert.True(fe.OrderModule.DeleteAllFastFoodAndRetailOrder(False, fe.Trans, resultText), resultText)
         Assert.Equal(0, OrderRows(fe).Rows.Count)
@@ -132,7 +137,13 @@ Public Class OrderEditJobsTests
         other.Add("C001")
         db.DBUtil.sqlExecute("INSERT INTO OrderTransactionOtherIncomeDetailFront(TransactionID, ComputerID, IncomeDetailID, IncomeTypeID, IncomeAmount, Income) VALUES (" & other.Trans.TransactionID & ", 1, 1, 1, 1, 10)", db.Conn)
         other.Trans.OtherIncomeList.Add(Data_OtherIncome.NewOtherIncome(1, 1, "", "", "", 1, 10, 0, 1, "", 0, True, 0, 0, 0, Nothing))
+        ' ... and the rows of its two manually selected vouchers.
+        For Each priceGroupID As Integer In {11, 12}
+            other.Trans.TransactionDiscountDetail.VoucherDetailList.Add(New VoucherDetail_Data With {.PriceGroupID = priceGroupID, .IsManualSelectPromotion = 1})
+            db.DBUtil.sqlExecute("INSERT INTO OrderSelectPromotionTemp(TransactionID, ComputerID, PriceGroupID) VALUES (" & other.Trans.TransactionID & ", 1, " & priceGroupID & ")", db.Conn)
+        Next
         Assert.True(other.OrderModule.DeleteAllFastFoodAndRetailOrder(True, other.Trans, resultText), resultText)
+        Assert.Equal(0, other.Rows("SELECT * FROM OrderSelectPromotionTemp WHERE TransactionID = " & other.Trans.TransactionID).Rows.Count)
         Assert.Equal(0, OrderRows(other).Rows.Count)
         Assert.Equal(0, other.Rows("SELECT * FROM OrderTransactionOtherIncomeDetailFront WHERE TransactionID = " & other.Trans.TransactionID).Rows.Count)
     End Sub
