@@ -44,9 +44,9 @@ Partial Module AddEditDeleteModule
         tmpPrice.PromotionNPriceID = 0
         tmpPrice.DiscountAllow = 0
 
-        Dim orderPrinted As Integer = 1
-        Dim orderStatus As Integer = 2
-        Dim haveSC As Integer = 0
+        Dim orderStatus As Integer = 1
+        Dim processStatus As Integer = 2
+        Dim printStatus As Integer = 0
 
         ' The server clock is used so that the stored order time string and the in-memory
         ' orderTime hold the same value.
@@ -67,9 +67,9 @@ Partial Module AddEditDeleteModule
                 ' A zero product ID takes the other AddNewOrderDetail overload, which stores
                 ' selProductName as the line text.
                 If selProductID <> 0 Then
-                    AddNewOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, trans, newOrderID, transDetail.TransactionID, transDetail.ComputerID, selProductID, selAmount, tmpPrice.RetailPrice, tmpPrice.SalePrice, tmpPrice.MinimumPrice, tmpPrice.DiscountAllow, "", selVATType, tmpPrice.PromotionPriceID, tmpPrice.PromotionNPriceID, 0, orderPrinted, saleMode, 0, haveSC, POSStaffData.iStaffID, POSComputerID, transDetail.TableID, 0, 0, stringOrderTime, totalPriceRoundingType, dtOrderDetailField)
+                    AddNewOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, trans, newOrderID, transDetail.TransactionID, transDetail.ComputerID, selProductID, selAmount, tmpPrice.RetailPrice, tmpPrice.SalePrice, tmpPrice.MinimumPrice, tmpPrice.DiscountAllow, "", selVATType, tmpPrice.PromotionPriceID, tmpPrice.PromotionNPriceID, 0, orderStatus, saleMode, 0, printStatus, POSStaffData.iStaffID, POSComputerID, transDetail.TableID, 0, 0, stringOrderTime, totalPriceRoundingType, dtOrderDetailField)
                 Else
-                    AddNewOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, trans, newOrderID, transDetail.TransactionID, transDetail.ComputerID, selProductID, selAmount, tmpPrice.SalePrice, tmpPrice.DiscountAllow, selVATType, "", selProductName, 0, -1, 0, orderPrinted, saleMode, 0, haveSC, POSStaffData.iStaffID, POSComputerID, transDetail.TableID, 0, 0, stringOrderTime, totalPriceRoundingType, dtOrderDetailField)
+                    AddNewOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, trans, newOrderID, transDetail.TransactionID, transDetail.ComputerID, selProductID, selAmount, tmpPrice.SalePrice, tmpPrice.DiscountAllow, selVATType, "", selProductName, 0, -1, 0, orderStatus, saleMode, 0, printStatus, POSStaffData.iStaffID, POSComputerID, transDetail.TableID, 0, 0, stringOrderTime, totalPriceRoundingType, dtOrderDetailField)
                 End If
 
                 trans.Commit()
@@ -108,7 +108,7 @@ Partial Module AddEditDeleteModule
         ' The line total is productAmount × selAmount, rounded by tmpRoundType to
         ' POSNoDigitForRoundingDecimal digits. For example, 3 × 35.50 = 106.50 before rounding.
         Data_OrderDetail.AddOrderDetailDataIntoList(transDetail.OrderList, newOrderID, 0, selProductID, selProductCode, selProductName, productNames(0), productNames(1), productNames(2), productNames(3), selAmount, _
-                                                       RoundingPrice((productAmount * selAmount), tmpRoundType, RoundTo.RoundToBath, POSNoDigitForRoundingDecimal), productAmount, tmpPrice.RetailPrice, "", orderPrinted, selVATType, tmpPrice.PromotionAmountType, 0, False, 0, 0, tmpPrice.DiscountAllow, tmpPrice.PromotionPriceID, tmpPrice.PromotionNPriceID, 0, 0, 0, 0, saleMode, 0, "", 0, "", "", orderStatus, orderTime, 0, tmpRoundType, Not POSDisplayOrderAtEndOfList)
+                                                       RoundingPrice((productAmount * selAmount), tmpRoundType, RoundTo.RoundToBath, POSNoDigitForRoundingDecimal), productAmount, tmpPrice.RetailPrice, "", orderStatus, selVATType, tmpPrice.PromotionAmountType, 0, False, 0, 0, tmpPrice.DiscountAllow, tmpPrice.PromotionPriceID, tmpPrice.PromotionNPriceID, 0, 0, 0, 0, saleMode, 0, "", 0, "", "", processStatus, orderTime, 0, tmpRoundType, Not POSDisplayOrderAtEndOfList)
 
         If POSSaveToLogFile Then WriteDataToLogFile("Add Invoice Detail For CAC : Calculate Transaction Summary.")
         ' The summary is recalculated after the list insert, so the grand total sent to the

@@ -182,8 +182,8 @@ Partial Module AddEditDeleteModule
             Dim OrderIDList As String
             'delete item that add amount = negatie like edit product
             Try
-                Dim totalExtentPrice As Decimal
-                Dim rowCount As Integer
+                Dim newOrderAmount As Decimal
+                Dim newOrderID As Integer
                 For Each extentProduct As BuffetAddExtentProduct_Data In listOfOrderExtendKey
                     If extentProduct.ExtentTotalAddAmount < 0 Then
                         OrderIDList = ""
@@ -202,8 +202,8 @@ Partial Module AddEditDeleteModule
                                     ' checked too.
                                     j = j - 1
                                 Else
-                                    totalExtentPrice = tmpOrderDetail.fAmount + extentProduct.ExtentTotalAddAmount
-                                    POSOrderMySQL.UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, tmpOrderDetail.iOrderID, transDetail.TransactionID, transDetail.ComputerID, totalExtentPrice, tmpOrderDetail.szOrderComment)
+                                    newOrderAmount = tmpOrderDetail.fAmount + extentProduct.ExtentTotalAddAmount
+                                    POSOrderMySQL.UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, tmpOrderDetail.iOrderID, transDetail.TransactionID, transDetail.ComputerID, newOrderAmount, tmpOrderDetail.szOrderComment)
                                     POSDiscountMySQL.UpdatePriceAndAmountInOrderDetailPriceCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, tmpOrderDetail.iOrderID, transDetail.TransactionID, transDetail.ComputerID, extentProduct.ExtentTotalAddAmount _
                                                                                                          , extentProduct.ExtentTotalAddAmount * tmpOrderDetail.fPricePerUnit, extentProduct.ExtentTotalAddAmount * tmpOrderDetail.fRetailPricePerUnit)
 
@@ -233,8 +233,8 @@ Partial Module AddEditDeleteModule
                             For j As Integer = 0 To transDetail.OrderList.Count - 1
                                 Dim tmpOrderDetail As Data_OrderDetail = transDetail.OrderList(j)
                                 If tmpOrderDetail.fAmount > 0 And tmpOrderDetail.iOrderStatus <> 3 And tmpOrderDetail.iOrderStatus <> 5 And tmpOrderDetail.iProductID = extentProduct.ExtentProductID And tmpOrderDetail.iSaleMode = 1 Then
-                                    totalExtentPrice = tmpOrderDetail.fAmount + extentProduct.ExtentTotalAddAmount
-                                    POSOrderMySQL.UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, tmpOrderDetail.iOrderID, transDetail.TransactionID, transDetail.ComputerID, totalExtentPrice, tmpOrderDetail.szOrderComment)
+                                    newOrderAmount = tmpOrderDetail.fAmount + extentProduct.ExtentTotalAddAmount
+                                    POSOrderMySQL.UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, tmpOrderDetail.iOrderID, transDetail.TransactionID, transDetail.ComputerID, newOrderAmount, tmpOrderDetail.szOrderComment)
                                     POSDiscountMySQL.UpdatePriceAndAmountInOrderDetailPriceCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, tmpOrderDetail.iOrderID, transDetail.TransactionID, transDetail.ComputerID, extentProduct.ExtentTotalAddAmount _
                                                                                              , extentProduct.ExtentTotalAddAmount * tmpOrderDetail.fPricePerUnit, extentProduct.ExtentTotalAddAmount * tmpOrderDetail.fRetailPricePerUnit)
                                     hasAddToExistOrder = True
@@ -243,19 +243,19 @@ Partial Module AddEditDeleteModule
                             Next
                         End If
                         If hasAddToExistOrder = False Then
-                            Dim tmpVatType As Integer = 1
-                            Dim tmpKitchenSystemType As Integer = 3
+                            Dim orderStatus As Integer = 1
+                            Dim printStatus As Integer = 3
                             Dim tmpDataRow() As DataRow = extentProductData.Select("ProductID = " & extentProduct.ExtentProductID)
 
                             ' Passed dbTrans, so the new order ID and its insert commit or roll
                             ' back together.
-                            rowCount = POSManageTransaction.GetNewOrderID(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID)
+                            newOrderID = POSManageTransaction.GetNewOrderID(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID)
                             ' Needs a row for this product in extentProductData; if there is none,
                             ' the exception rolls back the whole transaction.
-                            POSOrderMySQL.AddNewOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, rowCount, transDetail.TransactionID, transDetail.ComputerID, extentProduct.ExtentProductID, extentProduct.ExtentTotalAddAmount _
+                            POSOrderMySQL.AddNewOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, newOrderID, transDetail.TransactionID, transDetail.ComputerID, extentProduct.ExtentProductID, extentProduct.ExtentTotalAddAmount _
                                                             , extentProduct.ExtentPricePerUnit, extentProduct.ExtentPricePerUnit, 0, 0, "Extent Time Fee", CInt(tmpDataRow(0)("VATType")) _
-                                                            , 0, 0, 0, tmpVatType, 1 _
-                                                            , CInt(tmpDataRow(0)("HasServiceCharge")), tmpKitchenSystemType, clsUtilData.POSStaffData.iStaffID, clsUtilData.POSComputerID _
+                                                            , 0, 0, 0, orderStatus, 1 _
+                                                            , CInt(tmpDataRow(0)("HasServiceCharge")), printStatus, clsUtilData.POSStaffData.iStaffID, clsUtilData.POSComputerID _
                                                             , transDetail.TableID, 0, 0, tmpServerCurrentDateTime, screenPriceRoundingTypeID, clsUtilData.dtOrderDetailField)
                         End If
                     End If
@@ -305,8 +305,7 @@ Partial Module AddEditDeleteModule
             Return defaultHasServiceCharge
         End If
         If defaultHasServiceCharge = 0 Then
-            result = 0
-            Return result
+            Return 0
         End If
         Dim i As Integer
         For i = 0 To clsUtilData.POSShopSaleModeProperty.Rows.Count - 1

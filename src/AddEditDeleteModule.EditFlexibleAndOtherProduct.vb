@@ -148,7 +148,7 @@ Partial Module AddEditDeleteModule
                                                   ByRef resultText As String) As Boolean
         'False, result Text
 
-        Dim backUpMySQLConn As MySqlTransaction
+        Dim mySqlTrans As MySqlTransaction
         Dim updateOrderDT As DataTable
         Select Case editOrderData.iProductSetType
             Case 6, 7
@@ -198,9 +198,9 @@ Partial Module AddEditDeleteModule
 
         ' The order rows, commission, history and out-of-stock writes all commit or roll back
         ' together on this transaction. The child rows were loaded before it began.
-        backUpMySQLConn = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
+        mySqlTrans = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
         Try
-            UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, backUpMySQLConn, editOrderData.iOrderID, _
+            UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, editOrderData.iOrderID, _
                               transID, transComID, newAmount, editOrderData.szOrderComment)
             '*****  สำหรับกลุ่มสินค้านี้จะต้องเหมือนกัน ***
             'fParentAmount <- fChildAmount
@@ -229,7 +229,7 @@ Partial Module AddEditDeleteModule
                 ' example, a parent going from 2 to 3 with a child of 4 gives 3 × 4 / 2 = 6. This
                 ' needs editOrderData.fAmount to still hold the old, non-zero amount.
                 newOrderAmount = (newAmount * updateOrderDT.Rows(updateCount)("Amount")) / editOrderData.fAmount
-                UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, backUpMySQLConn, updateOrderDT.Rows(updateCount)("OrderDetailID"), _
+                UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, updateOrderDT.Rows(updateCount)("OrderDetailID"), _
                                   transID, transComID, newOrderAmount, "")
 
                 '*****  สำหรับกลุ่มสินค้านี้จะต้องเหมือนกัน ***
@@ -239,7 +239,7 @@ Partial Module AddEditDeleteModule
                 ' Commission is scaled with the same ratio as the amount. A child commission of 10
                 ' with the parent going from 2 to 3 becomes 15.
                 commissionPriceVAT = (newAmount * updateOrderDT.Rows(updateCount)("CommissionPriceVAT")) / editOrderData.fAmount
-                UpdateCommissionInProductSetLink(clsVariable.POSDBUtil, clsVariable.POSConn, backUpMySQLConn, updateOrderDT.Rows(updateCount)("OrderDetailID"), _
+                UpdateCommissionInProductSetLink(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, updateOrderDT.Rows(updateCount)("OrderDetailID"), _
                            transID, transComID, commissionPrice, commissionPriceVAT)
 
                 ' The same three conditions gate each child's kitchen queue row, using the child's
@@ -259,7 +259,7 @@ Partial Module AddEditDeleteModule
             ' History stores editOrderData.fAmount as the old amount, so the caller must not have
             ' overwritten it yet.
             If isSaveToHistory = True Then
-                InsertChangeOrderHistory(clsVariable.POSDBUtil, clsVariable.POSConn, backUpMySQLConn, clsUtilData.dtHistoryOfChangeDetailField, transID, transComID, _
+                InsertChangeOrderHistory(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, clsUtilData.dtHistoryOfChangeDetailField, transID, transComID, _
                                                     editOrderData.iProductID, editOrderData.szProductName, _
                                                     editOrderData.fPricePerUnit, editOrderData.fAmount, _
                                                     newAmount, editStaffID, clsUtilData.POSComputerID, tableID, _
@@ -270,15 +270,15 @@ Partial Module AddEditDeleteModule
             ' outOfStockProductID and outOfStockAmount are parallel arrays indexed together, so
             ' they must have the same length. If both are empty, nothing is written.
             For updateCount = 0 To outOfStockProductID.Length - 1
-                UpdateOutOfStockForCountdownStockWhenAddOrder(clsVariable, backUpMySQLConn, dtCurrentStock, outOfStockProductID(updateCount), outOfStockAmount(updateCount), New DataTable, editStaffID, saveDateText)
+                UpdateOutOfStockForCountdownStockWhenAddOrder(clsVariable, mySqlTrans, dtCurrentStock, outOfStockProductID(updateCount), outOfStockAmount(updateCount), New DataTable, editStaffID, saveDateText)
             Next
 
-            backUpMySQLConn.Commit()
+            mySqlTrans.Commit()
 
         Catch ex As Exception
             ' On any failure nothing in this transaction is kept. resultText carries the full
             ' exception text.
-            backUpMySQLConn.Rollback()
+            mySqlTrans.Rollback()
             resultText = ex.ToString
             Return False
         End Try
@@ -299,7 +299,7 @@ Partial Module AddEditDeleteModule
                                     ByRef resultText As String) As Boolean
         'False, resultText
         Dim isSameOrder As Boolean
-        Dim otherProductPrinterGroupID As Integer
+        Dim printStatus As Integer
         Dim addOtherProductForm As New frmAddOtherProduct(clsVariable, transDetail, -1)
         addOtherProductForm.ShowDialog()
         ' Cancelling the dialog is not an error: it returns True with an empty resultText and
@@ -313,21 +313,21 @@ Partial Module AddEditDeleteModule
         Dim currentCheck As Integer
 
         Dim isNotPrintToKitchen As Integer
-        Dim otherProductDetail As String = ""
-        Dim backUpOrderID As Integer
+        Dim seatName As String = ""
+        Dim newOrderID As Integer
         Dim newOtherProductAmount As Decimal
-        Dim isBackUpComplete As Boolean
+        Dim isSaveComplete As Boolean
 
-        Dim backUpMySQLConn As MySqlTransaction
+        Dim mySqlTrans As MySqlTransaction
         Dim toGoOrderType As Integer
 
         Dim saleDate As String
-        Dim otherProductComment As String = ""
-        Dim memberID As String = ""
+        Dim groupNoShortName As String = ""
+        Dim groupNoName As String = ""
 
         Dim errTextStr As String = ""
 
-        CheckAndSetOrderGroupNoWhenAddOrder(clsVariable, orderGroupNo, memberID, otherProductComment)
+        CheckAndSetOrderGroupNoWhenAddOrder(clsVariable, orderGroupNo, groupNoName, groupNoShortName)
 
         ' A one-off item is merged into an existing line only if every listed field matches: name,
         ' product ID 0, comment, sale mode, unit price, split, seat and group. Any difference adds
@@ -367,21 +367,21 @@ Partial Module AddEditDeleteModule
             If isSameOrder = True Then
                 newOtherProductAmount = otherProductOrderDetail.fAmount + addOtherProductForm.OtherProductAmount
                 currentCheck = 0
-                isBackUpComplete = False
+                isSaveComplete = False
                 ' Each try opens a fresh transaction. Every failure is logged with its retry
                 ' count. The third failure returns False with the message and the last exception.
-                While isBackUpComplete = False
-                    backUpMySQLConn = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
+                While isSaveComplete = False
+                    mySqlTrans = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
                     Try
-                        UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, backUpMySQLConn, otherProductOrderDetail.iOrderID, _
+                        UpdateOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, otherProductOrderDetail.iOrderID, _
                                     transDetail.TransactionID, transDetail.ComputerID, newOtherProductAmount, otherProductOrderDetail.szOrderComment)
-                        POSDiscountMySQL.UpdatePriceAndAmountInOrderDetailPriceCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, backUpMySQLConn, otherProductOrderDetail.iOrderID, _
+                        POSDiscountMySQL.UpdatePriceAndAmountInOrderDetailPriceCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, otherProductOrderDetail.iOrderID, _
                                     transDetail.TransactionID, transDetail.ComputerID, addOtherProductForm.OtherProductAmount, addOtherProductForm.OtherProductAmount * otherProductOrderDetail.fPricePerUnit, addOtherProductForm.OtherProductAmount * otherProductOrderDetail.fRetailPricePerUnit)
-                        backUpMySQLConn.Commit()
-                        isBackUpComplete = True
+                        mySqlTrans.Commit()
+                        isSaveComplete = True
                     Catch ex As Exception
                         currentCheck = currentCheck + 1
-                        backUpMySQLConn.Rollback()
+                        mySqlTrans.Rollback()
 
                         errTextStr = "Error At UpdateOtherProduct For TransactionID = " & transDetail.TransactionID & _
                                             ", ComputerID = " & transDetail.ComputerID & " #Retry " & currentCheck & ControlChars.Lf & ex.ToString
@@ -418,7 +418,7 @@ Partial Module AddEditDeleteModule
             End If
         Next
 
-        otherProductPrinterGroupID = GetPrintStatus(addOtherProductForm.OtherProductPrinterID, clsUtilData.POSComputerProperty("PrintToKitchen"))
+        printStatus = GetPrintStatus(addOtherProductForm.OtherProductPrinterID, clsUtilData.POSComputerProperty("PrintToKitchen"))
         ' Every interface listed gets the same rule: PrintToKitchen = 1 gives ToGoOrder, anything
         ' else gives ShopTakeAwayOrderForPrint. Any other interface leaves toGoOrderType unset at
         ' 0.
@@ -449,34 +449,34 @@ Partial Module AddEditDeleteModule
             Dim postGetSeatNameDT As DataTable = GetSeatName(clsVariable.POSDBUtil, clsVariable.POSConn, seatID)
             If postGetSeatNameDT.Rows.Count > 0 Then
                 If Not IsDBNull(postGetSeatNameDT.Rows(0)("SeatName")) Then
-                    otherProductDetail = postGetSeatNameDT.Rows(0)("SeatName")
+                    seatName = postGetSeatNameDT.Rows(0)("SeatName")
                 End If
             End If
         End If
 
         saleDate = FormatDateTimeForMySQL(GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn))
         currentCheck = 0
-        isBackUpComplete = False
+        isSaveComplete = False
         ' The new order ID is taken inside the same transaction as the insert, so a failed try
         ' does not keep the ID. Each retry asks for a fresh one. Retries stop after the third
         ' failure.
-        While isBackUpComplete = False
-            backUpMySQLConn = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
+        While isSaveComplete = False
+            mySqlTrans = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
             Try
-                backUpOrderID = GetNewOrderID(clsVariable.POSDBUtil, clsVariable.POSConn, backUpMySQLConn, transDetail.TransactionID, transDetail.ComputerID)
-                POSOrderMySQL.AddNewOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, backUpMySQLConn, backUpOrderID, _
+                newOrderID = GetNewOrderID(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, transDetail.TransactionID, transDetail.ComputerID)
+                POSOrderMySQL.AddNewOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, newOrderID, _
                                         transDetail.TransactionID, transDetail.ComputerID, 0, addOtherProductForm.OtherProductAmount, _
                                         addOtherProductForm.OtherProductPrice, addOtherProductForm.OtherProductDiscountAllow, _
                                         addOtherProductForm.OtherProductVATType, addOtherProductForm.OtherProductComment, _
                                         addOtherProductForm.OtherProductName, addOtherProductForm.OtherProductGroupID, addOtherProductForm.OtherProductPrinterID, _
                                         addOtherProductForm.OtherProductPrintGroup, toGoOrderType, saleMode, _
-                                        addOtherProductForm.OtherProductHasServiceCharge, otherProductPrinterGroupID, clsUtilData.POSStaffData.iStaffID, _
+                                        addOtherProductForm.OtherProductHasServiceCharge, printStatus, clsUtilData.POSStaffData.iStaffID, _
                                         clsUtilData.POSComputerID, transDetail.TableID, seatID, orderGroupNo, saleDate, 0, clsUtilData.dtOrderDetailField)
-                backUpMySQLConn.Commit()
-                isBackUpComplete = True
+                mySqlTrans.Commit()
+                isSaveComplete = True
             Catch ex As Exception
                 currentCheck = currentCheck + 1
-                backUpMySQLConn.Rollback()
+                mySqlTrans.Rollback()
                 errTextStr = "Error At AddOtherProduct For TransactionID = " & transDetail.TransactionID & _
                            ", ComputerID = " & transDetail.ComputerID & " #Retry " & currentCheck & ControlChars.Lf & ex.ToString
                 InsertErrorDetail(clsVariable.POSDBUtil, clsVariable.POSConn, errTextStr)
@@ -489,7 +489,7 @@ Partial Module AddEditDeleteModule
 
         ' The new line goes into the in-memory list only after the database insert has committed.
         ' The one-off name fills every name field, and the total is amount × price.
-        AddOrderDetailDataIntoList(transDetail.OrderList, backUpOrderID, currentSplitNo, POSTypeClass.ProductSetType.NoSplitProduct, _
+        AddOrderDetailDataIntoList(transDetail.OrderList, newOrderID, currentSplitNo, POSTypeClass.ProductSetType.NoSplitProduct, _
                                    "", addOtherProductForm.OtherProductName, addOtherProductForm.OtherProductName, _
                                    addOtherProductForm.OtherProductName, addOtherProductForm.OtherProductName, _
                                    addOtherProductForm.OtherProductName, _
@@ -500,7 +500,7 @@ Partial Module AddEditDeleteModule
                                    addOtherProductForm.OtherProductComment, _
                                    toGoOrderType, addOtherProductForm.OtherProductVATType, 0, 0, False, _
                                    addOtherProductForm.OtherProductHasServiceCharge, 0, POSTypeClass.SplitLinkIDType.NoSplit, 0, 0, 0, 0, 0, 0, _
-                                   saleMode, seatID, otherProductDetail, orderGroupNo, otherProductComment, memberID, _
+                                   saleMode, seatID, seatName, orderGroupNo, groupNoShortName, groupNoName, _
                                    isNotPrintToKitchen, System.DateTime.MinValue, 0, POSTypeClass.RoundType.NoRound, _
                                    Not clsUtilData.POSDisplayOrderAtEndOfList)
 
@@ -587,20 +587,20 @@ Partial Module AddEditDeleteModule
             Return True
         End If
 
-        Dim backUpMySQLConn As MySqlTransaction
-        backUpMySQLConn = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
+        Dim mySqlTrans As MySqlTransaction
+        mySqlTrans = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
         ' Unlike adding, this update is tried once. A failure rolls back, is logged, and returns
         ' the full exception text.
         Try
-            UpdateOtherProductDetail(clsVariable.POSDBUtil, clsVariable.POSConn, backUpMySQLConn, editOrderData.iOrderID, transDetail.TransactionID, transDetail.ComputerID, _
+            UpdateOtherProductDetail(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, editOrderData.iOrderID, transDetail.TransactionID, transDetail.ComputerID, _
                                         editOtherProductForm.OtherProductName, editOtherProductForm.OtherProductAmount, editOtherProductForm.OtherProductPrice, _
                                         editOtherProductForm.OtherProductDiscountAllow, editOtherProductForm.OtherProductVATType, editOtherProductForm.OtherProductComment, _
                                         editOtherProductForm.OtherProductGroupID, editOtherProductForm.OtherProductPrinterID, _
                                         editOtherProductForm.OtherProductPrintGroup, editOtherProductForm.OtherProductHasServiceCharge, _
                                         GetPrintStatus(editOtherProductForm.OtherProductPrinterID, clsUtilData.POSComputerProperty("PrintToKitchen")))
-            backUpMySQLConn.Commit()
+            mySqlTrans.Commit()
         Catch ex As Exception
-            backUpMySQLConn.Rollback()
+            mySqlTrans.Rollback()
             resultText = "Error At Update Other Product " & ControlChars.Lf & ex.ToString
             InsertErrorDetail(clsVariable.POSDBUtil, clsVariable.POSConn, resultText)
             Return False

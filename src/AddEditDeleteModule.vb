@@ -41,9 +41,9 @@ Partial Module AddEditDeleteModule
 
         'AddKDSCodeWhenAddProduct
         Dim szGroupName As String = ""
-        Dim szKDSCode As String = ""
+        Dim szGroupNoShortName As String = ""
         ' The group name and KDS code filled here are only used when a new line is added.
-        CheckAndSetOrderGroupNoWhenAddOrder(clsVariable, selGroupNo, szGroupName, szKDSCode)
+        CheckAndSetOrderGroupNoWhenAddOrder(clsVariable, selGroupNo, szGroupName, szGroupNoShortName)
 
         'Check For Countdown Stock And Out Of Stock
         '-------------------------------------------------------
@@ -463,25 +463,25 @@ Partial Module AddEditDeleteModule
                     End If
                 End If
 
-                Dim iOrderType As Integer
+                Dim iOrderStatus As Integer
 
                 ' A KDS computer creates type 2 lines and any other computer type 1. Interfaces
-                ' not listed leave iOrderType at 0, which gives status 0 below.
+                ' not listed leave iOrderStatus at 0, which gives status 0 below.
                 Select Case FrontUtil.clsUtilData.POSCurrentInterface
 
                     Case ShopType.ServingFood
                         If FrontUtil.clsUtilData.POSComputerProperty("PrintToKitchen") = ComputerRoleMode.KDS Then
-                            iOrderType = 2
+                            iOrderStatus = 2
                         Else
-                            iOrderType = 1
+                            iOrderStatus = 1
                         End If
 
                     Case ShopType.FoodCenter, ShopType.Hotel
 
                         If FrontUtil.clsUtilData.POSComputerProperty("PrintToKitchen") = ComputerRoleMode.KDS Then
-                            iOrderType = 2
+                            iOrderStatus = 2
                         Else
-                            iOrderType = 1
+                            iOrderStatus = 1
                         End If
 
                 End Select
@@ -493,16 +493,16 @@ Partial Module AddEditDeleteModule
                    FrontUtil.clsUtilData.POSComputerProperty("PrintToKitchen") = ComputerRoleMode.KDS Then
 
                     'Normal All Product will be Retail or Xtra for SubmitOrder
-                    iOrderType = 1
+                    iOrderStatus = 1
                 End If
 
-                Dim iOrderStatus As Integer
+                Dim iProcessStatus As Integer
                 ' Type 1 lines start at status 2 and all others at 0. On a KDS computer, status 2
                 ' is what lets a later add merge into this line.
-                If iOrderType = 1 Then
-                    iOrderStatus = 2
+                If iOrderStatus = 1 Then
+                    iProcessStatus = 2
                 Else
-                    iOrderStatus = 0
+                    iProcessStatus = 0
                 End If
 
                 Dim iPrintStatus As Integer = pRoMiSeUtil.pRoMiSeUtil.GetPrintStatus(selPrinterID, _
@@ -537,7 +537,7 @@ Partial Module AddEditDeleteModule
                                                         selProductID, selAmount, data.RetailPrice, data.SalePrice, data.MinimumPrice, _
                                                         data.DiscountAllow, "", selVATType, data.PromotionPriceID, data.PromotionNPriceID, _
                                                        selProductSet, _
-                                                        iOrderType, selSaleMode, selProductHasServiceCharge, iPrintStatus, FrontUtil.clsUtilData.POSStaffData.iStaffID, FrontUtil.clsUtilData.POSComputerID, transDetail.TableID, selSeatID, selGroupNo, dateNow, totalPriceRoundingType, _
+                                                        iOrderStatus, selSaleMode, selProductHasServiceCharge, iPrintStatus, FrontUtil.clsUtilData.POSStaffData.iStaffID, FrontUtil.clsUtilData.POSComputerID, transDetail.TableID, selSeatID, selGroupNo, dateNow, totalPriceRoundingType, _
                                                         FrontUtil.clsUtilData.dtOrderDetailField)
 
                         orderIDProductSet = orderID
@@ -671,7 +671,7 @@ Partial Module AddEditDeleteModule
                                                                     orderData.ProductPrice, orderData.RetailPrice, _
                                                                     "", orderData.OrderStatus, orderData.VATType, 0, -1, False, orderData.HasServiceCharge, 0, orderData.DiscountAllow, _
                                                                     orderData.PromotionID, orderData.PromotionNID, 0, 0, 0, orderIDProductSet, _
-                                                                    orderData.SaleMode, selSeatID, szSeatName, selGroupNo, szKDSCode, szGroupName, iOrderStatus, currentDateTime, 0, iTotalPriceRoundingType, Not FrontUtil.clsUtilData.POSDisplayOrderAtEndOfList)
+                                                                    orderData.SaleMode, selSeatID, szSeatName, selGroupNo, szGroupNoShortName, szGroupName, iProcessStatus, currentDateTime, 0, iTotalPriceRoundingType, Not FrontUtil.clsUtilData.POSDisplayOrderAtEndOfList)
 
                     Next
                 End If
@@ -690,8 +690,8 @@ Partial Module AddEditDeleteModule
                                                             selProductCode, selProductName, dtproduct.Rows(0).Item("ProductScreenName"), dtproduct.Rows(0).Item("ProductName1"), dtproduct.Rows(0).Item("ProductName2"), dtproduct.Rows(0).Item("ProductName3"), _
                                                             selAmount, pRoMiSeUtil.pRoMiSeUtil.RoundingPrice(productPrice * selAmount, iTotalPriceRoundingType, 0, FrontUtil.clsUtilData.POSNoDigitForRoundingDecimal), _
                                                             productPrice, data.RetailPrice, _
-                                                            "", iOrderType, selVATType, data.PromotionAmountType, selProductSet, False, selProductHasServiceCharge, 0, data.DiscountAllow, data.PromotionPriceID, data.PromotionNPriceID, _
-                                                            productSetType, 0, 0, 0, selSaleMode, selSeatID, szSeatName, selGroupNo, szKDSCode, szGroupName, iOrderStatus, currentDateTime, 0, iTotalPriceRoundingType, Not FrontUtil.clsUtilData.POSDisplayOrderAtEndOfList)
+                                                            "", iOrderStatus, selVATType, data.PromotionAmountType, selProductSet, False, selProductHasServiceCharge, 0, data.DiscountAllow, data.PromotionPriceID, data.PromotionNPriceID, _
+                                                            productSetType, 0, 0, 0, selSaleMode, selSeatID, szSeatName, selGroupNo, szGroupNoShortName, szGroupName, iProcessStatus, currentDateTime, 0, iTotalPriceRoundingType, Not FrontUtil.clsUtilData.POSDisplayOrderAtEndOfList)
 
                 If isCalculateSummary = True Then
                     If FrontUtil.clsUtilData.POSSaveToLogFile = True Then

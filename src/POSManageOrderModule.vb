@@ -519,30 +519,30 @@ Public Class POSManageOrderModule
 
         Dim orderCommentList As List(Of OrderCommentDetail_Data)
 
-        Dim addCommentComputerID As Integer
+        Dim addCommentOrderStatus As Integer
 
-        ' For interfaces 1 to 3, comment rows get computer ID 2 when PrintToKitchen is 1 and 1
+        ' For interfaces 1 to 3, comment rows get order status 2 when PrintToKitchen is 1 and 1
         ' otherwise. Any other interface leaves it at 0.
         Select Case clsUtilData.POSCurrentInterface
             Case 2
                 If clsUtilData.POSComputerProperty.Item("PrintToKitchen") = 1 Then
-                    addCommentComputerID = 2
+                    addCommentOrderStatus = 2
                 Else
-                    addCommentComputerID = 1
+                    addCommentOrderStatus = 1
                 End If
 
 
             Case 1, 3
 
                 If clsUtilData.POSComputerProperty.Item("PrintToKitchen") = 1 Then
-                    addCommentComputerID = 2
+                    addCommentOrderStatus = 2
                 Else
-                    addCommentComputerID = 1
+                    addCommentOrderStatus = 1
                 End If
         End Select
 
-        ' Comments added here always carry staff ID 0.
-        Dim addCommentStaffID As Integer = 0
+        ' Comments added here always carry print status 0.
+        Dim addCommentPrintStatus As Integer = 0
 
         Dim nowDateForMySQL As String = FormatDateTimeForMySQL(POSUtilSQL.GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn))
 
@@ -570,7 +570,7 @@ Public Class POSManageOrderModule
         Try
 
             AddCommentListIntoDB(clsVariable, mySqlTrans, transDetail, orderDataForAddComment.iOrderID, orderDataForAddComment.iSeatID, orderDataForAddComment.iGroupNo,
-                                              orderDataForAddComment.iSaleMode, addCommentComputerID, addCommentStaffID, newTotalPriceRoundingType, nowDateForMySQL, noNeedToDeleteOrderDetailID, orderCommentList)
+                                              orderDataForAddComment.iSaleMode, addCommentOrderStatus, addCommentPrintStatus, newTotalPriceRoundingType, nowDateForMySQL, noNeedToDeleteOrderDetailID, orderCommentList)
 
             POSOrderMySQL.UpdateOrderComment(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, orderDataForAddComment.iOrderID, transDetail.TransactionID, transDetail.ComputerID, commentText)
 
@@ -654,23 +654,23 @@ Public Class POSManageOrderModule
             End If
         Next
 
-        Dim addCommentComputerID As Integer
+        Dim addCommentOrderStatus As Integer
 
         Select Case clsUtilData.POSCurrentInterface
             Case 2
                 If clsUtilData.POSComputerProperty.Item("PrintToKitchen") = 1 Then
-                    addCommentComputerID = 2
+                    addCommentOrderStatus = 2
                 Else
-                    addCommentComputerID = 1
+                    addCommentOrderStatus = 1
                 End If
 
 
             Case 1, 3
 
                 If clsUtilData.POSComputerProperty.Item("PrintToKitchen") = 1 Then
-                    addCommentComputerID = 2
+                    addCommentOrderStatus = 2
                 Else
-                    addCommentComputerID = 1
+                    addCommentOrderStatus = 1
                 End If
         End Select
 
@@ -700,7 +700,7 @@ Public Class POSManageOrderModule
                 addNewOrderID = POSManageTransaction.GetNewOrderID(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, transDetail.TransactionID, transDetail.ComputerID)
 
                 POSOrderMySQL.AddNewOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, mySqlTrans, addNewOrderID, transDetail.TransactionID, transDetail.ComputerID, commentDetail.CommentID, CDbl(commentDetail.Amount), commentDetail.RetailPrice,
-                                commentDetail.Price, 0, 0, "", commentDetail.VATType, commentDetail.PromotionID, commentDetail.PromotionNID, commentDetail.CommentType, addCommentComputerID, _
+                                commentDetail.Price, 0, 0, "", commentDetail.VATType, commentDetail.PromotionID, commentDetail.PromotionNID, commentDetail.CommentType, addCommentOrderStatus, _
                                 transDetail.SaleMode, 0, addCommentLinkStatus, clsUtilData.POSStaffData.iStaffID, clsUtilData.POSComputerID, transDetail.TableID, 0, 0, nowDateForMySQL,
                                 newTotalPriceRoundingType, clsUtilData.dtOrderDetailField)
 
