@@ -89,7 +89,7 @@ Partial Module AddEditDeleteModule
     End Function
 
     Friend Function Buffet_CheckOrderLinkAndOrderDiscountDetailForOrderAfterPaidTransactionAtEndDay(ByVal clsVariable As ClassGlobalVariable, ByRef resultText As String) As Boolean
-        Dim _IsNewBranch As Boolean
+        Dim isNewTransactionGroup As Boolean
         Dim tmpBuffetOrderID As Integer = 0
         Dim currentBuffetTransactionID As Integer = -1
         Dim currentComputerID As Integer = -1
@@ -114,25 +114,25 @@ Partial Module AddEditDeleteModule
                 ' any row is read.
                 For i = 0 To dtAllProductLink.Rows.Count
                     If i = 0 Then
-                        _IsNewBranch = False
+                        isNewTransactionGroup = False
                     ElseIf i = dtAllProductLink.Rows.Count Then
-                        _IsNewBranch = True
+                        isNewTransactionGroup = True
                     Else
                         ' A new group starts whenever TransactionID or ComputerID differs from the
                         ' previous row. Rows of one transaction must therefore be adjacent, or
                         ' that transaction is flushed once for each run of rows.
                         If currentBuffetTransactionID <> dtAllProductLink.Rows(i).Item("TransactionID") _
                         Or currentComputerID <> dtAllProductLink.Rows(i).Item("ComputerID") Then
-                            _IsNewBranch = True
+                            isNewTransactionGroup = True
                         Else
-                            _IsNewBranch = False
+                            isNewTransactionGroup = False
                         End If
                     End If
 
                     ' Flushing closes the previous group. The trailing ", " is cut off (e.g. "8,
                     ' 9, " becomes "8, 9"), and those orders get ProductSetType -6 and order
                     ' status 1 under the previous group's transaction and computer IDs.
-                    If _IsNewBranch = True AndAlso listOfOrder <> "" Then
+                    If isNewTransactionGroup = True AndAlso listOfOrder <> "" Then
                         listOfOrder = Mid(listOfOrder, 1, Len(listOfOrder) - 2)
                         POSOrderMySQL.SetProductSetTypeAndOrderStatusForAddLinkToBuffetOrder(clsVariable.POSDBUtil, clsVariable.POSConn, tran, currentBuffetTransactionID, currentComputerID, listOfOrder, -6, 1)
                         listOfOrder = ""

@@ -294,33 +294,33 @@ Partial Module AddEditDeleteModule
         ' line up with each other.
         Dim transFoodTime As Date = GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn)
         Dim strFoodTime As String = FormatDateTimeForMySQL(transFoodTime)
-        Dim comm As MySqlTransaction
+        Dim dbTrans As MySqlTransaction
         ' Every step up to Commit uses this Serializable transaction on the shared connection. An
         ' exception anywhere rolls all of it back.
-        comm = clsVariable.POSConn.BeginTransaction(System.Data.IsolationLevel.Serializable)
+        dbTrans = clsVariable.POSConn.BeginTransaction(System.Data.IsolationLevel.Serializable)
         Try
             If waitingDeleteProductInSetList.Length > 0 Then
-                DeleteProductInProductSet(clsVariable.POSDBUtil, clsVariable.POSConn, comm, waitingDeleteProductInSetList, transDetail.TransactionID, transDetail.ComputerID, transDetail.SaleDate, POSShopProperty("OrderSpaStaffByQueue"), noRangeInHour, noMinuteInRange, POSShopProperty("HasCheckerSystem"), POSShopID, authorizeData.AuthorizeStaffID, strFoodTime)
+                DeleteProductInProductSet(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, waitingDeleteProductInSetList, transDetail.TransactionID, transDetail.ComputerID, transDetail.SaleDate, POSShopProperty("OrderSpaStaffByQueue"), noRangeInHour, noMinuteInRange, POSShopProperty("HasCheckerSystem"), POSShopID, authorizeData.AuthorizeStaffID, strFoodTime)
             End If
             If waitingDeleteOrderStaffOrderList.Length > 0 Then
                 '// Update StaffDetailStatus
                 If POSShopProperty("OrderSpaStaffByQueue") = 1 Then
                     For i As Integer = 0 To waitingDeleteOrderStaffOrderList.Length - 1
-                        pRoMiSeStaffQueue.clsStaffQueue.SetCurrentStaffWorkingQueueToPrevious(clsVariable.POSDBUtil, clsVariable.POSConn, comm, transDetail.TransactionID, transDetail.ComputerID, waitingDeleteOrderStaffOrderList(i), POSShopID, transDetail.SaleDate)
+                        pRoMiSeStaffQueue.clsStaffQueue.SetCurrentStaffWorkingQueueToPrevious(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID, waitingDeleteOrderStaffOrderList(i), POSShopID, transDetail.SaleDate)
                     Next
                 End If
                 '// Update Current Staff Order Time Slot.
-                POSBitSlot.BitSlotControl.DeleteStaffSubRoomProductTimeSlot(clsVariable.POSDBUtil, clsVariable.POSConn, comm, transDetail.TransactionID, transDetail.ComputerID, waitingDeleteOrderStaffOrderList, noRangeInHour, noMinuteInRange)
+                POSBitSlot.BitSlotControl.DeleteStaffSubRoomProductTimeSlot(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID, waitingDeleteOrderStaffOrderList, noRangeInHour, noMinuteInRange)
             End If
             If waitingUpdatePackageIsCanGetDateList.Length > 0 Then
-                SetPackageUpdateDateFromDeleteProductInPackage(clsVariable.POSDBUtil, clsVariable.POSConn, comm, transDetail.TransactionID, transDetail.ComputerID, waitingUpdatePackageIsCanGetDateList)
+                SetPackageUpdateDateFromDeleteProductInPackage(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID, waitingUpdatePackageIsCanGetDateList)
                 For i As Integer = 0 To waitingUpdatePackageIsCanGetDateList.Length - 1
-                    ReSetStatusOfProductInPackageHistory(clsVariable.POSDBUtil, clsVariable.POSConn, comm, transDetail.TransactionID, transDetail.ComputerID, waitingUpdatePackageIsCanGetDateList(i))
+                    ReSetStatusOfProductInPackageHistory(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID, waitingUpdatePackageIsCanGetDateList(i))
                 Next
             End If
             If waitingDeletePackageOrderList.Length > 0 Then
                 For i As Integer = 0 To waitingDeletePackageOrderList.Length - 1
-                    DeletePackageDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, transDetail.TransactionID, transDetail.ComputerID, waitingDeletePackageOrderList(i), transDetail.SaleDate, POSShopProperty("OrderSpaStaffByQueue"), noRangeInHour, noMinuteInRange, authorizeData.AuthorizeStaffID, strFoodTime)
+                    DeletePackageDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID, waitingDeletePackageOrderList(i), transDetail.SaleDate, POSShopProperty("OrderSpaStaffByQueue"), noRangeInHour, noMinuteInRange, authorizeData.AuthorizeStaffID, strFoodTime)
                 Next
             End If
             If waitingUpdateStatusCommentLinkList.Length > 0 Then
@@ -329,7 +329,7 @@ Partial Module AddEditDeleteModule
                     allOrderIDIn += CStr(waitingUpdateStatusCommentLinkList(i)) + ", "
                 Next
                 allOrderIDIn = Mid(allOrderIDIn, 1, Len(allOrderIDIn) - 2)
-                DeleteOrderInCommentLink(clsVariable.POSDBUtil, clsVariable.POSConn, comm, allOrderIDIn, transDetail.TransactionID, transDetail.ComputerID)
+                DeleteOrderInCommentLink(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, allOrderIDIn, transDetail.TransactionID, transDetail.ComputerID)
             End If
             ' The history rows are written first in each group, while the order rows still exist.
             ' The history call receives only the order IDs.
@@ -342,26 +342,26 @@ Partial Module AddEditDeleteModule
                 Else
                     historyStatus = EnumDetailHistoryStatus.DeleteOrder
                 End If
-                InsertDeleteOrderHistory(clsVariable.POSDBUtil, clsVariable.POSConn, comm, _
+                InsertDeleteOrderHistory(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, _
                                          dtHistoryOfChangeDetailField, transDetail.TransactionID, transDetail.ComputerID, _
                                          waitingDeleteOrderList, authorizeData.AuthorizeStaffID, POSComputerID, transDetail.TableID, transFoodTime, _
                                          historyStatus, "")
-                DeleteUnselectComponent(clsVariable.POSDBUtil, clsVariable.POSConn, comm, waitingDeleteOrderList, transDetail.TransactionID, transDetail.ComputerID)
+                DeleteUnselectComponent(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, waitingDeleteOrderList, transDetail.TransactionID, transDetail.ComputerID)
                 ' Checker systems 1 and 2 use the order-process tables, and 3 uses KDS. Each KDS
                 ' call may return refresh text, which is joined with ", " and sent after the
                 ' commit.
                 If POSShopProperty("HasCheckerSystem") = 1 OrElse POSShopProperty("HasCheckerSystem") = 2 Then
-                    DeleteOrderProcessDetailFromOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, POSShopID, waitingDeleteOrderList, transDetail.TransactionID, transDetail.ComputerID, deleteOrderOption, authorizeData.AuthorizeStaffID, strFoodTime)
+                    DeleteOrderProcessDetailFromOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, POSShopID, waitingDeleteOrderList, transDetail.TransactionID, transDetail.ComputerID, deleteOrderOption, authorizeData.AuthorizeStaffID, strFoodTime)
                 ElseIf POSShopProperty("HasCheckerSystem") = 3 Then
                     kdsRefreshText = ""
-                    POSOrderProcessSQL.POSOrderProcessSQL.KDS_DeleteKDSOrderProcessDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, transDetail.TransactionID, transDetail.ComputerID, waitingDeleteOrderList, False, deleteOrderOption, authorizeData.AuthorizeStaffID, strFoodTime, kdsRefreshText)
+                    POSOrderProcessSQL.POSOrderProcessSQL.KDS_DeleteKDSOrderProcessDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID, waitingDeleteOrderList, False, deleteOrderOption, authorizeData.AuthorizeStaffID, strFoodTime, kdsRefreshText)
                     If kdsRefreshText <> "" Then
                         chkProgramAutoAddOrderFromKeyToKitchenOut = chkProgramAutoAddOrderFromKeyToKitchenOut + kdsRefreshText + ", "
                     End If
                 End If
-                DeleteOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, waitingDeleteOrderList, transDetail.TransactionID, transDetail.ComputerID)
+                DeleteOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, waitingDeleteOrderList, transDetail.TransactionID, transDetail.ComputerID)
                 If waitingDeleteOrderStaffOrderList.Length > 0 Then
-                    DeleteOrderStaffDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, transDetail.TransactionID, transDetail.ComputerID, waitingDeleteOrderStaffOrderList)
+                    DeleteOrderStaffDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID, waitingDeleteOrderStaffOrderList)
                 End If
             End If
             'en order ลบ
@@ -372,28 +372,28 @@ Partial Module AddEditDeleteModule
                 Else
                     historyStatus = EnumDetailHistoryStatus.DeleteOrderAfterPrintKitchen
                 End If
-                InsertDeleteOrderHistory(clsVariable.POSDBUtil, clsVariable.POSConn, comm, _
+                InsertDeleteOrderHistory(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, _
                                          dtHistoryOfChangeDetailField, transDetail.TransactionID, transDetail.ComputerID, _
                                          updateStatusPrintKitchenOrderList, authorizeData.AuthorizeStaffID, POSComputerID, transDetail.TableID, transFoodTime, _
                                          historyStatus, authorizeData.AllReasonText)
                 ' Reason rows are written only when the authorization returned reason IDs. A
                 ' free-text reason alone goes only into the history text.
                 If authorizeData.ReasonID.Length > 0 Then
-                    InsertReasonOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, transDetail.TransactionID, transDetail.ComputerID, authorizeData.AuthorizeStaffID, authorizeData.ReasonID, historyStatus, transFoodTime)
+                    InsertReasonOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID, authorizeData.AuthorizeStaffID, authorizeData.ReasonID, historyStatus, transFoodTime)
                 End If
-                DeleteUnselectComponent(clsVariable.POSDBUtil, clsVariable.POSConn, comm, updateStatusPrintKitchenOrderList, transDetail.TransactionID, transDetail.ComputerID)
+                DeleteUnselectComponent(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, updateStatusPrintKitchenOrderList, transDetail.TransactionID, transDetail.ComputerID)
                 If POSShopProperty("HasCheckerSystem") = 1 OrElse POSShopProperty("HasCheckerSystem") = 2 Then
-                    DeleteOrderProcessDetailFromOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, POSShopID, updateStatusPrintKitchenOrderList, transDetail.TransactionID, transDetail.ComputerID, deleteOrderOption, authorizeData.AuthorizeStaffID, strFoodTime)
+                    DeleteOrderProcessDetailFromOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, POSShopID, updateStatusPrintKitchenOrderList, transDetail.TransactionID, transDetail.ComputerID, deleteOrderOption, authorizeData.AuthorizeStaffID, strFoodTime)
                 ElseIf POSShopProperty("HasCheckerSystem") = 3 Then
                     kdsRefreshText = ""
-                    POSOrderProcessSQL.POSOrderProcessSQL.KDS_DeleteKDSOrderProcessDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, transDetail.TransactionID, transDetail.ComputerID, updateStatusPrintKitchenOrderList, False, deleteOrderOption, authorizeData.AuthorizeStaffID, strFoodTime, kdsRefreshText)
+                    POSOrderProcessSQL.POSOrderProcessSQL.KDS_DeleteKDSOrderProcessDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID, updateStatusPrintKitchenOrderList, False, deleteOrderOption, authorizeData.AuthorizeStaffID, strFoodTime, kdsRefreshText)
                     If kdsRefreshText <> "" Then
                         chkProgramAutoAddOrderFromKeyToKitchenOut = chkProgramAutoAddOrderFromKeyToKitchenOut + kdsRefreshText + ", "
                     End If
                 End If
-                DeleteOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, updateStatusPrintKitchenOrderList, transDetail.TransactionID, transDetail.ComputerID)
+                DeleteOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, updateStatusPrintKitchenOrderList, transDetail.TransactionID, transDetail.ComputerID)
                 If waitingDeleteOrderStaffOrderList.Length > 0 Then
-                    DeleteOrderStaffDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, transDetail.TransactionID, transDetail.ComputerID, waitingDeleteOrderStaffOrderList)
+                    DeleteOrderStaffDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID, waitingDeleteOrderStaffOrderList)
                 End If
             End If
             'end order ถูก update status
@@ -405,12 +405,12 @@ Partial Module AddEditDeleteModule
                 Else
                     historyStatus = EnumDetailHistoryStatus.VoidOrderDetail
                 End If
-                InsertDeleteOrderHistory(clsVariable.POSDBUtil, clsVariable.POSConn, comm, _
+                InsertDeleteOrderHistory(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, _
                                          dtHistoryOfChangeDetailField, transDetail.TransactionID, transDetail.ComputerID, _
                                          voidOrderList, authorizeData.AuthorizeStaffID, POSComputerID, transDetail.TableID, transFoodTime, _
                                          historyStatus, authorizeData.AllReasonText)
                 If authorizeData.ReasonID.Length > 0 Then
-                    InsertReasonOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, transDetail.TransactionID, transDetail.ComputerID, authorizeData.AuthorizeStaffID, authorizeData.ReasonID, historyStatus, transFoodTime)
+                    InsertReasonOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, transDetail.TransactionID, transDetail.ComputerID, authorizeData.AuthorizeStaffID, authorizeData.ReasonID, historyStatus, transFoodTime)
                 End If
                 Dim statusReturn As Integer
                 ' A voided row records whether stock was cut: after sending to the kitchen when it
@@ -420,12 +420,12 @@ Partial Module AddEditDeleteModule
                 Else
                     statusReturn = EnumOrderStatus.VoidOrderBeforeSendToKitchen
                 End If
-                VoidOrderStatus(clsVariable.POSDBUtil, clsVariable.POSConn, comm, voidOrderList, transDetail.TransactionID, transDetail.ComputerID, statusReturn, authorizeData.AuthorizeStaffID)
+                VoidOrderStatus(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, voidOrderList, transDetail.TransactionID, transDetail.ComputerID, statusReturn, authorizeData.AuthorizeStaffID)
                 If POSShopProperty("HasCheckerSystem") = 1 OrElse POSShopProperty("HasCheckerSystem") = 2 Then
-                    VoidOrderProcessDetailFromOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, POSShopID, voidOrderList, transDetail.TransactionID, transDetail.ComputerID, deleteOrderOption, authorizeData.AuthorizeStaffID, strFoodTime)
+                    VoidOrderProcessDetailFromOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, POSShopID, voidOrderList, transDetail.TransactionID, transDetail.ComputerID, deleteOrderOption, authorizeData.AuthorizeStaffID, strFoodTime)
                 ElseIf POSShopProperty("HasCheckerSystem") = 3 Then
                     kdsRefreshText = ""
-                    POSOrderProcessSQL.POSOrderProcessSQL.KDS_VoidOrderProcessDetailFromOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, comm, voidOrderList, transDetail.TransactionID, transDetail.ComputerID, deleteOrderOption, authorizeData.AuthorizeStaffID, strFoodTime, kdsRefreshText)
+                    POSOrderProcessSQL.POSOrderProcessSQL.KDS_VoidOrderProcessDetailFromOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, voidOrderList, transDetail.TransactionID, transDetail.ComputerID, deleteOrderOption, authorizeData.AuthorizeStaffID, strFoodTime, kdsRefreshText)
                     If kdsRefreshText <> "" Then
                         chkProgramAutoAddOrderFromKeyToKitchenOut = chkProgramAutoAddOrderFromKeyToKitchenOut + kdsRefreshText + ", "
                     End If
@@ -440,18 +440,18 @@ Partial Module AddEditDeleteModule
                 End If
                 ' Set children such as options and extra-price items are voided here in addition
                 ' to the general void above, so their set records follow the same status.
-                VoidProductInProductSet(clsVariable.POSDBUtil, clsVariable.POSConn, comm, updateVoidOrderList, transDetail.TransactionID, transDetail.ComputerID, transDetail.SaleDate, statusReturn, authorizeData.AuthorizeStaffID, POSShopProperty("OrderSpaStaffByQueue"), POSShopProperty("HasCheckerSystem"), POSShopID, strFoodTime)
+                VoidProductInProductSet(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, updateVoidOrderList, transDetail.TransactionID, transDetail.ComputerID, transDetail.SaleDate, statusReturn, authorizeData.AuthorizeStaffID, POSShopProperty("OrderSpaStaffByQueue"), POSShopProperty("HasCheckerSystem"), POSShopID, strFoodTime)
             End If
             If POSHasPrepaidCardFeature = True Or POSLink2OtherSystem.HasValueDesignCashCardFeature = True Then
                 ' This uses the IDs the caller asked for, not the filtered list.
-                DeleteOrderPrepaidTopupInfo(clsVariable.POSDBUtil, clsVariable.POSConn, comm, deleteOrderID, transDetail.TransactionID, transDetail.ComputerID)
+                DeleteOrderPrepaidTopupInfo(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, deleteOrderID, transDetail.TransactionID, transDetail.ComputerID)
             End If
             If POSOrderingFromWebAPIFeature = True Then
-                DeleteOrderDetailOrderAPI(clsVariable.POSDBUtil, clsVariable.POSConn, comm, deleteOrderID, transDetail.TransactionID, transDetail.ComputerID)
+                DeleteOrderDetailOrderAPI(clsVariable.POSDBUtil, clsVariable.POSConn, dbTrans, deleteOrderID, transDetail.TransactionID, transDetail.ComputerID)
             End If
-            comm.Commit()
+            dbTrans.Commit()
         Catch ex As Exception
-            comm.Rollback()
+            dbTrans.Rollback()
             resultText = ex.ToString
             resultID = 10000
             WriteDataToLogFile("Delete Order Error", resultText)

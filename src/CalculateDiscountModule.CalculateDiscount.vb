@@ -13,7 +13,7 @@ Partial Module CalculateDiscountModule
         Dim isCalculateStaffDiscount As Boolean
         Dim isCalculateMemberDiscount As Boolean
         Dim isFinish As Boolean
-        Dim searCheDiscountType As Boolean
+        Dim calPricePromo As Boolean
 
         Dim disID As Integer
         Dim ErrorCount As Integer
@@ -106,16 +106,16 @@ resyncer:
             ' Flag passed to the restore step; it is False only when discounts are calculated from
             ' the original price.
             If transDetail.TransactionDiscountDetail.CalculateDiscountFrom = POSTypeClass.CalculateDiscountProductBy.OriginalPrice Then
-                searCheDiscountType = False
+                calPricePromo = False
             Else
-                searCheDiscountType = True
+                calPricePromo = True
             End If
 
             txtDescription = "Restore CalculatePriceForCalculateDiscount"
 
             If FrontUtil.clsUtilData.POSSaveToLogFile = True Then FrontUtil.clsUtilData.WriteDataToLogFile("Restore Calculate Price For Calculate Discount", "")
 
-            POSDiscountMySQL.RestoreCalculatePriceForCalculateDiscount(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, transOrderID, searCheDiscountType, _
+            POSDiscountMySQL.RestoreCalculatePriceForCalculateDiscount(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, transOrderID, calPricePromo, _
                                                                       isCalculateVoucher, isCalculateMemberDiscount, isCalculateStaffDiscount, isCalculateCoupon, isCalculateOtherDiscount, calDiscountType)
             If clsVariable.isUseNPromotionVersion5 = False Then
                 discountTypeID = discountTypeID + ", " + CStr(7)

@@ -101,9 +101,9 @@ Partial Module CalculateDiscountModule
             ' OverPrice 0 means no minimum spend, so the coupon always applies. Otherwise the
             ' order total must reach OverPrice, inclusive.
             If couponDetail.OverPrice > 0 Then
-                Dim includeServiceCharge As Integer = PromotionFormat_Data.GetOverPriceIncludeServiceCharge(couponDetail.CouponPromotionProperty)
+                Dim isNotIncludeServiceCharge As Integer = PromotionFormat_Data.GetOverPriceIncludeServiceCharge(couponDetail.CouponPromotionProperty)
 
-                overAmount = POSDiscountMySQL.GetCalculateTotalPrice(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, transOrderID, FrontUtil.clsUtilData.POSShopVAT, FrontUtil.clsUtilData.POSServiceCharge, FrontUtil.clsUtilData.POSServiceChargeRoundType, includeServiceCharge)
+                overAmount = POSDiscountMySQL.GetCalculateTotalPrice(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, transOrderID, FrontUtil.clsUtilData.POSShopVAT, FrontUtil.clsUtilData.POSServiceCharge, FrontUtil.clsUtilData.POSServiceChargeRoundType, isNotIncludeServiceCharge)
                 If overAmount >= couponDetail.OverPrice Then
                     overPrice = True
                 Else

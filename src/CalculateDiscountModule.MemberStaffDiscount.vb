@@ -28,7 +28,7 @@ Partial Module CalculateDiscountModule
         Dim calPrice As Decimal
         Dim promoDataTable As DataTable
         Dim cnt As Integer
-        Dim ProPrice As Integer
+        Dim isNotIncludeServiceCharge As Integer
 
 
         ' This checks the minimum spend before anything else. If the total, with VAT and service
@@ -36,8 +36,8 @@ Partial Module CalculateDiscountModule
         ' applied and no flags change.
         If transDetail.TransactionDiscountDetail.MemberOverPrice > 0 Then
             'Check Over Price
-            ProPrice = PromotionFormat_Data.GetOverPriceIncludeServiceCharge(transDetail.TransactionDiscountDetail.MemberPromotionProperty)
-            calPrice = POSDiscountMySQL.GetCalculateTotalPrice(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, transOrderID, FrontUtil.clsUtilData.POSShopVAT, FrontUtil.clsUtilData.POSServiceCharge, FrontUtil.clsUtilData.POSServiceChargeType, ProPrice)
+            isNotIncludeServiceCharge = PromotionFormat_Data.GetOverPriceIncludeServiceCharge(transDetail.TransactionDiscountDetail.MemberPromotionProperty)
+            calPrice = POSDiscountMySQL.GetCalculateTotalPrice(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, transOrderID, FrontUtil.clsUtilData.POSShopVAT, FrontUtil.clsUtilData.POSServiceCharge, FrontUtil.clsUtilData.POSServiceChargeType, isNotIncludeServiceCharge)
             If calPrice < transDetail.TransactionDiscountDetail.MemberOverPrice Then
                 Exit Sub
             End If
@@ -102,8 +102,8 @@ Partial Module CalculateDiscountModule
             ' -1 means no amount has been taken yet. For amount type 0, the first row with a
             ' positive DiscountAmount sets the total to share across items. Each item's discount
             ' is then subtracted from it.
-            Dim cntMember As Decimal = -1
-            Dim cntTransactionID As String = ""
+            Dim remainDiscountAmount As Decimal = -1
+            Dim orderIDList As String = ""
 
             addOtherPromotion = False
 
@@ -119,8 +119,8 @@ Partial Module CalculateDiscountModule
 
                     If transDetail.TransactionDiscountDetail.MemberDiscountAmountType = 0 Then
                         'Total Amount
-                        If cntMember = -1 Then
-                            cntMember = CType(promoDataTable.Rows(cnt).Item("DiscountAmount"), Decimal)
+                        If remainDiscountAmount = -1 Then
+                            remainDiscountAmount = CType(promoDataTable.Rows(cnt).Item("DiscountAmount"), Decimal)
                         End If
 
                         addOtherPromotion = True
@@ -130,24 +130,24 @@ Partial Module CalculateDiscountModule
                             ' With AmountOrPercent 2, DiscountAmount acts as a fixed unit price.
                             ' For example, a CalculatePrice of 300, a DiscountAmount of 80 and a
                             ' quantity of 3 gives a discount of 300 - 240 = 60.
-                            cntMember = (calPrice - (promoDataTable.Rows(cnt).Item("DiscountAmount") * productAmount))
-                            If cntMember < 0 Then
-                                cntMember = 0
+                            remainDiscountAmount = (calPrice - (promoDataTable.Rows(cnt).Item("DiscountAmount") * productAmount))
+                            If remainDiscountAmount < 0 Then
+                                remainDiscountAmount = 0
                             End If
                         Else
                             ' Otherwise DiscountAmount is a discount per unit. For example, 20 off
                             ' with a quantity of 3 gives 60.
-                            cntMember = (promoDataTable.Rows(cnt).Item("DiscountAmount") * productAmount)
+                            remainDiscountAmount = (promoDataTable.Rows(cnt).Item("DiscountAmount") * productAmount)
                         End If
 
                     End If
 
                     ' Zero means the shared total is used up, or the type 100 amount worked out to
                     ' nothing, so this item gets no discount.
-                    If cntMember = 0 Then
+                    If remainDiscountAmount = 0 Then
                         discountAmount = 0
-                    ElseIf calPrice > cntMember Then
-                        discountAmount = pRoMiSeUtil.pRoMiSeUtil.RoundingPrice(cntMember, FrontUtil.clsUtilData.POSEachDiscountRoundType, RoundTo.Baht, FrontUtil.clsUtilData.POSNoDigitForRoundingDecimal)
+                    ElseIf calPrice > remainDiscountAmount Then
+                        discountAmount = pRoMiSeUtil.pRoMiSeUtil.RoundingPrice(remainDiscountAmount, FrontUtil.clsUtilData.POSEachDiscountRoundType, RoundTo.Baht, FrontUtil.clsUtilData.POSNoDigitForRoundingDecimal)
                     Else
                         ' When the remaining amount is not below the item price, the discount is
                         ' capped at the whole item price.
@@ -175,7 +175,7 @@ Partial Module CalculateDiscountModule
                     ' priced 60 and 50, the first item gets 60, leaving 40. The second item then
                     ' gets 40, leaving 0. Once the flag is set it stays True for every later row,
                     ' including percent rows.
-                    cntMember = cntMember - discountAmount
+                    remainDiscountAmount = remainDiscountAmount - discountAmount
                 End If
 
 
@@ -196,7 +196,7 @@ Partial Module CalculateDiscountModule
 
                 ' Every row's OrderID is collected here, whether or not it got a discount.
                 If transDetail.TransactionDiscountDetail.MemberAllowOtherPromo = 2 Then
-                    cntTransactionID = cntTransactionID & (promoDataTable.Rows(cnt).Item("OrderID") & ", ")
+                    orderIDList = orderIDList & (promoDataTable.Rows(cnt).Item("OrderID") & ", ")
                 End If
 
 
@@ -240,12 +240,12 @@ Partial Module CalculateDiscountModule
                     POSDiscountMySQL.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, 0, transDetail.TransactionID, transDetail.ComputerID, transOrderID, False)
 
                 Case 2
-                    If cntTransactionID <> "" Then
+                    If orderIDList <> "" Then
                         ' This trims the trailing ", " so the text is a plain comma-separated list
                         ' of OrderIDs.
-                        cntTransactionID = Mid(cntTransactionID, 1, Len(cntTransactionID) - 2)
-                        POSDiscountMySQL.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, 0, transDetail.TransactionID, transDetail.ComputerID, cntTransactionID, False)
-                        cntTransactionID = ""
+                        orderIDList = Mid(orderIDList, 1, Len(orderIDList) - 2)
+                        POSDiscountMySQL.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, 0, transDetail.TransactionID, transDetail.ComputerID, orderIDList, False)
+                        orderIDList = ""
                     End If
             End Select
         End If
@@ -272,15 +272,15 @@ Partial Module CalculateDiscountModule
         Dim calPrice As Decimal
         Dim promoDataTable As DataTable
         Dim cnt As Integer
-        Dim ProPrice As Integer
+        Dim isNotIncludeServiceCharge As Integer
 
 
         ' Same minimum-spend check as for members. Below the threshold, the method exits with
         ' nothing written.
         If transDetail.TransactionDiscountDetail.StaffOverPrice > 0 Then
             'Check Over Price
-            ProPrice = PromotionFormat_Data.GetOverPriceIncludeServiceCharge(transDetail.TransactionDiscountDetail.StaffPromotionProperty)
-            calPrice = POSDiscountMySQL.GetCalculateTotalPrice(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, transOrderID, FrontUtil.clsUtilData.POSShopVAT, FrontUtil.clsUtilData.POSServiceCharge, FrontUtil.clsUtilData.POSServiceChargeType, ProPrice)
+            isNotIncludeServiceCharge = PromotionFormat_Data.GetOverPriceIncludeServiceCharge(transDetail.TransactionDiscountDetail.StaffPromotionProperty)
+            calPrice = POSDiscountMySQL.GetCalculateTotalPrice(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, transOrderID, FrontUtil.clsUtilData.POSShopVAT, FrontUtil.clsUtilData.POSServiceCharge, FrontUtil.clsUtilData.POSServiceChargeType, isNotIncludeServiceCharge)
             If calPrice < transDetail.TransactionDiscountDetail.StaffOverPrice Then
                 Exit Sub
             End If
@@ -334,8 +334,8 @@ Partial Module CalculateDiscountModule
 
             Dim noRow As Integer = 0
             Dim manySQL As String
-            Dim cntMember As Decimal = -1
-            Dim cntTransactionID As String = ""
+            Dim remainDiscountAmount As Decimal = -1
+            Dim orderIDList As String = ""
 
             addOtherPromotion = False
 
@@ -350,27 +350,27 @@ Partial Module CalculateDiscountModule
                     ' the member path.
                     If transDetail.TransactionDiscountDetail.StaffDiscountAmountType = 0 Then
                         'Total Amount
-                        If cntMember = -1 Then
-                            cntMember = CType(promoDataTable.Rows(cnt).Item("DiscountAmount"), Decimal)
+                        If remainDiscountAmount = -1 Then
+                            remainDiscountAmount = CType(promoDataTable.Rows(cnt).Item("DiscountAmount"), Decimal)
                         End If
                         addOtherPromotion = True
                     ElseIf transDetail.TransactionDiscountDetail.StaffDiscountAmountType = 100 Then
                         'Product Amount
                         If promoDataTable.Rows(cnt).Item("AmountOrPercent") = 2 Then
-                            cntMember = (calPrice - (promoDataTable.Rows(cnt).Item("DiscountAmount") * productAmount))
-                            If cntMember < 0 Then
-                                cntMember = 0
+                            remainDiscountAmount = (calPrice - (promoDataTable.Rows(cnt).Item("DiscountAmount") * productAmount))
+                            If remainDiscountAmount < 0 Then
+                                remainDiscountAmount = 0
                             End If
                         Else
-                            cntMember = (promoDataTable.Rows(cnt).Item("DiscountAmount") * productAmount)
+                            remainDiscountAmount = (promoDataTable.Rows(cnt).Item("DiscountAmount") * productAmount)
                         End If
 
                     End If
 
-                    If cntMember = 0 Then
+                    If remainDiscountAmount = 0 Then
                         discountAmount = 0
-                    ElseIf promoDataTable.Rows(cnt).Item("CalculatePrice") > cntMember Then
-                        discountAmount = pRoMiSeUtil.pRoMiSeUtil.RoundingPrice(cntMember, FrontUtil.clsUtilData.POSEachDiscountRoundType, RoundTo.Baht, FrontUtil.clsUtilData.POSNoDigitForRoundingDecimal)
+                    ElseIf promoDataTable.Rows(cnt).Item("CalculatePrice") > remainDiscountAmount Then
+                        discountAmount = pRoMiSeUtil.pRoMiSeUtil.RoundingPrice(remainDiscountAmount, FrontUtil.clsUtilData.POSEachDiscountRoundType, RoundTo.Baht, FrontUtil.clsUtilData.POSNoDigitForRoundingDecimal)
                     Else
                         discountAmount = pRoMiSeUtil.pRoMiSeUtil.RoundingPrice(CType(promoDataTable.Rows(cnt).Item("CalculatePrice"), Decimal), FrontUtil.clsUtilData.POSEachDiscountRoundType, RoundTo.Baht, FrontUtil.clsUtilData.POSNoDigitForRoundingDecimal)
                     End If
@@ -391,7 +391,7 @@ Partial Module CalculateDiscountModule
 
                 End If
                 If addOtherPromotion = True Then
-                    cntMember = cntMember - discountAmount
+                    remainDiscountAmount = remainDiscountAmount - discountAmount
                 End If
 
                 If updateDiscountPriceViaOrderUpdateDiscountPriceCalculateTemp = False Then
@@ -408,7 +408,7 @@ Partial Module CalculateDiscountModule
                 End If
 
                 If transDetail.TransactionDiscountDetail.StaffAllowOtherPromo = 2 Then
-                    cntTransactionID = cntTransactionID & (promoDataTable.Rows(cnt).Item("OrderID") & ", ")
+                    orderIDList = orderIDList & (promoDataTable.Rows(cnt).Item("OrderID") & ", ")
                 End If
 
                 ' This uses the same flush rule: more than 300 detail rows, or the last row.
@@ -443,10 +443,10 @@ Partial Module CalculateDiscountModule
                     POSDiscountMySQL.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, 0, transDetail.TransactionID, transDetail.ComputerID, transOrderID, False)
 
                 Case 2
-                    If cntTransactionID <> "" Then
-                        cntTransactionID = Mid(cntTransactionID, 1, Len(cntTransactionID) - 2)
-                        POSDiscountMySQL.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, 0, transDetail.TransactionID, transDetail.ComputerID, cntTransactionID, False)
-                        cntTransactionID = ""
+                    If orderIDList <> "" Then
+                        orderIDList = Mid(orderIDList, 1, Len(orderIDList) - 2)
+                        POSDiscountMySQL.UpdateDiscountAllowInOrderCalculateTemp(clsVariable.POSDBUtil, clsVariable.POSConn, 0, transDetail.TransactionID, transDetail.ComputerID, orderIDList, False)
+                        orderIDList = ""
                     End If
             End Select
 

@@ -148,22 +148,22 @@ Partial Module CalculateDiscountModule
                             ' of 10.00 becomes 9.84.
                             tempPromotionAmount = dtb.Rows(i).Item("PricePromotionDiscount") + differentDiscountAmount
                             totalnNeedDiscount = dtb.Rows(i).Item("CalculatePrice") - differentDiscountAmount
-                            Dim valueEPP As Integer = 0
+                            Dim priceGroupID As Integer = 0
                             ' The price group comes from the promotion detail only when some
                             ' coupon price promotion has a nonzero UseAmount. Otherwise, or when
                             ' that lookup gives 0, the line's PromotionNPriceID is used.
                             For j = 0 To transDetail.TransactionDiscountDetail.CouponPricePromotionList.Count - 1
                                 If transDetail.TransactionDiscountDetail.CouponPricePromotionList(j).UseAmount <> 0 Then
-                                    valueEPP = GetPriceGroupIDInOrderPromotionDetailFrontForUpdatePriceDiscount(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, _
+                                    priceGroupID = GetPriceGroupIDInOrderPromotionDetailFrontForUpdatePriceDiscount(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, _
                                                            transDetail.ComputerID, dtb.Rows(i).Item("OrderID"), 2, 0)
                                     Exit For
                                 End If
                             Next
-                            If valueEPP = 0 Then valueEPP = dtb.Rows(i).Item("PromotionNPriceID")
+                            If priceGroupID = 0 Then priceGroupID = dtb.Rows(i).Item("PromotionNPriceID")
                             UpdatePriceNPromotionDiscount(clsVariable.POSDBUtil, clsVariable.POSConn, differentDiscountAmount, totalnNeedDiscount, _
                             transDetail.TransactionID, transDetail.ComputerID, dtb.Rows(i).Item("OrderID"), dtb.Rows(i).Item("DiscountAllow"))
                             UpdateDataInOrderPromotionDetailFront(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, dtb.Rows(i).Item("OrderID"), _
-                                         2, valueEPP, 0, tempPromotionAmount, totalnNeedDiscount)
+                                         2, priceGroupID, 0, tempPromotionAmount, totalnNeedDiscount)
                             Exit For
                         End If
                     Case DiscountType.Voucher

@@ -48,9 +48,9 @@ Partial Module CalculateDiscountModule
             Dim conditionPassed As Boolean
             'Check OverPrice
             If voucherDetail.OverPrice > 0 Then
-                Dim includeService As Short = PromotionFormat_Data.GetOverPriceIncludeServiceCharge(voucherDetail.VoucherPromotionProperty)
+                Dim isNotIncludeServiceCharge As Short = PromotionFormat_Data.GetOverPriceIncludeServiceCharge(voucherDetail.VoucherPromotionProperty)
 
-                Dim totalCalPrice As Decimal = GetCalculateTotalPrice(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, transOrderID, POSShopVAT, POSServiceCharge, POSServiceChargeType, includeService)
+                Dim totalCalPrice As Decimal = GetCalculateTotalPrice(clsVariable.POSDBUtil, clsVariable.POSConn, transDetail.TransactionID, transDetail.ComputerID, transOrderID, POSShopVAT, POSServiceCharge, POSServiceChargeType, isNotIncludeServiceCharge)
                 ' A spend exactly equal to OverPrice qualifies.
                 If totalCalPrice >= voucherDetail.OverPrice Then
                     conditionPassed = True

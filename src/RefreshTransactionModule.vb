@@ -203,12 +203,12 @@ Module RefreshTransactionModule
         SetSeatAndOrderGroupNoForOrderDataTable(clsVariable, transID, transComID, dtOrder)
 
         Dim i, j As Integer
-        Dim foodPrice, preVoucherFoodPrice, preNPromoFoodPrice As Decimal
+        Dim foodPrice, componentAmountRatio, preNPromoFoodPrice As Decimal
         Dim productName As String
         Dim vatable As Integer
         Dim comment As String
         Dim processStatus As Integer
-        Dim calDiscount As Boolean
+        Dim isProductInSetWithPrice As Boolean
         Dim submitDateTime As Date
         Dim productTotalPriceRoundingType As RoundType
 
@@ -232,12 +232,12 @@ Module RefreshTransactionModule
 
                         For j = 0 To rSelect.Length - 1
                             If dtOrder.Rows(i).Item("Amount") <> 0 Then
-                                preVoucherFoodPrice = CDec(rSelect(j).Item("Amount") / dtOrder.Rows(i).Item("Amount"))
-                                dtOrder.Rows(i).Item("Price") = dtOrder.Rows(i).Item("Price") + (rSelect(j).Item("Price") * (preVoucherFoodPrice))
-                                dtOrder.Rows(i).Item("RetailPrice") = dtOrder.Rows(i).Item("RetailPrice") + (rSelect(j).Item("RetailPrice") * preVoucherFoodPrice)
-                                dtOrder.Rows(i).Item("TotalPrice") = dtOrder.Rows(i).Item("TotalPrice") + (rSelect(j).Item("TotalPrice") * preVoucherFoodPrice)
+                                componentAmountRatio = CDec(rSelect(j).Item("Amount") / dtOrder.Rows(i).Item("Amount"))
+                                dtOrder.Rows(i).Item("Price") = dtOrder.Rows(i).Item("Price") + (rSelect(j).Item("Price") * (componentAmountRatio))
+                                dtOrder.Rows(i).Item("RetailPrice") = dtOrder.Rows(i).Item("RetailPrice") + (rSelect(j).Item("RetailPrice") * componentAmountRatio)
+                                dtOrder.Rows(i).Item("TotalPrice") = dtOrder.Rows(i).Item("TotalPrice") + (rSelect(j).Item("TotalPrice") * componentAmountRatio)
                                 ' A child with its own price is flagged so that it later gets
-                                ' calDiscount True.
+                                ' isProductInSetWithPrice True.
                                 If rSelect(j).Item("Price") <> 0 Then rSelect(j).Item("IsProductInSetWithPrice") = 1
                             End If
                         Next
@@ -322,20 +322,20 @@ Module RefreshTransactionModule
                     If dtOrder.Rows(i).Item("Price") <> 0 Then dtOrder.Rows(i).Item("IsProductInSetWithPrice") = 1
             End Select
 
-            ' calDiscount is True only for rows flagged 1. A null or any other value gives False.
+            ' isProductInSetWithPrice is True only for rows flagged 1. A null or any other value gives False.
             If IsDBNull(dtOrder.Rows(i).Item("IsProductInSetWithPrice")) = True Then
-                calDiscount = False
+                isProductInSetWithPrice = False
             ElseIf dtOrder.Rows(i).Item("IsProductInSetWithPrice") = 1 Then
-                calDiscount = True
+                isProductInSetWithPrice = True
             Else
-                calDiscount = False
+                isProductInSetWithPrice = False
             End If
 
             productTotalPriceRoundingType = SetRoundingTypeVariable(dtOrder.Rows(i).Item("ProductTotalPriceRoundingType"))
 
             ' The line total is unit price times amount, rounded by the product's own rounding
             ' type. Example: 12.50 × 3 = 37.50 before rounding.
-            Data_OrderDetail.AddOrderDetailDataIntoList(orderList, dtOrder.Rows(i).Item("OrderID"), dtOrder.Rows(i).Item("SplitNo"), dtOrder.Rows(i).Item("ProductID"), dtOrder.Rows(i).Item("ProductCode"), dtOrder.Rows(i).Item("ProductName"), dtOrder.Rows(i).Item("ProductScreenName"), dtOrder.Rows(i).Item("ProductName1"), dtOrder.Rows(i).Item("ProductName2"), dtOrder.Rows(i).Item("ProductName3"), dtOrder.Rows(i).Item("Amount"), RoundingPrice(foodPrice * dtOrder.Rows(i).Item("Amount"), productTotalPriceRoundingType, RoundTo.RoundTo01, POSNoDigitForRoundingDecimal), foodPrice, dtOrder.Rows(i).Item("RetailPrice"), comment, dtOrder.Rows(i).Item("OrderStatusID"), dtOrder.Rows(i).Item("VATType"), dtOrder.Rows(i).Item("AmountType"), dtOrder.Rows(i).Item("ProductSetType"), calDiscount, dtOrder.Rows(i).Item("HasServiceCharge"), dtOrder.Rows(i).Item("NoPrintBill"), dtOrder.Rows(i).Item("DiscountAllow"), dtOrder.Rows(i).Item("PromotionPriceID"), dtOrder.Rows(i).Item("PromotionNPriceID"), dtOrder.Rows(i).Item("IsParent"), dtOrder.Rows(i).Item("IsComment"), dtOrder.Rows(i).Item("IsCommentRequireAmount"), dtOrder.Rows(i).Item("OrderLinkID"), dtOrder.Rows(i).Item("SaleMode"), dtOrder.Rows(i).Item("StaffID"), dtOrder.Rows(i).Item("SeatName"), dtOrder.Rows(i).Item("OrderGroupID"), dtOrder.Rows(i).Item("OrderGroupShortName"), dtOrder.Rows(i).Item("OrderGroupName"), processStatus, submitDateTime, dtOrder.Rows(i).Item("SubRoomID"), productTotalPriceRoundingType, isAddAtBeginList)
+            Data_OrderDetail.AddOrderDetailDataIntoList(orderList, dtOrder.Rows(i).Item("OrderID"), dtOrder.Rows(i).Item("SplitNo"), dtOrder.Rows(i).Item("ProductID"), dtOrder.Rows(i).Item("ProductCode"), dtOrder.Rows(i).Item("ProductName"), dtOrder.Rows(i).Item("ProductScreenName"), dtOrder.Rows(i).Item("ProductName1"), dtOrder.Rows(i).Item("ProductName2"), dtOrder.Rows(i).Item("ProductName3"), dtOrder.Rows(i).Item("Amount"), RoundingPrice(foodPrice * dtOrder.Rows(i).Item("Amount"), productTotalPriceRoundingType, RoundTo.RoundTo01, POSNoDigitForRoundingDecimal), foodPrice, dtOrder.Rows(i).Item("RetailPrice"), comment, dtOrder.Rows(i).Item("OrderStatusID"), dtOrder.Rows(i).Item("VATType"), dtOrder.Rows(i).Item("AmountType"), dtOrder.Rows(i).Item("ProductSetType"), isProductInSetWithPrice, dtOrder.Rows(i).Item("HasServiceCharge"), dtOrder.Rows(i).Item("NoPrintBill"), dtOrder.Rows(i).Item("DiscountAllow"), dtOrder.Rows(i).Item("PromotionPriceID"), dtOrder.Rows(i).Item("PromotionNPriceID"), dtOrder.Rows(i).Item("IsParent"), dtOrder.Rows(i).Item("IsComment"), dtOrder.Rows(i).Item("IsCommentRequireAmount"), dtOrder.Rows(i).Item("OrderLinkID"), dtOrder.Rows(i).Item("SaleMode"), dtOrder.Rows(i).Item("StaffID"), dtOrder.Rows(i).Item("SeatName"), dtOrder.Rows(i).Item("OrderGroupID"), dtOrder.Rows(i).Item("OrderGroupShortName"), dtOrder.Rows(i).Item("OrderGroupName"), processStatus, submitDateTime, dtOrder.Rows(i).Item("SubRoomID"), productTotalPriceRoundingType, isAddAtBeginList)
         Next
 
     End Sub
@@ -570,7 +570,7 @@ Module RefreshTransactionModule
             End If
 
             ' Bonus entries take the stored total price, rounded, instead of price times amount.
-            ' They are added with calDiscount False and no parent, comment or link data.
+            ' They are added with isProductInSetWithPrice False and no parent, comment or link data.
             Data_OrderDetail.AddOrderDetailDataIntoList(transDetail.OrderList, dtPromoProduct.Rows(i).Item("OrderID"), dtPromoProduct.Rows(i).Item("SplitNo"), dtPromoProduct.Rows(i).Item("ProductID"), dtPromoProduct.Rows(i).Item("ProductCode"), dtPromoProduct.Rows(i).Item("ProductName"), dtPromoProduct.Rows(i).Item("ProductScreenName"), dtPromoProduct.Rows(i).Item("ProductName1"), dtPromoProduct.Rows(i).Item("ProductName2"), dtPromoProduct.Rows(i).Item("ProductName3"), dtPromoProduct.Rows(i).Item("Amount"), RoundingPrice(dtPromoProduct.Rows(i).Item("TotalPrice"), productTotalPriceRoundingType, RoundTo.RoundTo01, POSNoDigitForRoundingDecimal), dtPromoProduct.Rows(i).Item("Price"), dtPromoProduct.Rows(i).Item("RetailPrice"), str, dtPromoProduct.Rows(i).Item("OrderStatusID"), dtPromoProduct.Rows(i).Item("VATType"), dtPromoProduct.Rows(i).Item("AmountType"), dtPromoProduct.Rows(i).Item("ProductSetType"), False, dtPromoProduct.Rows(i).Item("HasServiceCharge"), dtPromoProduct.Rows(i).Item("NoPrintBill"), dtPromoProduct.Rows(i).Item("DiscountAllow"), dtPromoProduct.Rows(i).Item("PromotionPriceID"), dtPromoProduct.Rows(i).Item("PromotionNPriceID"), 0, 0, 0, 0, dtPromoProduct.Rows(i).Item("SaleMode"), dtPromoProduct.Rows(i).Item("StaffID"), seatName, dtPromoProduct.Rows(i).Item("OrderGroupID"), groupNoShortName, groupNoName, processStatus, submitDateTime, dtPromoProduct.Rows(i).Item("SubRoomID"), productTotalPriceRoundingType, POSDisplayOrderAtEndOfList = False)
         Next
 
