@@ -247,7 +247,7 @@ Partial Module CalculateDiscountModule
                     Dim amount As Integer = 1
                     For Each maxCVData As MaxNumberOfCouponVoucher_Data In maxCV
                         If maxCVData.CouponTypeID = discountData.CouponTypeID Then
-                            amount = CInt(maxCVData.TotalNo)
+                            amount = maxCVData.TotalNo
                             Exit For
                         End If
                     Next

@@ -324,7 +324,7 @@ Partial Module CalculateDiscountModule
                     transDetail.TransactionDiscountDetail.MemberPromotionProperty = CStr(dtPromotion.Rows(selectedPromotionIndex).Item("PromotionProperty"))
                 Catch ex As Exception
                     ' A null PromotionProperty is stored as "", while a read failure stores "0".
-                    transDetail.TransactionDiscountDetail.MemberPromotionProperty = CStr(0)
+                    transDetail.TransactionDiscountDetail.MemberPromotionProperty = "0"
                 End Try
 
                 transDetail.TransactionDiscountDetail.MemberPriceFromTime = CDate(dtPromotion.Rows(selectedPromotionIndex).Item("PriceFromTime"))
@@ -357,7 +357,7 @@ Partial Module CalculateDiscountModule
                     End If
                     transDetail.TransactionDiscountDetail.StaffPromotionProperty = CStr(dtPromotion.Rows(selectedPromotionIndex).Item("PromotionProperty"))
                 Catch ex As Exception
-                    transDetail.TransactionDiscountDetail.StaffPromotionProperty = CStr(0)
+                    transDetail.TransactionDiscountDetail.StaffPromotionProperty = "0"
                 End Try
 
                 transDetail.TransactionDiscountDetail.StaffPriceFromTime = CDate(dtPromotion.Rows(selectedPromotionIndex).Item("PriceFromTime"))

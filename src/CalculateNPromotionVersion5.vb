@@ -255,7 +255,7 @@ Module CalculateNPromotionVersion5
             Next
             ' Sums PromotionDiscountPrice over every line. It starts at 0 for each rebuilt list,
             ' so only this call's discounts are counted.
-            totalPromoDiscountPrice = CDec(0)
+            totalPromoDiscountPrice = 0D
             For i = 0 To arrayProductPromotionList.Count - 1
                 promoData = CType(arrayProductPromotionList.Item(i), CalculatePromotionVersion5_Data)
                 totalPromoDiscountPrice = totalPromoDiscountPrice + promoData.PromotionDiscountPrice
@@ -686,7 +686,7 @@ Module CalculateNPromotionVersion5
         Dim promoData As CalculatePromotionVersion5_Data
 
         bonusAmount = 0
-        eachProductTotalAmount = CDec(0)
+        eachProductTotalAmount = 0D
 
         ' Taken before the loop below marks any lines. Only bonus lines not yet marked processed
         ' are counted, so lines already deleted in this run drop out.
@@ -751,7 +751,7 @@ Module CalculateNPromotionVersion5
                                 End If
                             End If
                             promoProductID = promoData.ProductID
-                            eachProductTotalAmount = CDec(0)
+                            eachProductTotalAmount = 0D
                         End If
                         If promoData.ProductID = promoProductID Then
                             'ถ้ามีจำนวนเท่าเดิม ให้บวก ต่อยอดจำนวนสินค้าหรือราคาสินค้าไป

@@ -1124,7 +1124,7 @@ Public Class POSManageOrderModule
             saleMode = 1
         End If
 
-        Dim orderStatus As String = CStr(1) & "," & CStr(5)
+        Dim orderStatus As String = "1,5"
 
         ' Only orders in status 1 or 5 are kept from the given list before reprinting.
         changeOrderID = POSOrderMySQL.GetListOfOrderDetailID(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, changeOrderID, orderStatus)
