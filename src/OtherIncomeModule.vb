@@ -280,7 +280,7 @@ Friend Module OtherIncomeModule
         ' Percent charges are capped at 100%. For example, a base of 1,000 at 10% with an
         ' amount of 1 gives 100.
         If rOtherIncome("AmountOrPercent") = 1 Then
-            ' E1-121 add max 100 %
+            ' add max 100 %
             If otherIncomePrice > 100 Then
                 otherIncomePrice = 100
             End If
@@ -291,14 +291,14 @@ Friend Module OtherIncomeModule
             Else
                 defaultIncomeSummaryPrice = GetSummaryPriceForAddOtherIncome(transDetail, True)
             End If
-            ' E1-220 Get product price exclude VAT to calculate other income for case exclude VAT
+            ' Get product price exclude VAT to calculate other income for case exclude VAT
             If FrontUtil.clsUtilData.POSShopProperty("DisplayReceiptVATableType") = 2 Then
                 defaultIncomeSummaryPrice = pRoMiSeUtil.pRoMiSeUtil.CalculateProductPriceExcludeVATWithDecimalPosition(defaultIncomeSummaryPrice, FrontUtil.clsUtilData.POSShopVAT, FrontUtil.clsUtilData.POSNoDecimalDigitForCalculateVAT)
             End If
             otherIncomePrice = defaultIncomeSummaryPrice * otherIncomePercent / 100 * otherIncomeAmount
         Else
             otherIncomePercent = 0
-            'E122-49 -30000 (-30,000 ) after add new item for refund in No-Need
+            '-30000 (-30,000 ) after add new item for refund in No-Need
             If otherIncomePrice < 0 And rOtherIncome("IsDefaultIncome") = 0 Then
                 ' A negative fixed manual charge takes its price from the caller, or from a
                 ' prompt when none is given. That price replaces amount times price, and a
@@ -307,7 +307,7 @@ Friend Module OtherIncomeModule
                     Dim frm As New frmInsertProductPrice(clsVariable, frmInsertProductPrice.DisplayInsertFor.ForProductPrice, rOtherIncome("DisplayName"), 0)
                     frm.ShowDialog()
                     otherIncomePrice = frm.ProductPrice
-                    'E1-94 Check the cancel button to return the form customer / Serial / Add
+                    'Check the cancel button to return the form customer / Serial / Add
                     If otherIncomePrice = -1 Then
                         Return False
                     End If
@@ -315,13 +315,12 @@ Friend Module OtherIncomeModule
                     otherIncomePrice = otherIncomeAmountPrice
                 End If
             Else
-                ' E1-84 ?E4-36Q ItemQuantity
                 otherIncomePrice = otherIncomeAmount * otherIncomePrice
             End If
         End If
-        ' E1-77 Calculate other VAT income
+        ' Calculate other VAT income
         Dim otherIncomeVAT As Decimal
-        ' E1-117 Recalculate otherIncomeVAT when rounding
+        ' Recalculate otherIncomeVAT when rounding
         Select Case rOtherIncome("VATType")
             ' VAT type 2 adds VAT on top; for example, 100 at 7% gives 7.
             Case 2
@@ -334,7 +333,7 @@ Friend Module OtherIncomeModule
                 otherIncomeVAT = 0
         End Select
 
-        ' E1-92 Add Other Income too much if exists
+        ' Add Other Income too much if exists
         Dim isExistsIncome As Boolean = False
         Dim haveMoreIncome As Boolean = False
         ' Only the first entry of the same income type is matched. Without removal, its amount

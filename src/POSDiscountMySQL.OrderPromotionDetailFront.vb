@@ -344,7 +344,6 @@ Partial Class POSDiscountMySQL
     ''' status. UNION drops pairs that appear in both parts.
     ''' </summary>
     Public Shared Function GetPayByVoucherFromCouponVoucherNo(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, ByVal couponVoucherNo As String, ByVal notFromTransactionID As Integer, ByVal notFromComputerID As Integer) As DataTable
-        'Bug #99
         Dim transactionStatusStr As String = CStr(5) & ", " & CStr(8) & ", " & CStr(12) & ", " & CStr(13)
 
         Dim strSql = "Select pv.TransactionID, pv.ComputerID From OrderTransaction ot, PayByVoucher pv Where ot.ComputerID = pv.ComputerID AND ot.TransactionID = pv.TransactionID" & _
