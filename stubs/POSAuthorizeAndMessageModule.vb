@@ -46,9 +46,9 @@ Namespace POSAuthorizeAndMessageModule
                                                       ByVal showMessage As Boolean) As Boolean
             Dim args As New SqlArgs
             Dim dt As DataTable = SqlRun.Query(objCnn, Nothing,
-                "Select Count(*) As NoPermission From Staffs s Inner Join StaffPermission sp On sp.StaffRoleID = s.StaffRoleID " &
+                "Select Count(*) As PermissionCount From Staffs s Inner Join StaffPermission sp On sp.StaffRoleID = s.StaffRoleID " &
                 "Where s.StaffID = " & args.Add(staffID) & " And s.Deleted = 0 And sp.PermissionName = " & args.Add(permission.ToString()), args)
-            If CInt(dt.Rows(0)("NoPermission")) > 0 Then Return True
+            If CInt(dt.Rows(0)("PermissionCount")) > 0 Then Return True
             If showMessage Then MessageDialog(messageText, titleText, MessageBoxIcon.Exclamation)
             Return False
         End Function

@@ -295,7 +295,7 @@ Namespace POSDBSQLFront
                                 " (Select pp.ProductPrice From ProductPrice pp Where pp.ProductID = p.ProductID AND pp.SaleMode IN (" & args.Add(saleMode) & ", 1) AND pp.MainPrice = 1 " & _
                                 "   AND pp.FromDate <= " & d & " AND (pp.ToDate >= " & d & " OR pp.ToDate IS NULL) Order By (pp.SaleMode = 1), pp.FromDate DESC Limit 1) as ProductPrice " & _
                                 "From Products p, ProductDept pd, ProductGroup pg Where p.ProductDeptID = pd.ProductDeptID AND pd.ProductGroupID = pg.ProductGroupID " & _
-                                " AND p.SaleMode" & CInt(saleMode) & " = 1 AND p.Deleted = 0 AND pd.Deleted = 0 AND pg.Deleted = 0 AND (p.ProductExpireDateTime IS NULL OR p.ProductExpireDateTime >= " & d & ") " & _
+                                " AND p.SaleMode" & saleMode & " = 1 AND p.Deleted = 0 AND pd.Deleted = 0 AND pg.Deleted = 0 AND (p.ProductExpireDateTime IS NULL OR p.ProductExpireDateTime >= " & d & ") " & _
                                 ShopGroupCondition(objCnn, shopID, args)
             If displayParam <> "" Then sql &= " AND p.ProductSet IN " & args.AddList(displayParam) & " "
             Return sql
@@ -795,27 +795,27 @@ Namespace POSDBSQLFront
                 SqlRun.Execute(objCnn, objTrans, "Delete From " & table & " Where TransactionID = " & args.Add(transID) & " AND ComputerID = " & args.Add(transComID) & _
                                " AND OrderDetailID IN " & args.AddList(strOrderID), args)
             Next
-            Dim a2 As New SqlArgs
-            SqlRun.Execute(objCnn, objTrans, "Delete From OrderDetailPriceCalculateTemp Where TransactionID = " & a2.Add(transID) & " AND ComputerID = " & a2.Add(transComID) & _
-                           " AND OrderID IN " & a2.AddList(strOrderID), a2)
+            Dim calcTempArgs As New SqlArgs
+            SqlRun.Execute(objCnn, objTrans, "Delete From OrderDetailPriceCalculateTemp Where TransactionID = " & calcTempArgs.Add(transID) & " AND ComputerID = " & calcTempArgs.Add(transComID) & _
+                           " AND OrderID IN " & calcTempArgs.AddList(strOrderID), calcTempArgs)
             ' Comment lines of the deleted lines go with them.
-            Dim a3 As New SqlArgs
-            Dim t As String = a3.Add(transID)
-            Dim c As String = a3.Add(transComID)
-            Dim ids As String = a3.AddList(strOrderID)
+            Dim commentArgs As New SqlArgs
+            Dim t As String = commentArgs.Add(transID)
+            Dim c As String = commentArgs.Add(transComID)
+            Dim ids As String = commentArgs.AddList(strOrderID)
             Dim comments As DataTable = SqlRun.Query(objCnn, objTrans, "Select OrderDetailID From OrderCommentLinkFront Where TransactionID = " & t & " AND ComputerID = " & c & _
-                                                     " AND CommentForOrderID IN " & ids, a3)
+                                                     " AND CommentForOrderID IN " & ids, commentArgs)
             If comments.Rows.Count > 0 Then
                 Dim commentIDs As New List(Of String)
                 For Each r As DataRow In comments.Rows
                     commentIDs.Add(CStr(r("OrderDetailID")))
                 Next
-                Dim a4 As New SqlArgs
-                SqlRun.Execute(objCnn, objTrans, "Delete From OrderDetailFront Where TransactionID = " & a4.Add(transID) & " AND ComputerID = " & a4.Add(transComID) & _
-                               " AND OrderDetailID IN " & a4.AddList(String.Join(", ", commentIDs)), a4)
+                Dim commentLineArgs As New SqlArgs
+                SqlRun.Execute(objCnn, objTrans, "Delete From OrderDetailFront Where TransactionID = " & commentLineArgs.Add(transID) & " AND ComputerID = " & commentLineArgs.Add(transComID) & _
+                               " AND OrderDetailID IN " & commentLineArgs.AddList(String.Join(", ", commentIDs)), commentLineArgs)
             End If
             SqlRun.Execute(objCnn, objTrans, "Delete From OrderCommentLinkFront Where TransactionID = " & t & " AND ComputerID = " & c & " AND (CommentForOrderID IN " & ids & _
-                           " OR OrderDetailID IN " & ids & ")", a3)
+                           " OR OrderDetailID IN " & ids & ")", commentArgs)
         End Sub
 
         ''' <summary>

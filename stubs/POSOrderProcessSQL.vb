@@ -165,17 +165,17 @@ Namespace POSOrderProcessSQL
             If SqlRun.Query(objCnn, Nothing, "Select OrderDetailID From KDS_OrderProcessDetailFront" & key, args).Rows.Count = 0 Then Exit Sub
             SqlRun.Execute(objCnn, Nothing, "Drop Temporary Table If Exists MoveKDSProcessTemp", Nothing)
             SqlRun.Execute(objCnn, Nothing, "Create Temporary Table MoveKDSProcessTemp Select * From KDS_OrderProcessDetailFront" & key, args)
-            Dim a2 As New SqlArgs
-            Dim sql As String = "Update MoveKDSProcessTemp Set TransactionID = " & a2.Add(toTransID) & ", ComputerID = " & a2.Add(toComID) & ", OrderDetailID = " & a2.Add(toOrderID) & _
-                                ", TableID = " & a2.Add(toTableID) & ", Amount = " & a2.Add(moveAmount)
-            If isForSplitTransaction Then sql &= ", SplitName = " & a2.Add(toSplitName)
-            SqlRun.Execute(objCnn, Nothing, sql, a2)
+            Dim copyArgs As New SqlArgs
+            Dim sql As String = "Update MoveKDSProcessTemp Set TransactionID = " & copyArgs.Add(toTransID) & ", ComputerID = " & copyArgs.Add(toComID) & ", OrderDetailID = " & copyArgs.Add(toOrderID) & _
+                                ", TableID = " & copyArgs.Add(toTableID) & ", Amount = " & copyArgs.Add(moveAmount)
+            If isForSplitTransaction Then sql &= ", SplitName = " & copyArgs.Add(toSplitName)
+            SqlRun.Execute(objCnn, Nothing, sql, copyArgs)
             SqlRun.Execute(objCnn, Nothing, "Insert INTO KDS_OrderProcessDetailFront Select * From MoveKDSProcessTemp", Nothing)
             SqlRun.Execute(objCnn, Nothing, "Drop Temporary Table If Exists MoveKDSProcessTemp", Nothing)
-            Dim a3 As New SqlArgs
-            sql = "Update KDS_OrderProcessDetailFront Set Amount = Amount - " & a3.Add(moveAmount)
-            If isForSplitTransaction Then sql &= ", SplitName = " & a3.Add(fromSplitName)
-            SqlRun.Execute(objCnn, Nothing, sql & " Where TransactionID = " & a3.Add(fromTransID) & " AND ComputerID = " & a3.Add(fromComID) & " AND OrderDetailID = " & a3.Add(fromOrderID), a3)
+            Dim sourceArgs As New SqlArgs
+            sql = "Update KDS_OrderProcessDetailFront Set Amount = Amount - " & sourceArgs.Add(moveAmount)
+            If isForSplitTransaction Then sql &= ", SplitName = " & sourceArgs.Add(fromSplitName)
+            SqlRun.Execute(objCnn, Nothing, sql & " Where TransactionID = " & sourceArgs.Add(fromTransID) & " AND ComputerID = " & sourceArgs.Add(fromComID) & " AND OrderDetailID = " & sourceArgs.Add(fromOrderID), sourceArgs)
             SqlRun.Execute(objCnn, Nothing, "Delete From KDS_OrderProcessDetailFront" & key & " AND Amount <= 0", args)
         End Sub
 

@@ -254,7 +254,7 @@ Namespace POSTypeClass
 
     ''' <summary>Out-of-stock handling of the shop (POSOutOfStockType).</summary>
     Public Enum OutOfStockProduct
-        ''' <summary>Stock counts down (AddEditDeleteModule.4 tests type 1).</summary>
+        ''' <summary>Stock counts down (the edit-amount stock check tests type 1).</summary>
         CountDownStock = 1
         CountDown = 1
         OutOfStockCountDown = 1

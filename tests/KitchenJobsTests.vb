@@ -210,12 +210,12 @@ Public Class KitchenJobsTests
         ' The checker system's process rows at table 3001: here the coffee waits and the tea is done;
         ' at the other bill of the table the tea waits and the coffee is done.
         Dim processID As Integer = 3000 + fe.Trans.TransactionID * 4
-        Dim process = Sub(trans As FrontEnd, orderID As Integer, amount As Integer, status As Integer, finish As String)
+        Dim process = Sub(bill As FrontEnd, orderID As Integer, amount As Integer, status As Integer, finish As String)
                           processID += 1
                           db.DBUtil.sqlExecute("INSERT INTO OrderProcessDetailFront(ProcessID, ProductLevelID, OrderDate, TransactionID, ComputerID, OrderDetailID, TableID, " &
                                                "ProductAmount, ProcessStatus, SubmitOrderDateTime, FinishDateTime) VALUES (" & processID & ", 1, CURDATE(), " &
-                                               trans.Trans.TransactionID & ", 2, " & orderID & ", 3001, " & amount & ", " & status & ", NOW(), " & finish & ")", db.Conn)
-                          db.DBUtil.sqlExecute("UPDATE OrderDetailFront SET ProcessID = " & processID & " WHERE TransactionID = " & trans.Trans.TransactionID &
+                                               bill.Trans.TransactionID & ", 2, " & orderID & ", 3001, " & amount & ", " & status & ", NOW(), " & finish & ")", db.Conn)
+                          db.DBUtil.sqlExecute("UPDATE OrderDetailFront SET ProcessID = " & processID & " WHERE TransactionID = " & bill.Trans.TransactionID &
                                                " AND ComputerID = 2 AND OrderDetailID = " & orderID, db.Conn)
                       End Sub
         process(fe, ids(0), 2, 0, "NULL")
