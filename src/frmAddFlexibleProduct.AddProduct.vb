@@ -24,15 +24,15 @@ Partial Friend Class frmAddFlexibleProduct
     Private Sub xcmdAddProduct_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles xcmdProduct1.Click, xcmdProduct2.Click, xcmdProduct3.Click, xcmdProduct4.Click, xcmdProduct5.Click, xcmdProduct6.Click, xcmdProduct7.Click, xcmdProduct8.Click, xcmdProduct9.Click, xcmdProduct10.Click, xcmdProduct21.Click, xcmdProduct22.Click, xcmdProduct23.Click, xcmdProduct24.Click, xcmdProduct25.Click, xcmdProduct16.Click, xcmdProduct17.Click, xcmdProduct18.Click, xcmdProduct19.Click, xcmdProduct20.Click, xcmdProduct11.Click, xcmdProduct12.Click, xcmdProduct13.Click, xcmdProduct14.Click, xcmdProduct15.Click, xcmdProduct36.Click, xcmdProduct37.Click, xcmdProduct38.Click, xcmdProduct39.Click, xcmdProduct40.Click, xcmdProduct31.Click, xcmdProduct32.Click, xcmdProduct33.Click, xcmdProduct34.Click, xcmdProduct35.Click, xcmdProduct26.Click, xcmdProduct27.Click, xcmdProduct28.Click, xcmdProduct29.Click, xcmdProduct30.Click, xcmdProduct61.Click, xcmdProduct62.Click, xcmdProduct63.Click, xcmdProduct64.Click, xcmdProduct65.Click, xcmdProduct56.Click, xcmdProduct57.Click, xcmdProduct58.Click, xcmdProduct59.Click, xcmdProduct60.Click, xcmdProduct51.Click, xcmdProduct52.Click, xcmdProduct53.Click, xcmdProduct54.Click, xcmdProduct55.Click, xcmdProduct46.Click, xcmdProduct47.Click, xcmdProduct48.Click, xcmdProduct49.Click, xcmdProduct50.Click, xcmdProduct41.Click, xcmdProduct42.Click, xcmdProduct43.Click, xcmdProduct44.Click, xcmdProduct45.Click, xcmdProduct66.Click, xcmdProduct67.Click, xcmdProduct68.Click
         Dim currentGroupFlex As GroupOfFlexible_Data = groupOfFlexibleSetList(currentFlexibleSetIndex)
         Dim addAmount As Integer
-        Dim retailPrice As Integer
-        Dim rePricePerAmount As Integer
+        Dim addAmountInFlexible As Integer
+        Dim amountInFlexiblePerUnit As Integer
         Dim updateFlag As Boolean
         Dim hasServiceCharge As Integer
 
         Dim groupOfCurrentFlex As Integer = -1
         Dim i As Integer
-        Dim picture As Object
-        Dim setPGroupIDForOrder As Integer
+        Dim productSet As Object
+        Dim newOrderStatus As Integer
         Dim validAddProductAmount As Boolean
 
         ' A group with RequireAmount <= 0 has no limit and can always take more products.
@@ -43,13 +43,13 @@ Partial Friend Class frmAddFlexibleProduct
 
         groupOfCurrentFlex = currentGroupFlex.PGroupID
 
-        ' Only ProductSet values 0 and 1 add a line. For any other value retailPrice stays 0, so
+        ' Only ProductSet values 0 and 1 add a line. For any other value addAmountInFlexible stays 0, so
         ' the amounts below change by zero.
-        picture = dtProductInFlexibleSet.Rows(sender.Tag)("ProductSet")
+        productSet = dtProductInFlexibleSet.Rows(sender.Tag)("ProductSet")
         'product same, if is for sale and choice only do add amount
         'product different, check if is new product then do insert data in listview and datatable
         'if is exist product (that mean already have order before the time that user login)then do update amount and add new row
-        If picture = 0 OrElse picture = 1 Then
+        If productSet = 0 OrElse productSet = 1 Then
             updateFlag = False
 
             If FrontUtil.clsUtilData.POSCheckProductCanOrderTogetherFeature Then
@@ -57,10 +57,10 @@ Partial Friend Class frmAddFlexibleProduct
                 If CheckProductInFlexibleCanOrderTogether(sender.tag) = False Then Exit Sub
             End If
 
-            ' The add amount, the group amount (retailPrice) and the per-unit value used below
+            ' The add amount, the group amount (addAmountInFlexible) and the per-unit value used below
             ' come only from this call, because nothing else in this handler assigns them. If it
             ' returns False, nothing is added.
-            validAddProductAmount = CheckAndGetValidAddProductAmount(currentGroupFlex, sender.Tag, addAmount, retailPrice, rePricePerAmount)
+            validAddProductAmount = CheckAndGetValidAddProductAmount(currentGroupFlex, sender.Tag, addAmount, addAmountInFlexible, amountInFlexiblePerUnit)
             If validAddProductAmount = False Then Exit Sub
 
 
@@ -183,15 +183,15 @@ Partial Friend Class frmAddFlexibleProduct
                 Select Case FrontUtil.clsUtilData.POSCurrentInterface
                     Case ShopType.OrderMode
                         If FrontUtil.clsUtilData.POSComputerProperty("PrintToKitchen") = 1 Then
-                            setPGroupIDForOrder = OrderDetailStatus.Printed
+                            newOrderStatus = OrderDetailStatus.Printed
                         Else
-                            setPGroupIDForOrder = OrderDetailStatus.NewStatus
+                            newOrderStatus = OrderDetailStatus.NewStatus
                         End If
                     Case ShopType.CounterMode, ShopType.DepositMode
                         If FrontUtil.clsUtilData.POSComputerProperty("PrintToKitchen") = 1 Then
-                            setPGroupIDForOrder = OrderDetailStatus.Printed
+                            newOrderStatus = OrderDetailStatus.Printed
                         Else
-                            setPGroupIDForOrder = OrderDetailStatus.NewStatus
+                            newOrderStatus = OrderDetailStatus.NewStatus
                         End If
                 End Select
 
@@ -208,7 +208,7 @@ Partial Friend Class frmAddFlexibleProduct
                     InsertFlexibleDataIntoListViewAndDataTable(dtProductInFlexibleSet.Rows(sender.Tag)("ProductCode"), _
                                                               dtProductInFlexibleSet.Rows(sender.Tag)("ProductName"), _
                                                               addAmount, _
-                                                              rePricePerAmount, _
+                                                              amountInFlexiblePerUnit, _
                                                               currentFlexibleSetIndex + 1, _
                                                               dtProductInFlexibleSet.Rows(sender.Tag)("ProductID"), _
                                                               clsPriceProduct.SalePrice, _
@@ -223,7 +223,7 @@ Partial Friend Class frmAddFlexibleProduct
                                                              dtProductInFlexibleSet.Rows(sender.Tag)("ProductSet"), _
                                                              -1, _
                                                              groupOfCurrentFlex, _
-                                                             setPGroupIDForOrder, currentGroupFlex.RequireAmount)
+                                                             newOrderStatus, currentGroupFlex.RequireAmount)
 
                 Else
                     'special case for move amount that will insert for each amount
@@ -231,7 +231,7 @@ Partial Friend Class frmAddFlexibleProduct
                         InsertFlexibleDataIntoListViewAndDataTable(dtProductInFlexibleSet.Rows(sender.Tag)("ProductCode"), _
                                                           dtProductInFlexibleSet.Rows(sender.Tag)("ProductName"), _
                                                           1, _
-                                                          rePricePerAmount, _
+                                                          amountInFlexiblePerUnit, _
                                                           currentFlexibleSetIndex + 1, _
                                                           dtProductInFlexibleSet.Rows(sender.Tag)("ProductID"), _
                                                           clsPriceProduct.SalePrice, _
@@ -246,7 +246,7 @@ Partial Friend Class frmAddFlexibleProduct
                                                          dtProductInFlexibleSet.Rows(sender.Tag)("ProductSet"), _
                                                          -1, _
                                                          groupOfCurrentFlex, _
-                                                         setPGroupIDForOrder, currentGroupFlex.RequireAmount)
+                                                         newOrderStatus, currentGroupFlex.RequireAmount)
 
                     Next
                 End If
@@ -256,14 +256,14 @@ Partial Friend Class frmAddFlexibleProduct
 
         ' The displayed value is worked out before CurrentAddAmount is updated below, so both show
         ' the same total.
-        txtInputAmount.Text = Format(currentGroupFlex.CurrentAddAmount + retailPrice, FrontUtil.clsUtilData.StringFormat_Amount)
+        txtInputAmount.Text = Format(currentGroupFlex.CurrentAddAmount + addAmountInFlexible, FrontUtil.clsUtilData.StringFormat_Amount)
 
-        currentGroupFlex.CurrentAddAmount = currentGroupFlex.CurrentAddAmount + retailPrice
+        currentGroupFlex.CurrentAddAmount = currentGroupFlex.CurrentAddAmount + addAmountInFlexible
 
         'Move to next flexible group when already add enough amount by user
 
         If currentGroupFlex.RequireAmount > 0 Then
-            txtAmountLeft.Text = CInt(txtAmountLeft.Text) - retailPrice
+            txtAmountLeft.Text = CInt(txtAmountLeft.Text) - addAmountInFlexible
 
             ' The last group never advances automatically, and neither does a group with no
             ' required amount, because this block only runs for RequireAmount > 0.
@@ -295,7 +295,7 @@ Partial Friend Class frmAddFlexibleProduct
 
             ' Only limited groups count toward the form total. A group with no limit passes 0, so
             ' it can never hold back or enable OK.
-            UpdateTotalAddAmountLeft(retailPrice)
+            UpdateTotalAddAmountLeft(addAmountInFlexible)
         Else
             UpdateTotalAddAmountLeft(0)
         End If

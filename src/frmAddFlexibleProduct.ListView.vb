@@ -129,16 +129,16 @@ Partial Friend Class frmAddFlexibleProduct
     Private Sub InitialGroupOfFlexibleProduct()
         Dim groupOfFlexDT As DataTable
         Dim i As Integer
-        Dim x As Decimal
+        Dim groupCurrentAddAmount As Decimal
         Dim amount As Decimal
         Dim printStartFrom As Integer
         Dim FlexibleProductTable As DataTable
         Dim j As Integer
-        Dim k As Integer
+        Dim groupRequireAmount As Integer
         Dim priceAndPromotion As ProductPriceAndPromotion_Data
         Dim inputBox As frmInsertProductPrice
-        Dim insertToErrorDetail, echo2 As String
-        Dim statusInOrderDetail As Integer
+        Dim insertToErrorDetail, errorDetailText As String
+        Dim hasServiceCharge As Integer
         Dim buttonProduct As MyXPButton.MyXPButton
         Dim useSet3ForBRAROLIO As Boolean
 
@@ -227,7 +227,7 @@ Partial Friend Class frmAddFlexibleProduct
                                             priceAndPromotion.DiscountAllow = 0
                                             priceAndPromotion.PromotionPriceID = 0
                                             priceAndPromotion.PromotionNPriceID = 0
-                                            statusInOrderDetail = 0 'OrderStatus Normal
+                                            hasServiceCharge = 0
                                         Case 1  'Insert Product Price in Flexible Table
                                             ' Price and promotion come from the normal pricing
                                             ' rules, with the flexible price passed in as the
@@ -237,10 +237,7 @@ Partial Friend Class frmAddFlexibleProduct
                                                                                 _addSaleMode, priceAndPromotion.RetailPrice, _
                                                                                 _transDetail.OpenTime, POSProductPriceRoundType, False)
 
-                                            ' HasServiceCharge is carried in statusInOrderDetail
-                                            ' and passed in the same slot that the edit path fills
-                                            ' from HasServiceCharge.
-                                            statusInOrderDetail = FlexibleProductTable.Rows(j).Item("HasServiceCharge")
+                                            hasServiceCharge = FlexibleProductTable.Rows(j).Item("HasServiceCharge")
 
                                             insertToErrorDetail = "Product In Flexible Product Include Price : " & _
                                                 "TransactionID = " & _transDetail.TransactionID & _
@@ -262,16 +259,16 @@ Partial Friend Class frmAddFlexibleProduct
                                             priceAndPromotion.DiscountAllow = 0
                                             priceAndPromotion.PromotionPriceID = 0
                                             priceAndPromotion.PromotionNPriceID = 0
-                                            statusInOrderDetail = 0 'OrderStatus Normal
+                                            hasServiceCharge = 0
 
-                                            echo2 = "Product In Flexible Product Include Price : " & _
+                                            errorDetailText = "Product In Flexible Product Include Price : " & _
                                                 "TransactionID = " & _transDetail.TransactionID & _
                                                 ", ComputerID = " & _transDetail.ComputerID & _
                                                 ", Product In Flex ID = " & FlexibleProductTable.Rows(j).Item("ProductID") & _
                                                 ", Flexible ProductID = " & _flexProductID & _
                                                 " Product Price = 0, PromotionPriceID = 0" & _
                                                 ", FlexibleProductIncludePrice = " & FlexibleProductTable.Rows(j).Item("FlexibleIncludePrice")
-                                            POSUtilSQL.InsertErrorDetail(clsVariable.POSDBUtil, clsVariable.POSConn, echo2)
+                                            POSUtilSQL.InsertErrorDetail(clsVariable.POSDBUtil, clsVariable.POSConn, errorDetailText)
                                     End Select
 
                                     ' printStartFrom is 2 when this computer prints to the
@@ -317,7 +314,7 @@ Partial Friend Class frmAddFlexibleProduct
                                                 groupOfFlexDT.Rows(i).Item("SetGroupNo"), FlexibleProductTable.Rows(j).Item("ProductID"),
                                                 priceAndPromotion.SalePrice, priceAndPromotion.RetailPrice, priceAndPromotion.MinimumPrice,
                                                 priceAndPromotion.DiscountAllow, priceAndPromotion.PromotionPriceID,
-                                                priceAndPromotion.PromotionNPriceID, statusInOrderDetail, FlexibleProductTable.Rows(j).Item("VATType"),
+                                                priceAndPromotion.PromotionNPriceID, hasServiceCharge, FlexibleProductTable.Rows(j).Item("VATType"),
                                                 FlexibleProductTable.Rows(j).Item("PrinterID"), FlexibleProductTable.Rows(j).Item("ProductSet"),
                                                 -1, groupOfFlexDT.Rows(i).Item("PGroupID"), printStartFrom, 0)
 
@@ -330,30 +327,30 @@ Partial Friend Class frmAddFlexibleProduct
                     If IsDBNull(groupOfFlexDT.Rows(i).Item("SetGroupName")) Then groupOfFlexDT.Rows(i).Item("SetGroupName") = groupOfFlexDT.Rows(i).Item("SetGroupNo")
                     Select Case _addFlexibleType
                         Case FlexibleAddProductType.NormalFlexible
-                            k = groupOfFlexDT.Rows(i).Item("RequireAddAmountForProduct")
+                            groupRequireAmount = groupOfFlexDT.Rows(i).Item("RequireAddAmountForProduct")
                         Case FlexibleAddProductType.BuffetProduct
-                            k = groupOfFlexDT.Rows(i).Item("RequireAddAmountForProduct")
+                            groupRequireAmount = groupOfFlexDT.Rows(i).Item("RequireAddAmountForProduct")
                         Case FlexibleAddProductType.NotAddFlexibleAsCopyOfAddAmount
                             ' The group's requirement is scaled by the add amount: 2 per set with
                             ' _addProductAmount 3 needs 6 picks.
-                            k = groupOfFlexDT.Rows(i).Item("RequireAddAmountForProduct") * _addProductAmount
+                            groupRequireAmount = groupOfFlexDT.Rows(i).Item("RequireAddAmountForProduct") * _addProductAmount
                     End Select
 
                     ' Only non-negative requirements count toward the picks still needed, so a
                     ' group with -1 never blocks the add button. A new order starts the last
-                    ' argument at 0. When editing it starts at k, so the group counts as already
+                    ' argument at 0. When editing it starts at groupRequireAmount, so the group counts as already
                     ' filled.
                     If _updateOrderDetailID = -1 Then
                         ' Insert into Flexible Group
-                        If k >= 0 Then totalAddAmountProductLeft = totalAddAmountProductLeft + k
-                        x = 0
+                        If groupRequireAmount >= 0 Then totalAddAmountProductLeft = totalAddAmountProductLeft + groupRequireAmount
+                        groupCurrentAddAmount = 0
                     Else
-                        x = k
+                        groupCurrentAddAmount = groupRequireAmount
                     End If
 
                     groupOfFlexibleSetList.Add(GroupOfFlexible_Data.NewGroupOfFlexibleProduct(groupOfFlexDT.Rows(i).Item("SetGroupName"),
                                    groupOfFlexDT.Rows(i).Item("PGroupID"), groupOfFlexDT.Rows(i).Item("SetGroupNo"),
-                                   groupOfFlexDT.Rows(i).Item("SaleMode"), k, x))
+                                   groupOfFlexDT.Rows(i).Item("SaleMode"), groupRequireAmount, groupCurrentAddAmount))
             End Select
         Next i
 
