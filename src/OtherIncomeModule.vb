@@ -358,12 +358,12 @@ Friend Module OtherIncomeModule
         ' Server time is used so every terminal stamps the same clock.
         Dim voidDateTimeStr As String = FormatDateTimeForMySQL(GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn))
         ' Detail writes share this transaction and commit or roll back together.
-        Dim mConn As MySqlTransaction = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
+        Dim incomeTrans As MySqlTransaction = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
         Dim newIncome As Boolean
         Try
             If isExistsIncome Then
                 ' Deleting first lets the same IncomeID be inserted again below.
-                OtherIncomeSQL.DeleteOtherIncomeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, mConn, transDetail.TransactionID, transDetail.ComputerID, newOtherID)
+                OtherIncomeSQL.DeleteOtherIncomeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, incomeTrans, transDetail.TransactionID, transDetail.ComputerID, newOtherID)
                 otherIncomeList.RemoveAt(indexInList)
             End If
             If haveMoreIncome Then
@@ -372,10 +372,10 @@ Friend Module OtherIncomeModule
                 curIncome.IncomePrice += otherIncomePrice
                 curIncome.IncomeVAT += otherIncomeVAT
                 curIncome.IncomeAmount = otherIncomeAmount
-                OtherIncomeSQL.UpdateIncomePriceInOtherIncomeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, mConn, FrontUtil.clsUtilData.dtOtherIncomeField, _
+                OtherIncomeSQL.UpdateIncomePriceInOtherIncomeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, incomeTrans, FrontUtil.clsUtilData.dtOtherIncomeField, _
                     transDetail.TransactionID, transDetail.ComputerID, curIncome.IncomeID, curIncome.IncomeAmount, curIncome.IncomePrice, curIncome.IncomeVAT, "", 1, voidDateTimeStr)
             Else
-                OtherIncomeSQL.InsertOtherIncomeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, mConn, FrontUtil.clsUtilData.dtOtherIncomeField, transDetail.TransactionID, _
+                OtherIncomeSQL.InsertOtherIncomeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, incomeTrans, FrontUtil.clsUtilData.dtOtherIncomeField, transDetail.TransactionID, _
                     transDetail.ComputerID, newOtherID, rOtherIncome("IncomeTypeID"), otherIncomeAmount, _
                     otherIncomePrice, otherIncomeVAT, rOtherIncome("VATType"), otherIncomePercent, "", 1, voidDateTimeStr)
                 ' Null text is replaced in the passed row itself, not in a copy.
@@ -401,9 +401,9 @@ Friend Module OtherIncomeModule
                 indexInList = -1
             End If
 
-            mConn.Commit()
+            incomeTrans.Commit()
         Catch ex As Exception
-            mConn.Rollback()
+            incomeTrans.Rollback()
             POSFrontAuthorizeAndMessage.MessageDialog(ex.ToString, "Error When Add/ Update Other Income", MessageBoxIcon.Error)
             Return False
         End Try
@@ -434,16 +434,16 @@ Friend Module OtherIncomeModule
     Friend Sub AddOtherIncomeForPayment(ByVal clsVariable As ClassGlobalVariable, ByVal transDetail As Data_TransactionDetail)
         Dim hasInsertNewOtherIncome As Boolean = False
         Dim startTime As String
-        Dim transConn As MySqlTransaction
+        Dim incomeTrans As MySqlTransaction
         Dim newOtherIncomeID As Integer
         Dim curIncome As Data_OtherIncome
         startTime = FormatDateTimeForMySQL(GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn))
-        transConn = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
+        incomeTrans = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
         Try
             For Each curIncome In transDetail.OtherIncomeList
                 If curIncome.IncomeID = -1 Then
                     newOtherIncomeID = Data_OtherIncome.GetNewIncomeID(transDetail.OtherIncomeList)
-                    OtherIncomeSQL.InsertOtherIncomeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transConn, FrontUtil.clsUtilData.dtOtherIncomeField, transDetail.TransactionID, _
+                    OtherIncomeSQL.InsertOtherIncomeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, incomeTrans, FrontUtil.clsUtilData.dtOtherIncomeField, transDetail.TransactionID, _
                                                        transDetail.ComputerID, newOtherIncomeID, curIncome.IncomeTypeID, _
                                                        curIncome.IncomeAmount, curIncome.IncomePrice, _
                                                        curIncome.IncomeVAT, curIncome.VATType, _
@@ -454,9 +454,9 @@ Friend Module OtherIncomeModule
                     hasInsertNewOtherIncome = True
                 End If
             Next
-            transConn.Commit()
+            incomeTrans.Commit()
         Catch ex As Exception
-            transConn.Rollback()
+            incomeTrans.Rollback()
             POSFrontAuthorizeAndMessage.MessageDialog(ex.ToString, "Error When Add/ Update Other Income", MessageBoxIcon.Error)
             Exit Sub
         End Try

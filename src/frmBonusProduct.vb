@@ -323,17 +323,17 @@ Friend Class frmBonusProduct
         Dim k As Integer
 
         Dim addAmount As Decimal
-        Dim i, j As Integer
-        i = CInt(dtBonusProduct.Rows(bonusIndex).Item("ProductID"))
-        j = CInt(dtBonusProduct.Rows(bonusIndex).Item("ProductSet"))
+        Dim productID, productSetType As Integer
+        productID = CInt(dtBonusProduct.Rows(bonusIndex).Item("ProductID"))
+        productSetType = CInt(dtBonusProduct.Rows(bonusIndex).Item("ProductSet"))
         '--------------------------------------------------------------------------------
         'ถ้าสินค้าเป็น หมวดหมู่ ให้ใส่จำนวนที่จะเพิ่มลงไปในรายการ
         '--------------------------------------------------------------------------------
         Dim FormEnterProductAmount As frmAddProductAmount
         Dim errMsg As String
         ' Only ProductSet 5 asks for a quantity; every other type adds one unit.
-        If j = 5 Then
-            FormEnterProductAmount = New frmAddProductAmount(clsVariable, CStr(dtBonusProduct.Rows(bonusIndex).Item("ProductName")), i)
+        If productSetType = 5 Then
+            FormEnterProductAmount = New frmAddProductAmount(clsVariable, CStr(dtBonusProduct.Rows(bonusIndex).Item("ProductName")), productID)
             FormEnterProductAmount.ShowDialog()
 
             '--- Check User insert Enter Product Amount
@@ -355,7 +355,7 @@ Friend Class frmBonusProduct
 
         ' Types 3 and 4 always get a new row. Other types merge into an existing row with the same
         ' ProductID only when POSAmountWhenAddOrderType is NotAddNewRow.
-        Select Case j
+        Select Case productSetType
             Case 3
             Case 4
                 '--------------------------------------------------------------------------------
@@ -366,7 +366,7 @@ Friend Class frmBonusProduct
                 If clsUtilData.POSAmountWhenAddOrderType = clsUtilData.AddAmountOrderType.NotAddNewRow Then
                     For k = 0 To bonusProductDataInListview.Count - 1
                         bonusProductData = bonusProductDataInListview(k)
-                        If bonusProductData.ProductID = i Then
+                        If bonusProductData.ProductID = productID Then
                             isDuplicateProduct = True
                             bonusProductData.ProductAmount += addAmount
                             ' Row k of the table and entry k of bonusProductDataInListview
@@ -388,12 +388,12 @@ Friend Class frmBonusProduct
         '--------------------------------------------------------------------------------
 
         If isDuplicateProduct = False Then
-            dtSalePrice = POSProductSQL.GetProductMainPrice(clsVariable.POSDBUtil, clsVariable.POSConn, i, _promotionSaleMode, FormatDateForMySQL(_transactionSaleDate))
+            dtSalePrice = POSProductSQL.GetProductMainPrice(clsVariable.POSDBUtil, clsVariable.POSConn, productID, _promotionSaleMode, FormatDateForMySQL(_transactionSaleDate))
 
             ' Falls back to sale mode 1 when the promotion's mode has no price. The constructor
             ' sets _promotionSaleMode to 1, so this runs only if that changes.
             If dtSalePrice.Rows.Count = 0 And _promotionSaleMode <> 1 Then
-                dtSalePrice = POSProductSQL.GetProductMainPrice(clsVariable.POSDBUtil, clsVariable.POSConn, i, 1, FormatDateForMySQL(_transactionSaleDate))
+                dtSalePrice = POSProductSQL.GetProductMainPrice(clsVariable.POSDBUtil, clsVariable.POSConn, productID, 1, FormatDateForMySQL(_transactionSaleDate))
             End If
 
             If dtSalePrice.Rows.Count = 0 Then
@@ -407,9 +407,9 @@ Friend Class frmBonusProduct
                 ' A price of -1 from the lookup means no fixed price. Packages (ProductSet 4) are
                 ' priced from their contents, and other types ask the cashier.
                 If bonusProductSalePrice = -1 Then
-                    Select Case j
+                    Select Case productSetType
                         Case 4
-                            bonusProductSalePrice = ReturnPriceOfAutoCalculatePackageProduct(i, FormatDateForMySQL(_transactionSaleDate))
+                            bonusProductSalePrice = ReturnPriceOfAutoCalculatePackageProduct(productID, FormatDateForMySQL(_transactionSaleDate))
                         Case Else
                             Dim frmEnterProductPrice As New frmInsertProductPrice(clsVariable, frmInsertProductPrice.DisplayInsertFor.ForProductPrice, "", 0)
                             frmEnterProductPrice.ShowDialog()
@@ -456,7 +456,7 @@ Friend Class frmBonusProduct
             Dim SubRoomID As Integer
             Dim ProductDurationTime As Integer
             Dim ProductStartTime As Date
-            Select Case j
+            Select Case productSetType
                 Case 3
                     StaffID = 0
                     RoomID = 0
@@ -484,7 +484,7 @@ Friend Class frmBonusProduct
                         dtBonusProduct.Rows(bonusIndex).Item("ProductName"), addAmount, _
                         bonusProductSalePrice, bonusProductRetailPrice)
 
-            Call InsertDataIntoBonusProductList(i, dtBonusProduct.Rows(bonusIndex).Item("ProductName"), addAmount, bonusProductSalePrice, bonusProductRetailPrice, dtBonusProduct.Rows(bonusIndex).Item("VATType"), j, StaffID, RoomID, SubRoomID, ProductStartTime, ProductDurationTime, StaffQueueNoInList, CDec(0), CDec(0), 0, CInt(dtBonusProduct.Rows(bonusIndex).Item("HasServiceCharge")), CStr(dtBonusProduct.Rows(bonusIndex).Item("PrinterID")))
+            Call InsertDataIntoBonusProductList(productID, dtBonusProduct.Rows(bonusIndex).Item("ProductName"), addAmount, bonusProductSalePrice, bonusProductRetailPrice, dtBonusProduct.Rows(bonusIndex).Item("VATType"), productSetType, StaffID, RoomID, SubRoomID, ProductStartTime, ProductDurationTime, StaffQueueNoInList, CDec(0), CDec(0), 0, CInt(dtBonusProduct.Rows(bonusIndex).Item("HasServiceCharge")), CStr(dtBonusProduct.Rows(bonusIndex).Item("PrinterID")))
 
         End If
 
@@ -519,12 +519,12 @@ Friend Class frmBonusProduct
         Dim bonusProductPriceExcludeVAT As Decimal
         Dim dtSalePrice As DataTable
 
-        Dim i As Integer
+        Dim productID As Integer
 
-        i = CInt(dtBonusProduct.Rows(bonusIndex).Item("ProductID"))
-        dtSalePrice = POSProductSQL.GetProductMainPrice(clsVariable.POSDBUtil, clsVariable.POSConn, i, _promotionSaleMode, FormatDateForMySQL(_transactionSaleDate))
+        productID = CInt(dtBonusProduct.Rows(bonusIndex).Item("ProductID"))
+        dtSalePrice = POSProductSQL.GetProductMainPrice(clsVariable.POSDBUtil, clsVariable.POSConn, productID, _promotionSaleMode, FormatDateForMySQL(_transactionSaleDate))
         If dtSalePrice.Rows.Count = 0 And _promotionSaleMode <> 1 Then
-            dtSalePrice = POSProductSQL.GetProductMainPrice(clsVariable.POSDBUtil, clsVariable.POSConn, i, 1, FormatDateForMySQL(_transactionSaleDate))
+            dtSalePrice = POSProductSQL.GetProductMainPrice(clsVariable.POSDBUtil, clsVariable.POSConn, productID, 1, FormatDateForMySQL(_transactionSaleDate))
         End If
 
         If dtSalePrice.Rows.Count = 0 Then
@@ -582,7 +582,7 @@ Friend Class frmBonusProduct
        dtBonusProduct.Rows(bonusIndex).Item("ProductName"), CDec(1), _
        bonusProductSalePrice, bonusProductRetailPrice)
 
-        Call InsertDataIntoBonusProductList(i, dtBonusProduct.Rows(bonusIndex).Item("ProductName"), CDec(1), bonusProductSalePrice, bonusProductRetailPrice, dtBonusProduct.Rows(bonusIndex).Item("VATType"), dtBonusProduct.Rows(bonusIndex).Item("ProductSet"), 0, 0, 0, Now, 0, 0, CDec(0), CDec(0), dummySpaProductSetID, CInt(dtBonusProduct.Rows(bonusIndex).Item("HasServiceCharge")), CStr(dtBonusProduct.Rows(bonusIndex).Item("PrinterID")))
+        Call InsertDataIntoBonusProductList(productID, dtBonusProduct.Rows(bonusIndex).Item("ProductName"), CDec(1), bonusProductSalePrice, bonusProductRetailPrice, dtBonusProduct.Rows(bonusIndex).Item("VATType"), dtBonusProduct.Rows(bonusIndex).Item("ProductSet"), 0, 0, 0, Now, 0, 0, CDec(0), CDec(0), dummySpaProductSetID, CInt(dtBonusProduct.Rows(bonusIndex).Item("HasServiceCharge")), CStr(dtBonusProduct.Rows(bonusIndex).Item("PrinterID")))
 
         ReDim Preserve _bonusUnSelectComponent(_bonusUnSelectComponent.Length)
         _bonusUnSelectComponent(_bonusUnSelectComponent.Length - 1) = _

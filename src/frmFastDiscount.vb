@@ -605,7 +605,7 @@ Friend Class frmFastDiscount
     Private Sub LoadFastDiscount(ByVal startIndex As Integer)
 
         Dim discountButton As DiscountButton_Data
-        Dim hadADiscount As Boolean = False
+        Dim hasMoreButtons As Boolean = False
         Dim curButtonIndex As Integer
         Dim Loopfastdiscount As Integer
 
@@ -630,12 +630,12 @@ Friend Class frmFastDiscount
             If curButtonIndex > NUMBERBUTTON_OF_FASTDISCOUNT Then
                 ' Inside the loop Loopfastdiscount is always below Count, so reaching slot 23
                 ' always means more entries remain. With exactly 22 entries the loop ends normally
-                ' and hadADiscount stays False.
+                ' and hasMoreButtons stays False.
                 If Loopfastdiscount < fastDiscountButtonList.Count Then
-                    hadADiscount = True
+                    hasMoreButtons = True
                     Exit For
                 Else
-                    hadADiscount = False
+                    hasMoreButtons = False
                     Exit For
                 End If
             End If
@@ -693,7 +693,7 @@ Friend Class frmFastDiscount
 
         Next
 
-        If hadADiscount Then
+        If hasMoreButtons Then
             cmdNextDiscount.Enabled = True
             cmdNextDiscount.Tag = Loopfastdiscount
         Else
@@ -880,7 +880,7 @@ Friend Class frmFastDiscount
 
                     Dim CouponData As POSTypeClass.CouponDetail_Data
                     Dim i As Integer
-                    Dim clearTempCouponType As Integer = -1
+                    Dim removedCouponPriceGroupID As Integer = -1
                     Dim tempPromotionAmounType As Integer = -1
                     Dim bolRemoveFailed As Boolean = False
 
@@ -925,7 +925,7 @@ Friend Class frmFastDiscount
 
                             ' If several coupons share the header, only the last one removed feeds
                             ' the clearing call after the loop. -1 means none matched.
-                            clearTempCouponType = CouponData.PriceGroupID
+                            removedCouponPriceGroupID = CouponData.PriceGroupID
                             tempPromotionAmounType = CouponData.PromotionAmounType
 
                             _transDetail.TransactionDiscountDetail.CouponDetailList.RemoveAt(i)
@@ -939,7 +939,7 @@ Friend Class frmFastDiscount
                         Select Case tempPromotionAmounType
                             Case EnumPromotionAmountType.BonusProduct, EnumPromotionAmountType.CompleteTransactionBasedCoupon
                             Case Else
-                                CalculateNPromotionVersion6.ClearAllBonusProductAndNextReceiptCouponVoucherInTransaction(clsVariable, clearTempCouponType, tempPromotionAmounType, _transDetail)
+                                CalculateNPromotionVersion6.ClearAllBonusProductAndNextReceiptCouponVoucherInTransaction(clsVariable, removedCouponPriceGroupID, tempPromotionAmounType, _transDetail)
                         End Select
 
                     End If

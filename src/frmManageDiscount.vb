@@ -597,7 +597,7 @@ Friend Class frmManageDiscount
 #End Region
 
 #Region "Form event"
-    Private Sub frmDisplayDiscount_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmManageDiscount_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim enableDiscountCheckbox As Boolean
         ' Keeps the CheckedChanged handlers from acting while the checkboxes are set from the
         ' transaction below.
@@ -912,7 +912,7 @@ Friend Class frmManageDiscount
     Private Sub cmdRedeemCouponVoucherDiscount_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRedeemCouponVoucherDiscount.Click
         Dim listCouponVoucher As New List(Of NextReceiptCouponVoucher_Data)
         Dim i As Integer
-        Dim countryPoint As Integer
+        Dim redeemMemberID As Integer
 
         ' The redeem flow stops here if the transaction's discount state does not allow this
         ' function.
@@ -920,7 +920,7 @@ Friend Class frmManageDiscount
             Exit Sub
         End If
 
-        listCouponVoucher = POSRewardAndRedeemPoint.RedeemPointDiscountInTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail, countryPoint)
+        listCouponVoucher = POSRewardAndRedeemPoint.RedeemPointDiscountInTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail, redeemMemberID)
 
         ' If the redeem returns no coupons or vouchers, the transaction is left untouched.
         If listCouponVoucher.Count = 0 Then
@@ -934,20 +934,20 @@ Friend Class frmManageDiscount
         ignoreCheckEnableMemberDiscount = False
         ignoreCheckEnableCouponDiscount = False
         ignoreCheckEnableVoucherDiscount = False
-        ' A countryPoint different from the transaction's member ID switches the member: 0 clears
+        ' A redeemMemberID different from the transaction's member ID switches the member: 0 clears
         ' member data, and any other value loads that member's promotion. The result is then
         ' written to the transaction record.
-        If countryPoint <> _transDetail.TransactionDiscountDetail.MemberDiscountID Then
+        If redeemMemberID <> _transDetail.TransactionDiscountDetail.MemberDiscountID Then
             ignoreCheckEnableMemberDiscount = True
-            If countryPoint = 0 Then
+            If redeemMemberID = 0 Then
                 _transDetail.TransactionDiscountDetail.ClearMemberDiscountData()
             Else
-                CalculateDiscountModule.RetrieveMemberOrStaffPromotionDetailByID(clsVariable, TransactionDetail, countryPoint, DiscountType.MemberDiscount)
+                CalculateDiscountModule.RetrieveMemberOrStaffPromotionDetailByID(clsVariable, TransactionDetail, redeemMemberID, DiscountType.MemberDiscount)
             End If
 
 
             'Update member data in transaction
-            POSDiscountMySQL.UpdateMemberDataInTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail.TransactionID, _transDetail.ComputerID, countryPoint, _transDetail.TransactionDiscountDetail.MemberPriceGroupID, _transDetail.TransactionDiscountDetail.MemberName)
+            POSDiscountMySQL.UpdateMemberDataInTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, _transDetail.TransactionID, _transDetail.ComputerID, redeemMemberID, _transDetail.TransactionDiscountDetail.MemberPriceGroupID, _transDetail.TransactionDiscountDetail.MemberName)
         End If
 
         For Each couponVoucherData As NextReceiptCouponVoucher_Data In listCouponVoucher

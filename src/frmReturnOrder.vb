@@ -444,7 +444,7 @@ Friend Class frmReturnOrder
         Dim deleteReturnFromOrderID As Integer
         Dim deleteOrderDetail As New AddEditReturnOrderDetail_Data
         Dim currentProduct As New ProductDetailForReturn_Data
-        Dim deleteIndexInListView As Integer
+        Dim deleteOrderDetailID As Integer
 
         For i = 0 To xptDisplayReturnOrder.TableModel.Rows.Count - 1
 
@@ -458,7 +458,7 @@ Friend Class frmReturnOrder
 
             If needDelete Then
                 deleteOrderDetail = arrayCurrentReturnOrderInTableList.Item(i)
-                deleteIndexInListView = deleteOrderDetail.OrderDetailID
+                deleteOrderDetailID = deleteOrderDetail.OrderDetailID
                 deleteProductID = deleteOrderDetail.ReturnProductID
                 deleteProductName = deleteOrderDetail.ReturnProductName
                 deleteReturnFromOrderID = deleteOrderDetail.ReturnFromOrderDetailID
@@ -469,8 +469,8 @@ Friend Class frmReturnOrder
 
                     deleteOrderDetail = arrayReturnOrder.Item(k)
 
-                    If deleteIndexInListView <> -1 Then
-                        If deleteOrderDetail.OrderDetailID = deleteIndexInListView Then
+                    If deleteOrderDetailID <> -1 Then
+                        If deleteOrderDetail.OrderDetailID = deleteOrderDetailID Then
                             j = k
                             Exit For
                         End If
