@@ -207,14 +207,15 @@ Public Class PromotionJobsTests
             fe.OrderModule.CheckAndReCreateOrderDetailPriceCalculateTemp(fe.Trans)
             Assert.Equal(errorCount, CInt(Rows("SELECT COUNT(*) FROM ErrorDetail").Rows(0)(0)))
 
-            ' Only the missing order's row is rebuilt.
+            ' Only the missing order's row is rebuilt; a kept row with a rounding type keeps the price a discount left.
+            Exec("UPDATE OrderDetailPriceCalculateTemp SET ProductTotalPriceRoundingType = 1, CalculatePrice = 150" & trans & " AND OrderID = 1")
             Exec("DELETE FROM OrderDetailPriceCalculateTemp" & trans & " AND OrderID = 2")
             fe.OrderModule.ReCreateOrderDetailPriceCalculateTemp(fe.Trans.TransactionID, 1)
             Dim dt As DataTable = Rows(priceRows)
             Assert.Equal(2, dt.Rows.Count)
             Assert.Equal(2, CInt(dt.Rows(1)("OrderID")))
             Assert.Equal(40D, CDec(dt.Rows(1)("CalculatePrice")))
-            Assert.Equal(160D, CDec(dt.Rows(0)("CalculatePrice")))
+            Assert.Equal(150D, CDec(dt.Rows(0)("CalculatePrice")))
 
             ' The full check rebuilds every row, recalculates the discounts and logs the missing orders.
             Exec("DELETE FROM OrderDetailPriceCalculateTemp" & trans & " AND OrderID = 1")
