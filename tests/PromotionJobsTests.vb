@@ -424,6 +424,10 @@ Public Class PromotionJobsTests
             Assert.Equal(2, Rows("SELECT * FROM SCDDiscount_OrderDetail" & trans).Rows.Count)
             ' (90 - 10) / 2 + (36 - 4) / 2
             Assert.Equal(56D, fe.Trans.TransactionSummary.fExemptVAT_SalePrice)
+            ' With the holders' details gone again nothing is exempted.
+            Exec("DELETE FROM SCDDiscount_Detail" & trans)
+            Assert.True(fe.OrderModule.RefreshTransactionDiscountDetailAndSummary(False, True, fe.Trans))
+            Assert.Equal(0D, fe.Trans.TransactionSummary.fExemptVAT_SalePrice)
 
             ' Without the exempt promotion the details go.
             Assert.True(fe.OrderModule.ResetMemberDiscount(fe.Trans))
