@@ -369,7 +369,7 @@ Partial Module AddEditDeleteModule
 
                             sqlStr.Append(GenerateStringForAddOrder(newOrderGroupID, toTransID, toComID, r(0)("ProductID"), newProductAmount, r(0)("RetailPrice"), r(0)("Price"), r(0)("MinimumPrice"), r(0)("DiscountAllow"), r(0)("VATType"), r(0)("ProductSetType"), CStr(r(0)("Comment")), r(0)("PromotionPriceID"), r(0)("PromotionNPriceID"), CStr(r(0)("OtherFoodName")), r(0)("OtherProductGroupID"), CStr(r(0)("PrinterID")), r(0)("PrintGroup"), r(0)("OrderStatusID"), r(0)("SaleMode"), r(0)("HasServiceCharge"), r(0)("PrintStatus"), copyStaffID, copyFromComID, toTableID, r(0)("StaffID"), newGroupID, copyDate, r(0)("ProductTotalPriceRoundingType"), clsUtilData.dtOrderDetailField) & ", ")
 
-                            objInsertedOrderDetailList.Add(CopyOrderDetail_Data.NewCopyOrderData(fromTransID, fromComID, fromOrderID, toTransID, toComID, newOrderGroupID, r(0)("ProductID"), CStr(r(0)("OtherFoodName")), r(0)("ProductSetType"), r(0)("Amount"), newProductAmount, r(0)("Price"), r(0)("SubmitOrderDateTime")))
+                            objInsertedOrderDetailList.Add(CopyOrderDetail_Data.NewCopyOrderData(fromTransID, fromComID, r(0)("OrderDetailID"), toTransID, toComID, newOrderGroupID, r(0)("ProductID"), CStr(r(0)("OtherFoodName")), r(0)("ProductSetType"), r(0)("Amount"), newProductAmount, r(0)("Price"), r(0)("SubmitOrderDateTime")))
 
                             copyToNewOrderID &= newOrderGroupID & ", "
                         End If

@@ -234,6 +234,13 @@ Public Class OrderEditJobsTests
         Assert.True(fe.OrderModule.CopyOrderToNewOrderDetailFront(source.Trans.TransactionID, 1, 9999, 0, fe.Trans.TransactionID, 1, 0, 1, 0, 1, 1, 1, Date.Now, Date.Today, 0, "", newIDs, resultText), resultText)
         Assert.Equal("", newIDs)
         Assert.Equal(2, OrderRows(fe).Rows.Count)
+
+        ' A separate flexible set is copied with its drink; the history names each line's own source.
+        Dim lunchSource As FrontEnd = AddLunchSet("xcmdProduct2")
+        Dim lunch As Data_OrderDetail = OrderOf(lunchSource, 2030)
+        Assert.True(fe.OrderModule.CopyOrderToNewOrderDetailFront(lunchSource.Trans.TransactionID, 1, lunch.iOrderID, 0, fe.Trans.TransactionID, 1, 0, 2030, 7, 1, 1, 1, Date.Now, Date.Today, 2, "", newIDs, resultText), resultText)
+        Dim history As DataTable = fe.Rows("SELECT ProductID, FromOrderDetailID FROM HistoryOfMoveOrderDetail WHERE FromTransactionID = " & lunchSource.Trans.TransactionID & " ORDER BY ProductID")
+        Assert.Equal({"2:" & OrderOf(lunchSource, 2).iOrderID, "2030:" & lunch.iOrderID}, history.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & r(1)).ToArray())
     End Sub
 
     ''' <summary>J24: orders move to another sale mode at its price; a product not sold there stops the change.</summary>
