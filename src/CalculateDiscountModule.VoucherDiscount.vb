@@ -95,6 +95,9 @@ Partial Module CalculateDiscountModule
                 Dim sumMinimumDiscount As Decimal = 0
                 For j = 0 To dtDiscountBuy.Rows.Count - 1
                     'MinimumDiscount
+                    ' A row already priced below its minimum has nothing to give: its minimum is
+                    ' taken as its price, so it gets no share and its price stays.
+                    If dtDiscountBuy.Rows(j).Item("MinimumPrice") > dtDiscountBuy.Rows(j).Item("CalculatePrice") Then dtDiscountBuy.Rows(j).Item("MinimumPrice") = dtDiscountBuy.Rows(j).Item("CalculatePrice")
                     sumCalculateDiscount += dtDiscountBuy.Rows(j).Item("CalculatePrice")
                     If dtDiscountBuy.Rows(j).Item("MinimumPrice") >= 0 Then
                         sumMinimumDiscount += dtDiscountBuy.Rows(j).Item("MinimumPrice")
@@ -168,11 +171,10 @@ Partial Module CalculateDiscountModule
 
 
                         If hasOrderUpdateDiscountTable = False Then
-                            ' The row keeps its discountable amount less this share as the
-                            ' undiscounted part.
-                            UpdateVoucherDiscount(clsVariable.POSDBUtil, clsVariable.POSConn, sumCalculateDiscount - voucherDiscount, voucherDiscount, dtDiscountBuy.Rows(j).Item("OrderID"), transDetail.TransactionID, transDetail.ComputerID)
+                            ' The row keeps its price less this share.
+                            UpdateVoucherDiscount(clsVariable.POSDBUtil, clsVariable.POSConn, dtDiscountBuy.Rows(j).Item("CalculatePrice") - voucherDiscount, voucherDiscount, dtDiscountBuy.Rows(j).Item("OrderID"), transDetail.TransactionID, transDetail.ComputerID)
                         Else 'save to temp
-                            strOrderUpdateDiscount.Append(StringForOrderUpdateDiscountPriceCalculateTemp(transDetail.TransactionID, transDetail.ComputerID, dtDiscountBuy.Rows(j).Item("OrderID"), POSComputerID, CalculateDiscountType.CalculateVoucher, voucherDiscount, sumCalculateDiscount - voucherDiscount, 0, 0, 1) & ", ")
+                            strOrderUpdateDiscount.Append(StringForOrderUpdateDiscountPriceCalculateTemp(transDetail.TransactionID, transDetail.ComputerID, dtDiscountBuy.Rows(j).Item("OrderID"), POSComputerID, CalculateDiscountType.CalculateVoucher, voucherDiscount, dtDiscountBuy.Rows(j).Item("CalculatePrice") - voucherDiscount, 0, 0, 1) & ", ")
                         End If
 
                         strInsertPromotionDiscount.Append(StringForInsertInOrderPromotionDetailFront(transDetail.TransactionID, transDetail.ComputerID, dtDiscountBuy.Rows(j).Item("OrderID"), voucherDetail.VoucherID, voucherDetail.VoucherTypeID, CalculateDiscountType.CalculateVoucher, i, calculateOrder, voucherDetail.PriceGroupID, 0, voucherDiscount, sumCalculateDiscount - voucherDiscount) & ", ")

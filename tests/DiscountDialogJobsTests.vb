@@ -411,6 +411,48 @@ Public Class DiscountDialogJobsTests
         Assert.Equal(0, CInt(fe.Rows("SELECT COALESCE(SUM(Used), 0) FROM Vouchers WHERE VoucherTypeID = 4002 AND VoucherID = 1").Rows(0)(0)))
     End Sub
 
+    ''' <summary>
+    ''' Coffee is below its minimum price (60) and tea may go down to 10. A voucher smaller than what the lines
+    ''' allow leaves coffee as it is and takes its share from tea's price; one larger than that gives tea all it
+    ''' allows and coffee still nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub VoucherLeavesALineBelowItsMinimumPriceAsItIs()
+        AddCouponAndVoucherPromotions()
+        Dim fe As New FrontEnd(db)
+        fe.Add("C001")
+        fe.Add("T002")
+        db.DBUtil.sqlExecute("UPDATE OrderDetailFront SET MinimumPrice = IF(ProductID = 1, 60, 10) WHERE TransactionID = " & fe.Trans.TransactionID, db.Conn)
+        ' The price lines are made again from the orders, with their minimums.
+        db.DBUtil.sqlExecute("DELETE FROM OrderDetailPriceCalculateTemp WHERE TransactionID = " & fe.Trans.TransactionID, db.Conn)
+        Assert.True(fe.OrderModule.RefreshTransactionOrderAndDiscountDetail(fe.Trans))
+        Dim resultText As String = ""
+        Dim trans As Data_TransactionDetail = fe.Trans
+        Dim prices As New List(Of String)
+        For Each voucherAmount As Integer In {15, 100}
+            db.DBUtil.sqlExecute("UPDATE PromotionPriceGroup SET DiscountAmount = " & voucherAmount & " WHERE PriceGroupID = 4004", db.Conn)
+            Dialogs.Answer(Of frmCouponVoucherDiscount)(
+                Sub(f)
+                    f.txtCouponVoucherHeaderCode.Text = "VC4"
+                    f.txtCouponVoucherNumber.Text = CStr(voucherAmount)
+                    f.cmdInsertCouponVoucher.PerformClick()
+                    f.cmdCancel.PerformClick()
+                End Sub)
+            Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Voucher, 1, trans, resultText), resultText)
+            prices.Add(String.Join(" ", fe.Rows("SELECT CalculatePrice, VoucherDiscount FROM OrderDetailPriceCalculateTemp WHERE TransactionID = " & trans.TransactionID & " ORDER BY OrderID").Rows.Cast(Of DataRow)().Select(Function(r) CDec(r(0)).ToString("0.00") & "/" & CDec(r(1)).ToString("0.00"))) &
+                       " " & String.Join(" ", DiscountRows(fe, 5).Rows.Cast(Of DataRow)().Select(Function(r) CDec(r("DiscountPrice")).ToString("0.00"))) & " " & trans.TransactionSummary.fGrandTotalPrice.ToString("0.00") &
+                       " " & CDec(fe.Rows("SELECT SUM(UsedAmount) FROM PayByVoucherFront WHERE TransactionID = " & trans.TransactionID).Rows(0)(0)).ToString("0.00"))
+            Dialogs.Answer(Of frmCouponVoucherDiscount)(
+                Sub(f)
+                    Dialogs.ClickCell(f.xptEditCouponVoucher, 0, 2)
+                    f.cmdCancel.PerformClick()
+                End Sub)
+            Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Voucher, 1, trans, resultText), resultText)
+        Next
+        ' Per line price/voucher discount, the discount rows, the total and what the voucher used.
+        Assert.Equal({"50.00/0.00 20.50/15.00 0.00 15.00 70.50 15.00", "50.00/0.00 10.00/25.50 0.00 25.50 60.00 25.50"}, prices.ToArray())
+    End Sub
+
     <Fact>
     Public Sub CouponOfAManualPromotionDiscountsOnlyTheChosenOrder()
         For Each sql As String In {
