@@ -318,6 +318,10 @@ Friend Class frmMemberPromotionPackageDiscount
                 End If
             Next
 
+            ' The sale's coupons and vouchers as they stand, given back if the writes below fail.
+            Dim couponsBefore As New List(Of CouponDetail_Data)(_transDetail.TransactionDiscountDetail.CouponDetailList)
+            Dim vouchersBefore As New List(Of VoucherDetail_Data)(_transDetail.TransactionDiscountDetail.VoucherDetailList)
+
             ' On False nothing has been changed yet. vouConID selects which recalculation to run.
             If RetrieveVoucherOrCouponPromotionDetailFromMemberPromotionPackage(clsVariable, _transDetail, _memberID, "", detailIndex, promoPackage, vouConID) = False Then
                 Exit Sub
@@ -421,8 +425,9 @@ Friend Class frmMemberPromotionPackageDiscount
                 mySqlTran.Commit()
             Catch ex As Exception
                 ' On failure, rolls back, logs with the transaction and computer IDs, shows the
-                ' error and restores the in-memory status. The usage fields and row text below
-                ' stay unchanged.
+                ' error and restores the in-memory status, the component's use count and the sale's
+                ' coupons and vouchers, recalculated. The usage fields and row text below stay
+                ' unchanged.
                 mySqlTran.Rollback()
                 errStr = "Update PromotionPackage Failed : TransactionID = " & _transDetail.TransactionID & ", ComputerID = " & _transDetail.ComputerID & " : " & ex.ToString
 
@@ -432,6 +437,12 @@ Friend Class frmMemberPromotionPackageDiscount
                 POSFrontAuthorizeAndMessage.MessageDialog(errStr, POSLanguageFunction.GetLanguageText(MultiLanguageFormID.frmCalculateFormID, 22, "Error"), MessageBoxIcon.Exclamation)
 
                 .PackageDetailList(detailIndex).PackageStatus = POSMemberPromotionPackageStatusNotUse
+                .UpdateNoUseVoucher(.PackageDetailList(detailIndex).VoucherTypeID)
+                _transDetail.TransactionDiscountDetail.CouponDetailList.Clear()
+                _transDetail.TransactionDiscountDetail.CouponDetailList.AddRange(couponsBefore)
+                _transDetail.TransactionDiscountDetail.VoucherDetailList.Clear()
+                _transDetail.TransactionDiscountDetail.VoucherDetailList.AddRange(vouchersBefore)
+                CalculateDiscountForNormalTransaction(clsVariable, _transDetail, clsUtilData.CalculateDiscountPriority(0), True, errMsg)
                 Exit Sub
             End Try
             'ถ้ามีการส่ง Data ไป HQDB แล้วทำการส่งค่าทั้งหมดไป
@@ -535,6 +546,10 @@ Friend Class frmMemberPromotionPackageDiscount
             Dim errMsg As String = ""
             Dim loopIndex As Integer
 
+            ' As in the use path, given back if the writes below fail.
+            Dim couponsBefore As New List(Of CouponDetail_Data)(_transDetail.TransactionDiscountDetail.CouponDetailList)
+            Dim vouchersBefore As New List(Of VoucherDetail_Data)(_transDetail.TransactionDiscountDetail.VoucherDetailList)
+
             ' TypeID 4 searches the coupon list and 5 the voucher list. An entry matches on
             ' IsReuse 5, the type ID and the reference number built from package, detail, member
             ' and type. Only the first match is removed; RemoveAt inside the loop is followed at
@@ -573,7 +588,8 @@ Friend Class frmMemberPromotionPackageDiscount
                     End If
             End Select
 
-            ' The status is cleared before the writes and set back to used if they fail.
+            ' The status is cleared before the writes and set back to used if they fail, with the
+            ' sale's coupons and vouchers.
             .PackageDetailList(detailIndex).PackageStatus = POSMemberPromotionPackageStatusNotUse
             .UpdateNoUseVoucher(.PackageDetailList(detailIndex).VoucherTypeID)
 
@@ -612,6 +628,12 @@ Friend Class frmMemberPromotionPackageDiscount
                 POSFrontAuthorizeAndMessage.MessageDialog(errStr, POSLanguageFunction.GetLanguageText(MultiLanguageFormID.frmCalculateFormID, 22, "Error"), MessageBoxIcon.Exclamation)
 
                 .PackageDetailList(detailIndex).PackageStatus = POSMemberPromotionPackageStatusIsUse
+                .UpdateNoUseVoucher(.PackageDetailList(detailIndex).VoucherTypeID)
+                _transDetail.TransactionDiscountDetail.CouponDetailList.Clear()
+                _transDetail.TransactionDiscountDetail.CouponDetailList.AddRange(couponsBefore)
+                _transDetail.TransactionDiscountDetail.VoucherDetailList.Clear()
+                _transDetail.TransactionDiscountDetail.VoucherDetailList.AddRange(vouchersBefore)
+                CalculateDiscountForNormalTransaction(clsVariable, _transDetail, clsUtilData.CalculateDiscountPriority(0), True, errMsg)
                 Exit Sub
             End Try
             'ถ้ามีการส่ง Data ไป HQDB แล้วทำการส่งค่าทั้งหมดไป

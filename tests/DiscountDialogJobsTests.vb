@@ -675,6 +675,8 @@ Public Class DiscountDialogJobsTests
                 Dialogs.Answer(Of frmMemberPromotionPackageDiscount)(
                     Sub(p)
                         shown.Add(p.cboPromotionPackage.Text & "/" & p.txtMemberCode.Text & "/" & p.xptDisplayPackageDetail.TableModel.Rows(0).Cells(1).Text)
+                        ClickPackageDetailWithItsTableAway(p)
+                        shown.Add(trans.TransactionDiscountDetail.CouponDetailList.Count & " " & trans.TransactionSummary.fGrandTotalPrice.ToString("0.00"))
                         Dialogs.ClickCell(p.xptDisplayPackageDetail, 0, 4)
                         shown.Add(p.xptDisplayPackageDetail.TableModel.Rows(0).Cells(3).Text)
                         p.cmdCancel.PerformClick()
@@ -684,8 +686,9 @@ Public Class DiscountDialogJobsTests
                 f.cmdCancel.PerformClick()
             End Sub)
         Assert.True(fe.OrderModule.ManageTransactionDiscount(1, trans, resultText), resultText)
-        ' Member 5 off coffee, then the package's coupon 20 % of the 45 left.
-        Assert.Equal({"False", "True", "Welcome/M4001/Coupon 20%", "Main Shop", "71.50"}, shown.ToArray())
+        ' Member 5 off coffee, then the package's coupon 20 % of the 45 left; a use that could not be saved
+        ' leaves the sale without the coupon.
+        Assert.Equal({"False", "True", "Welcome/M4001/Coupon 20%", "0 80.50", "Main Shop", "71.50"}, shown.ToArray())
         Assert.Equal(1, trans.TransactionDiscountDetail.CouponDetailList.Count)
         Assert.Equal(9D, CDec(Assert.Single(DiscountRows(fe, 4).Rows.Cast(Of DataRow)())("DiscountPrice")))
         Dim detail As DataRow = Assert.Single(fe.Rows("SELECT d.* FROM MemberPromotionPackageDetail d, MemberPromotionPackage p WHERE p.PackageID = d.PackageID AND p.MemberID = 4001").Rows.Cast(Of DataRow)())
@@ -696,6 +699,9 @@ Public Class DiscountDialogJobsTests
             Sub(f)
                 Dialogs.Answer(Of frmMemberPromotionPackageDiscount)(
                     Sub(p)
+                        ' A cancel that could not be saved leaves the coupon on the sale.
+                        ClickPackageDetailWithItsTableAway(p)
+                        shown.Add(trans.TransactionDiscountDetail.CouponDetailList.Count & " " & trans.TransactionSummary.fGrandTotalPrice.ToString("0.00"))
                         Dialogs.ClickCell(p.xptDisplayPackageDetail, 0, 4)
                         p.cmdCancel.PerformClick()
                     End Sub)
@@ -704,10 +710,21 @@ Public Class DiscountDialogJobsTests
                 f.cmdCancel.PerformClick()
             End Sub)
         Assert.True(fe.OrderModule.ManageTransactionDiscount(1, trans, resultText), resultText)
-        Assert.Equal("80.50", shown(5))
+        Assert.Equal({"1 71.50", "80.50"}, shown.Skip(6).ToArray())
         Assert.Empty(trans.TransactionDiscountDetail.CouponDetailList)
         Assert.Equal(0, DiscountRows(fe, 4).Rows.Count)
         Assert.Equal(0, CInt(fe.Rows("SELECT d.PackageStatus FROM MemberPromotionPackageDetail d, MemberPromotionPackage p WHERE p.PackageID = d.PackageID AND p.MemberID = 4001").Rows(0)(0)))
+    End Sub
+
+    ''' <summary>Clicks the package detail's use or cancel button while its table is away, answering the error shown.</summary>
+    Private Sub ClickPackageDetailWithItsTableAway(ByVal p As frmMemberPromotionPackageDiscount)
+        db.DBUtil.sqlExecute("RENAME TABLE MemberPromotionPackageDetail TO MemberPromotionPackageDetailAway", db.Conn)
+        Try
+            Dialogs.Answer(Of FormMessageDialog)(Sub(m) m.cmdOK.PerformClick())
+            Dialogs.ClickCell(p.xptDisplayPackageDetail, 0, 4)
+        Finally
+            db.DBUtil.sqlExecute("RENAME TABLE MemberPromotionPackageDetailAway TO MemberPromotionPackageDetail", db.Conn)
+        End Try
     End Sub
 
 #Region "Rules the discount dialogs rest on"
