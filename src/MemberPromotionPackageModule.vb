@@ -41,9 +41,12 @@ Module MemberPromotionPackageModule
             memberBirthDay = Nothing
         Else
             memberBirthDay = CDate(dtMemberDetail.Rows(0)("MemberBirthDay"))
-            ' The birthday is moved into the sale's year so the month and day-window checks
-            ' compare dates within one year.
+            ' The birthday is moved into the sale's year, or into the year before or after when it
+            ' is more than half a year from the sale, so a day window across the turn of the year
+            ' still holds the sale. Example: born 30 Dec, a sale on 2 Jan 2027 gives 30 Dec 2026.
             memberBirthDay = New Date(saleDate.Year, memberBirthDay.Month, Math.Min(memberBirthDay.Day, Date.DaysInMonth(saleDate.Year, memberBirthDay.Month)))
+            If memberBirthDay > saleDate.AddMonths(6) Then memberBirthDay = memberBirthDay.AddYears(-1)
+            If memberBirthDay < saleDate.AddMonths(-6) Then memberBirthDay = memberBirthDay.AddYears(1)
         End If
 
         Dim dtPromoPackageComponentSetting As New DataTable
@@ -154,11 +157,11 @@ Module MemberPromotionPackageModule
                                                         , ByVal dtPromoPackageFromDB As DataTable) As MemberPromotionPackage_Data
 
 
-        ' Birthday packages are also keyed by ForBirthDayYear, so a new package is made each year
-        ' while a yearly one is reused within its year.
+        ' Birthday packages are also keyed by ForBirthDayYear, the year of the birthday they are
+        ' for, so a new package is made each year while a yearly one is reused within its year.
         Dim filterCondition As String = "PromotionPackageID = " & dtPromoPackageSetting.Rows(index)("PromotionPackageID") & " AND " & "IsMemberBirthDay = " & dtPromoPackageSetting.Rows(index)("ForMemberBirthday")
         If dtPromoPackageSetting.Rows(index)("ForMemberBirthday") = 1 Then
-            filterCondition = filterCondition & " AND ForBirthDayYear = " & saleDate.Year & " "
+            filterCondition = filterCondition & " AND ForBirthDayYear = " & birthDay.Year & " "
         End If
         Dim dr() As DataRow = dtPromoPackageFromDB.Select(filterCondition)
 
@@ -177,7 +180,7 @@ Module MemberPromotionPackageModule
             packageDisplayName = dtPromoPackageSetting.Rows(index)("PromotionPackageName")
             Select Case dtPromoPackageSetting.Rows(index)("ForMemberBirthday")
                 Case 1
-                    packageDisplayName = packageDisplayName & " (" & saleDate.Year & ")"
+                    packageDisplayName = packageDisplayName & " (" & birthDay.Year & ")"
                     If dtPromoPackageSetting.Rows(index)("IsInMonthOfBirthDay") = 1 Then
                         ' Example: birthday in February of a leap sale year gives 1 Feb to 29 Feb.
                         ' AddMonths(1).AddDays(-1) always lands on the month's last day.
@@ -187,7 +190,7 @@ Module MemberPromotionPackageModule
                         fromDate = birthDay.AddDays(-dtPromoPackageSetting.Rows(index)("DayBeforeBirthDay"))
                         toDate = birthDay.AddDays(dtPromoPackageSetting.Rows(index)("DayAfterBirthDay"))
                     End If
-                    forBirthDayYear = saleDate.Year
+                    forBirthDayYear = birthDay.Year
                 Case Else
                     ' Non-birthday packages get a fixed open range and year 0, which matches the
                     ' ForBirthDayYear a stored non-birthday package is looked up without.

@@ -716,6 +716,40 @@ Public Class DiscountDialogJobsTests
         Assert.Equal(0, CInt(fe.Rows("SELECT d.PackageStatus FROM MemberPromotionPackageDetail d, MemberPromotionPackage p WHERE p.PackageID = d.PackageID AND p.MemberID = 4001").Rows(0)(0)))
     End Sub
 
+    ''' <summary>A birthday package whose days run across the new year is offered early in January, for last year's birthday.</summary>
+    <Fact>
+    Public Sub MemberDialogOffersTheBirthdayPackageAcrossTheNewYear()
+        AddMemberAndStaffPromotions()
+        AddCouponAndVoucherPromotions()
+        For Each sql As String In {
+            "INSERT INTO MemberPromotionPackageSetting(PromotionPackageID, PromotionPackageName, ForMemberBirthday, DayBeforeBirthDay, DayAfterBirthDay, Activated, Deleted) VALUES (4002, 'Birthday', 1, 5, 5, 1, 0)",
+            "INSERT INTO MemberPromotionPackageMemberGroupSetting(PromotionPackageID, MemberGroupID) VALUES (4002, 4001)",
+            "INSERT INTO MemberPromotionPackageComponentSetting(PromotionPackageID, VoucherTypeID, NoOfVoucher) VALUES (4002, 4001, 1)",
+            "UPDATE Members SET MemberBirthDay = '1990-12-30' WHERE MemberID = 4001"}
+            db.DBUtil.sqlExecute(sql, db.Conn)
+        Next
+        FrontUtil.clsUtilData.POSMemberPromotionPackageFeature = 1
+        Dim fe As New FrontEnd(db)
+        FrontUtil.clsUtilData.POSCurrentDate = New Date(2027, 1, 2)
+        fe.Add("C001")
+        Dim resultText As String = ""
+        Dim shown As String = ""
+        Dialogs.Answer(Of frmMemberStaffDiscount)(
+            Sub(m)
+                m.txtMemberStaffCode.Text = "M4001"
+                m.cmdSubmitDiscount.PerformClick()
+                Dialogs.Answer(Of frmMemberPromotionPackageDiscount)(
+                    Sub(p)
+                        shown = p.cboPromotionPackage.Text & " " & p.xptDisplayPackageDetail.TableModel.Rows.Count
+                        p.cmdCancel.PerformClick()
+                    End Sub)
+                m.xcmdUsePromotionPackage.PerformClick()
+                m.cmdCancel.PerformClick()
+            End Sub)
+        Assert.True(fe.OrderModule.DiscountDialog(DiscountType.Member, 1, fe.Trans, resultText), resultText)
+        Assert.Equal("Birthday (2026) 1", shown)
+    End Sub
+
     ''' <summary>Clicks the package detail's use or cancel button while its table is away, answering the error shown.</summary>
     Private Sub ClickPackageDetailWithItsTableAway(ByVal p As frmMemberPromotionPackageDiscount)
         db.DBUtil.sqlExecute("RENAME TABLE MemberPromotionPackageDetail TO MemberPromotionPackageDetailAway", db.Conn)
