@@ -133,11 +133,19 @@ Module CalculateNPromotionShareModule
 
                 bonusProductRow = bonusProductList.Item(j)
 
-                ' Only ProductSet 0 and 1 get an order. A row with any other value is skipped
-                ' entirely, with no order ID, no unselected components and no discount record.
+                ' Only ProductSet 0 and 1 get an order. A product set component (-1) only marks
+                ' that the next set row takes the set link, and a retail row (3) that the room and
+                ' staff held for the sale are let go at the end; any other row is skipped, with no
+                ' order ID, no unselected components and no discount record.
                 Select Case bonusProductRow.ProductSet
                     Case 0, 1
                         isContainComsumeProduct = True
+                    Case -1
+                        hasProductSetType2 = True
+                        isContainComsumeProduct = False
+                    Case 3
+                        isContainRetailProduct = True
+                        isContainComsumeProduct = False
                     Case Else
                         isContainComsumeProduct = False
                 End Select

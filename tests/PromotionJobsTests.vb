@@ -285,6 +285,24 @@ Public Class PromotionJobsTests
             ' The recheck of bonus lines is switched off in this version: the bonus line stays.
             fe.OrderModule.ReCheckBonusProductListInOrderDetail(fe.Trans.TransactionID, 1, fe.Trans.SaleDate)
             Assert.Equal(1, Rows("SELECT * FROM OrderDetailFront" & trans & " AND ProductID = 5002").Rows.Count)
+
+            ' The next steak opens the bonus dialog again; a retail product (set type 3) taken there gets no
+            ' order, and the room and staff held for the sale are let go.
+            Exec("INSERT IGNORE INTO Products(ProductID, ProductCode, ProductName, ProductDeptID, ProductTypeID, ProductSet, VATType, HasServiceCharge, PrinterID, DiscountAllow, SaleMode1) VALUES " &
+                 "(5003, 'P5003', 'Gift', 1, 1, 3, 1, 1, '1', 1, 1)")
+            Exec("INSERT IGNORE INTO ProductPrice(ProductID, SaleMode, ProductPrice, FromDate, ToDate, MainPrice) VALUES (5003, 1, 30, '2000-01-01', '2099-12-31', 1)")
+            Exec("INSERT INTO PromotionBonusProduct(PriceGroupID, ProductID, AmountOrPercent, DiscountPercent) VALUES (5061, 5003, 1, 100)")
+            Exec("INSERT INTO RoomStaffUseTemp(TransactionID, ComputerID, OrderDetailID, StaffID) VALUES (" & fe.Trans.TransactionID & ", 1, 1, 1)")
+            Dialogs.Answer(Of frmBonusProduct)(
+                Sub(f)
+                    productButton = f.cmdBonusProduct1.Text
+                    f.cmdBonusProduct1.PerformClick()
+                    f.xcmdAddBonusProduct.PerformClick()
+                End Sub)
+            fe.Add("P5001")
+            Assert.Equal("Gift", productButton)
+            Assert.Equal(0, Rows("SELECT * FROM OrderDetailFront" & trans & " AND ProductID = 5003").Rows.Count)
+            Assert.Equal(0, Rows("SELECT * FROM RoomStaffUseTemp" & trans).Rows.Count)
         Finally
             RemovePromotions()
         End Try
