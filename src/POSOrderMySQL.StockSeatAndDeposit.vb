@@ -125,10 +125,10 @@ Partial Friend Class POSOrderMySQL
         saleMonthStr = FormatDateForMySQL(saleDate.AddDays(-saleDate.Day + 1))
         dateStr = FormatDateForMySQL(saleDate)
 
-        ' These rows fill CurrentAmount only. Movement is scaled by UnitSmallAmount, so every
-        ' document is summed in the same unit.
+        ' These rows fill CurrentAmount only. Each line's amount is scaled by its UnitSmallAmount
+        ' (small units per unit), so every document is summed in the same unit.
         sqlCom = "Insert INTO RealTimeCurrentMaterialInStock" & posComID & "(MaterialID, CurrentAmount, ReserveAmount) Select dd.ProductID," & _
-                        " Sum(MovementInStock * UnitSmallAmount), 0 From Document d, DocDetail dd, DocumentType dt," & _
+                        " Sum(MovementInStock * ProductAmount * UnitSmallAmount), 0 From Document d, DocDetail dd, DocumentType dt," & _
                         " RealTimeSelectMaterial" & posComID & " sv" & _
                         " Where d.DocumentID = dd.DocumentID AND d.ShopID = dd.ShopID AND dd.ProductID = sv.MaterialID AND " & _
                         " d.ProductLevelID = " & invID & _
@@ -140,7 +140,7 @@ Partial Friend Class POSOrderMySQL
         ' These rows fill ReserveAmount only, with CurrentAmount 0. The final query sums both
         ' columns per material.
         sqlCom = "Insert INTO RealTimeCurrentMaterialInStock" & posComID & "(MaterialID, CurrentAmount, ReserveAmount) Select dd.ProductID," & _
-                        " 0 , Sum(UnitSmallAmount) From Document d, DocDetail dd," & _
+                        " 0 , Sum(ProductAmount * UnitSmallAmount) From Document d, DocDetail dd," & _
                         " RealTimeSelectMaterial" & posComID & " sv" & _
                         " Where d.DocumentID = dd.DocumentID AND d.ShopID = dd.ShopID AND dd.ProductID = sv.MaterialID AND " & _
                         " d.ProductLevelID = " & invID & _
